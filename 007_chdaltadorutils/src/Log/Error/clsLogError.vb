@@ -23,7 +23,7 @@ Public Class clsLogError
     Return ThisInstance
   End Function
 
-  Public Shared Sub ErrorOccured(ByVal sClass As String, ByVal sFunction As String, ByVal sUserDefinedText As String, ByVal bShowMessage As Boolean, ByRef ILogError As ILogError, ByRef exException As Exception)
+  Public Shared Sub ErrorOccured(ByVal sClass As String, ByVal sFunction As String, Optional ByVal sUserDefinedText As String = "", Optional ByVal bShowMessage As Boolean = True, Optional ByRef ILogError As ILogError = Nothing, Optional ByRef exException As Exception = Nothing)
     Try
       If ILogError Is Nothing Then
         MsgBox(exException.Message & vbNewLine & " - " & exException.StackTrace)

@@ -10,6 +10,11 @@ Public Class clsConfig
 
     Private m_ILogError As ch.daltador.utils.Log.Error.ILogError
 
+    Public Enum DBTypes
+        ACCESS = 0
+        SQLSERVER = 1
+    End Enum
+
     ''' <summary>
     ''' These DataSets are the only source written back to the XML files. The List fields below
     ''' mirror the same environments as objects.
