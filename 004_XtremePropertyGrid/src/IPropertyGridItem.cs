@@ -82,5 +82,57 @@ namespace XtremePropertyGrid
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [return: MarshalAs(UnmanagedType.Interface)]
         PropertyGridItem InsertChildItemBinded([In] int Index, [In] PropertyItemType Type, [In][MarshalAs(UnmanagedType.IDispatch)] object Handler, [In][MarshalAs(UnmanagedType.BStr)] string Property);
+
+        /// <summary>
+        /// The item's value, the default member; a text item holds a string.
+        /// </summary>
+        [DispId(0)]
+        object Value
+        {
+            [DispId(0)]
+            [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+            [return: MarshalAs(UnmanagedType.Struct)]
+            get;
+            [DispId(0)]
+            [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+            [param: MarshalAs(UnmanagedType.Struct)]
+            set;
+        }
+
+        /// <summary>
+        /// Number the caller gives the item; FindItem looks items up by it.
+        /// </summary>
+        [DispId(1)]
+        int Id
+        {
+            [DispId(1)]
+            [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+            get;
+            [DispId(1)]
+            [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+            set;
+        }
+
+        [DispId(2)]
+        bool Expanded
+        {
+            [DispId(2)]
+            [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+            get;
+            [DispId(2)]
+            [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+            set;
+        }
+
+        [DispId(3)]
+        PropertyItemFlags Flags
+        {
+            [DispId(3)]
+            [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+            get;
+            [DispId(3)]
+            [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+            set;
+        }
     }
 }

@@ -184,6 +184,122 @@ namespace XtremeDockingPane
 		[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
 		[DispId(-552)]
 		public extern virtual void AboutBox();
+		[DispId(1)]
+		public extern virtual VisualTheme VisualTheme
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(1)]
+			get;
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(1)]
+			set;
+		}
+		[DispId(2)]
+		public extern virtual object ImageList
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(2)]
+			[return: MarshalAs(UnmanagedType.IDispatch)]
+			get;
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(2)]
+			[param: MarshalAs(UnmanagedType.IDispatch)]
+			set;
+		}
+		[DispId(14)]
+		public extern virtual DockingPaneOptions Options
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(14)]
+			[return: MarshalAs(UnmanagedType.Interface)]
+			get;
+		}
+		[DispId(21)]
+		public extern virtual int PanesCount
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(21)]
+			get;
+		}
+		[DispId(22)]
+		public extern virtual TabPaintManager TabPaintManager
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(22)]
+			[return: MarshalAs(UnmanagedType.Interface)]
+			get;
+		}
+		[DispId(23)]
+		public extern virtual TabPaintManager PanelPaintManager
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(23)]
+			[return: MarshalAs(UnmanagedType.Interface)]
+			get;
+		}
+		[DispId(24)]
+		public extern virtual XTPScaleMode ScaleMode
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(24)]
+			get;
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(24)]
+			set;
+		}
+		[DispId(25)]
+		public extern virtual ImageManagerIcons Icons
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(25)]
+			[return: MarshalAs(UnmanagedType.Interface)]
+			get;
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(25)]
+			[param: MarshalAs(UnmanagedType.Interface)]
+			set;
+		}
+		[DispId(28)]
+		public extern virtual DockingPanePaintManager PaintManager
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(28)]
+			[return: MarshalAs(UnmanagedType.Interface)]
+			get;
+		}
+		[DispId(29)]
+		public extern virtual Pane ActivePane
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(29)]
+			[return: MarshalAs(UnmanagedType.Interface)]
+			get;
+		}
+		[DispId(30)]
+		public extern virtual ToolTipContext ToolTipContext
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(30)]
+			[return: MarshalAs(UnmanagedType.Interface)]
+			get;
+		}
+		[DispId(53)]
+		public extern virtual DockingPaneLayout Layout
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(53)]
+			[return: MarshalAs(UnmanagedType.Interface)]
+			get;
+		}
+		/// <summary>
+		/// <summary>
+		/// The indexed property Panes (DispId 0), written as its getter.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+		[SpecialName]
+		[DispId(0)]
+		[return: MarshalAs(UnmanagedType.Interface)]
+		public extern virtual Pane get_Panes(int nIndex);
 	}
 
 	/// <summary>
@@ -284,6 +400,66 @@ namespace XtremeDockingPane
 		[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
 		[DispId(17)]
 		void SetHandle([ComAliasName("stdole.OLE_HANDLE")] int hWnd);
+		/// <summary>
+		/// Window shown in the pane (OLE_HANDLE); setting it hosts that window. The default member.
+		/// </summary>
+		[DispId(0)]
+		[ComAliasName("stdole.OLE_HANDLE")]
+		int Handle
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(0)]
+			get;
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(0)]
+			set;
+		}
+		[DispId(1)]
+		int Id
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(1)]
+			get;
+		}
+		[DispId(2)]
+		string Title
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(2)]
+			[return: MarshalAs(UnmanagedType.BStr)]
+			get;
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(2)]
+			[param: MarshalAs(UnmanagedType.BStr)]
+			set;
+		}
+		[DispId(3)]
+		int IconId
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(3)]
+			get;
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(3)]
+			set;
+		}
+		[DispId(4)]
+		bool Selected
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(4)]
+			get;
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(4)]
+			set;
+		}
+		[DispId(5)]
+		bool Closed
+		{
+			[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
+			[DispId(5)]
+			get;
+		}
 	}
 
 	[ComImport, Guid("2235891D-B4E9-45C7-AAF6-EF340E785590"), TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]

@@ -171,6 +171,119 @@ namespace AxXtremeTaskPanel
 		}
 	}
 	
+	/// <summary>
+	/// _DTaskPanelEvents_OLEDragOverEvent
+	/// </summary>
+	public class _DTaskPanelEvents_OLEDragOverEvent
+	{
+		public  XtremeTaskPanel.DataObject data;
+		/// <summary>
+		/// Read back into the control's ref parameter after the handlers run: the drop effect
+		/// they chose.
+		/// </summary>
+		public  int effect;
+		public  short button;
+		public  short shift;
+		public  int x;
+		public  int y;
+		public  short state;
+		public _DTaskPanelEvents_OLEDragOverEvent(XtremeTaskPanel.DataObject data, int effect, short button, short shift, int x, int y, short state)
+
+		{
+			this.data = data;
+			this.effect = effect;
+			this.button = button;
+			this.shift = shift;
+			this.x = x;
+			this.y = y;
+			this.state = state;
+		}
+	}
+	
+	/// <summary>
+	/// _DTaskPanelEvents_OLEDragDropEvent
+	/// </summary>
+	public class _DTaskPanelEvents_OLEDragDropEvent
+	{
+		public  XtremeTaskPanel.DataObject data;
+		/// <summary>
+		/// Read back into the control's ref parameter after the handlers run: the drop effect
+		/// they chose.
+		/// </summary>
+		public  int effect;
+		public  short button;
+		public  short shift;
+		public  int x;
+		public  int y;
+		public _DTaskPanelEvents_OLEDragDropEvent(XtremeTaskPanel.DataObject data, int effect, short button, short shift, int x, int y)
+
+		{
+			this.data = data;
+			this.effect = effect;
+			this.button = button;
+			this.shift = shift;
+			this.x = x;
+			this.y = y;
+		}
+	}
+	
+	/// <summary>
+	/// _DTaskPanelEvents_MouseDownEvent
+	/// </summary>
+	public class _DTaskPanelEvents_MouseDownEvent
+	{
+		public  short button;
+		public  short shift;
+		public  int x;
+		public  int y;
+		public _DTaskPanelEvents_MouseDownEvent(short button, short shift, int x, int y)
+
+		{
+			this.button = button;
+			this.shift = shift;
+			this.x = x;
+			this.y = y;
+		}
+	}
+	
+	/// <summary>
+	/// _DTaskPanelEvents_MouseMoveEvent
+	/// </summary>
+	public class _DTaskPanelEvents_MouseMoveEvent
+	{
+		public  short button;
+		public  short shift;
+		public  int x;
+		public  int y;
+		public _DTaskPanelEvents_MouseMoveEvent(short button, short shift, int x, int y)
+
+		{
+			this.button = button;
+			this.shift = shift;
+			this.x = x;
+			this.y = y;
+		}
+	}
+	
+	/// <summary>
+	/// _DTaskPanelEvents_MouseUpEvent
+	/// </summary>
+	public class _DTaskPanelEvents_MouseUpEvent
+	{
+		public  short button;
+		public  short shift;
+		public  int x;
+		public  int y;
+		public _DTaskPanelEvents_MouseUpEvent(short button, short shift, int x, int y)
+
+		{
+			this.button = button;
+			this.shift = shift;
+			this.x = x;
+			this.y = y;
+		}
+	}
+	
 	#endregion
 
 	#region Event Multicaster Class for AxTaskPanel

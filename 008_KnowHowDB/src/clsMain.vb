@@ -264,7 +264,7 @@ Public Class clsMain
     Private Shared m_sCommandLine_EnvironmentID As String
     Private Shared m_sCommandLine_UserName As String
     Private Shared m_sCommandLine_UserPassword As String
-    Private Shared m_sCommandLine_SearchText As String
+    Friend Shared m_sCommandLine_SearchText As String
     ''' <summary>
     ''' Offset into the key file after which the encrypted licence text starts; see main.
     ''' </summary>
@@ -499,6 +499,24 @@ Public Class clsMain
     Enum DBTypes
         ACCESS = 0
         SQLSERVER = 1
+    End Enum
+
+    ' Other names of the licence, edition and database type; their values are the ones above.
+    Enum LicenseType
+        Free = LI_TYPE_DEM
+    End Enum
+
+    Enum VersionType
+        Premium = VERSION_TYPE_FREE
+    End Enum
+
+    Enum enumDBType
+        mssql = DBTypes.ACCESS
+        mysql = DBTypes.SQLSERVER
+    End Enum
+
+    Enum enum_vbyesno
+        ja = 1
     End Enum
 
 #End Region

@@ -165,7 +165,7 @@ Partial Class frmConfig
         '
         Me.PropertyGridConfig.Location = New System.Drawing.Point(11, 12)
         Me.PropertyGridConfig.Name = "PropertyGridConfig"
-        Me.PropertyGridConfig.OcxState = CType(resources.GetObject("PropertyGridConfig.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.PropertyGridConfig.OcxState = resources.GetObject("PropertyGridConfig.OcxState")
         Me.PropertyGridConfig.Size = New System.Drawing.Size(722, 73)
         Me.PropertyGridConfig.TabIndex = 15
         '

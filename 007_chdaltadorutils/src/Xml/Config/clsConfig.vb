@@ -359,7 +359,7 @@ Public Class clsConfig
 
             ' ToXml logs its own errors and does not throw, so a failed write does not reach the
             ' Catch below.
-            ToXml(FILENAME_STARTUPCONFIG, m_dsStartUpConfig)
+            Return ToXml(FILENAME_STARTUPCONFIG, m_dsStartUpConfig)
 
         Catch ex As Exception
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured("clsConfig", "WriteStartUpConfigToXml", "", True, m_ILogError, ex)
@@ -949,7 +949,7 @@ Public Class clsConfig
         Try
             ' Writes only over an existing file; a missing file is not created.
             If System.IO.File.Exists(sEnvironmentFilePathLocal) Then
-                ToXml(sEnvironmentFilePathLocal, m_dsEnvironmentsLocal)
+                Return ToXml(sEnvironmentFilePathLocal, m_dsEnvironmentsLocal)
             End If
         Catch ex As Exception
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured("clsConfig", "WriteEnvironmentLocalToXml", "", True, m_ILogError, ex)
@@ -966,7 +966,7 @@ Public Class clsConfig
         Try
             ' Same rule: only an existing server file is overwritten.
             If System.IO.File.Exists(sEnvironmentFilePathServer) Then
-                ToXml(sEnvironmentFilePathServer, m_dsEnvironmentsServer)
+                Return ToXml(sEnvironmentFilePathServer, m_dsEnvironmentsServer)
             End If
         Catch ex As Exception
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured("clsConfig", "WriteEnvironmentServerToXml", "", True, m_ILogError, ex)
@@ -1010,6 +1010,7 @@ Public Class clsConfig
 
             EnvironmentsLocal.Add(m_EnvironmentLocal)
 
+            Return True
         Catch ex As Exception
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured("clsConfig", "AddEnvironmentLocal", "", True, m_ILogError, ex)
             Return False
@@ -1046,6 +1047,7 @@ Public Class clsConfig
 
             EnvironmentsServer.Add(m_EnvironmentServer)
 
+            Return True
         Catch ex As Exception
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured("clsConfig", "AddEnvironmentServer", "", True, m_ILogError, ex)
             Return False
@@ -1093,6 +1095,7 @@ Public Class clsConfig
                 End If
             Next
 
+            Return True
         Catch ex As Exception
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured("clsConfig", "EditEnvironmentLocal", "", True, m_ILogError, ex)
             Return False
@@ -1138,6 +1141,7 @@ Public Class clsConfig
                 End If
             Next
 
+            Return True
         Catch ex As Exception
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured("clsConfig", "EditEnvironmentServer", "", True, m_ILogError, ex)
             Return False
@@ -1257,6 +1261,7 @@ Public Class clsConfig
                 End If
             Next
 
+            Return True
         Catch ex As Exception
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured("clsConfig", "SetEnvironmentActive", "", True, m_ILogError, ex)
             Return False

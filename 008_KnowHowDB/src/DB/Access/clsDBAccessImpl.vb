@@ -77,7 +77,7 @@ Namespace DB.Access
             End Try
         End Function
 
-        Public Function SetDBConnection(ByRef Environment As modEnvironment) As Boolean
+        Public Function SetDBConnection(ByRef Environment As modEnvironment) As Boolean Implements IDBAccess.SetDBConnection
             Dim sConnectionString As String
 
             Try

@@ -139,7 +139,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' <summary>
     ''' Der zuletzt geladenen Datensatz
     ''' </summary>
-    Public Property ActiveRecord() As modKnowHowItem
+    Public Property ActiveRecord() As modKnowHowItem Implements IDBData.ActiveRecord
         Get
             Return Me.m_ActiveRecord
         End Get
@@ -148,7 +148,7 @@ Partial Public MustInherit Class clsDBBaseImpl
         End Set
     End Property
 
-    Public Property Desktop() As modKnowHowItem
+    Public Property Desktop() As modKnowHowItem Implements IDBData.Desktop
         Get
             Return Me.m_Desktop
         End Get
@@ -162,7 +162,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' <summary>
     ''' A connection that is Nothing or already closed counts as success.
     ''' </summary>
-    Public Function CloseDatabaseConnection() As Boolean
+    Public Function CloseDatabaseConnection() As Boolean Implements IDBSystem.CloseDatabaseConnection
         Try
             If Not Me.DBConn Is Nothing Then
                 If Me.DBConn.State = ConnectionState.Open Then
@@ -183,7 +183,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' connection. ConnectionOK always matches the return value. If DBConn is Nothing, Open throws,
     ''' and the call logs and returns False.
     ''' </summary>
-    Public Function ConnectDatabase(ByRef ConnectionOK As Boolean, ByVal bShowErrorMessage As Boolean) As Boolean
+    Public Function ConnectDatabase(ByRef ConnectionOK As Boolean, ByVal bShowErrorMessage As Boolean) As Boolean Implements IDBSystem.ConnectDatabase
         Try
             'Verbindung öffnen
             If Not Me.DBConn Is Nothing Then
@@ -411,7 +411,7 @@ Partial Public MustInherit Class clsDBBaseImpl
         End Set
     End Property
 
-    Public Function GetDBConnection() As DbConnection
+    Public Function GetDBConnection() As DbConnection Implements IDBSystem.GetDBConnection
         Try
             Return Me.DBConn
         Catch ex As Exception

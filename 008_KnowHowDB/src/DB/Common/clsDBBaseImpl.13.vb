@@ -1,5 +1,6 @@
 Imports ch.daltador.utils
 Imports ch.daltador.utils.Log.Error
+Imports ch.daltador.utils.Log.Error.clsLogError
 Imports KnowHowDB.Model.DB
 
 Namespace DB.Common
@@ -18,7 +19,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' always closed before returning. On False, Users still holds the rows read before the
     ''' failure.
     ''' </summary>
-    Private Function ReadUsers(ByRef DbDataReader As System.Data.Common.DbDataReader, ByRef Users As List(Of modUser)) As Boolean Implements IDBData.ReadUsers
+    Private Function ReadUsers(ByRef DbDataReader As System.Data.Common.DbDataReader, ByRef Users As List(Of modUser)) As Boolean
 
         Try
             ' Never assigned, so it holds Guid.Empty. Every row whose ID column is NULL gets that

@@ -77,7 +77,7 @@ Namespace DB.Common
         End Function
 
         Public Function DeleteAppAuthOfUserOrGroup(ByVal bIsUserGroup As Boolean, _
-                                                   ByVal guidUserOrGroupID As System.Guid) As Boolean Implements IDBData.DeleteAppAuthOfUserOrGroup
+                                                   ByVal guidUserOrGroupID As System.Guid) As Boolean Implements IDBSystem.DeleteAppAuthOfUserOrGroup
             Try
                 If Not (DB_DeleteAppAuthOfUserOrGroup(bIsUserGroup, guidUserOrGroupID)) Then Return False
                 Return True
@@ -92,7 +92,7 @@ Namespace DB.Common
                                                            ByVal guidAuthorizationID As System.Guid, _
                                                            ByVal iMenueID As Integer, _
                                                            ByVal bAuthorized As Boolean, _
-                                                           ByVal sMenueType As String) As Boolean Implements IDBData.AddAuthorisationForThisUserOrGroup
+                                                           ByVal sMenueType As String) As Boolean Implements IDBSystem.AddAuthorisationForThisUserOrGroup
 
             Try
                 If Not (DB_AddAuthorisationForThisUserOrGroup(bIsUserGroup, guidUserOrGroupID, _
@@ -109,7 +109,7 @@ Namespace DB.Common
                                     ByVal iMenueLayout As Integer, _
                                     ByVal iDockingDesign As Integer, _
                                     ByVal bLunaColors As Boolean, _
-                                    ByVal bShowRecordAfterEnterPressed As Boolean) As Boolean Implements IDBData.SaveOptions
+                                    ByVal bShowRecordAfterEnterPressed As Boolean) As Boolean Implements IDBSystem.SaveOptions
             Try
                 If Not (DB_SaveOptions(LogedInUser.TS_User_UserID, sLanguage, bMarkLinks, iMenueLayout, iDockingDesign, bLunaColors, bShowRecordAfterEnterPressed)) Then Return False
                 Return True
@@ -120,7 +120,7 @@ Namespace DB.Common
         End Function
 
         Public Function GetActiveUserAndGroupsForAuthorization(ByRef UserGroups As List(Of modUserGroup), _
-                                                               ByRef Users As List(Of modUser)) As Boolean Implements IDBData.GetActiveUserAndGroupsForAuthorization
+                                                               ByRef Users As List(Of modUser)) As Boolean Implements IDBSystem.GetActiveUserAndGroupsForAuthorization
             Dim DBDataReader As System.Data.Common.DbDataReader = Nothing
             Dim UserGroup As modUserGroup
             Dim User As modUser
@@ -177,7 +177,7 @@ Namespace DB.Common
             End Try
         End Function
 
-        Public Function GetUserGroupAllUsers(ByRef UserGroupAllUsers As modUserGroup) As Boolean Implements IDBData.GetUserGroupAllUsers
+        Public Function GetUserGroupAllUsers(ByRef UserGroupAllUsers As modUserGroup) As Boolean Implements IDBSystem.GetUserGroupAllUsers
             Try
                 Dim DBDataReader As System.Data.Common.DbDataReader = Nothing
                 Dim UserGroupList As New List(Of modUserGroup)

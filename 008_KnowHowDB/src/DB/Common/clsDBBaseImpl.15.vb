@@ -361,9 +361,9 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' Text searches on users and groups are declared here but implemented by each
     ''' database-specific subclass.
     ''' </summary>
-    Public MustOverride Function DB_GetUserGroups(ByVal sSearchText As String, ByRef DBDataReader As System.Data.Common.DbDataReader) As Boolean Implements Common.IDBData.DB_GetUserGroups
-    Public MustOverride Function DB_GetUsers(ByRef sSearchForUserName As String, ByRef DBDataReader As System.Data.Common.DbDataReader) As Boolean Implements Common.IDBData.DB_GetUsers
-    Public MustOverride Function DB_GetUserGroups(ByVal guidUserID As Guid, ByVal sSearchText As String, ByRef DBDataReader As System.Data.Common.DbDataReader) As Boolean Implements Common.IDBData.DB_GetUserGroups
+    Public MustOverride Function DB_GetUserGroups(ByVal sSearchText As String, ByRef DBDataReader As System.Data.Common.DbDataReader) As Boolean
+    Public MustOverride Function DB_GetUsers(ByRef sSearchForUserName As String, ByRef DBDataReader As System.Data.Common.DbDataReader) As Boolean
+    Public MustOverride Function DB_GetUserGroups(ByVal guidUserID As Guid, ByVal sSearchText As String, ByRef DBDataReader As System.Data.Common.DbDataReader) As Boolean
 
     ''' <summary>
     ''' Updates name, password, language and remarks of an existing user. The ID is only used to

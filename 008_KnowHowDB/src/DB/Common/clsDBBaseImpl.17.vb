@@ -19,7 +19,7 @@ Namespace DB.Common
         Private m_LogedInUser As KnowHowDB.Model.DB.modUser
         Private m_DBInformation As KnowHowDB.Model.DB.modSystemInfo
 
-        Public Property LogedInUser() As KnowHowDB.Model.DB.modUser Implements IDBData.LogedInUser
+        Public Property LogedInUser() As KnowHowDB.Model.DB.modUser Implements IDBSystem.LogedInUser
             Get
                 Return Me.m_LogedInUser
             End Get

@@ -158,7 +158,7 @@ Namespace DB.Common
 
         End Function
 
-        Public Function SearchInLinkFile(ByVal sIndexService As String, ByVal KnowHowSearchForItem As modKnowHowSearchForItem, ByRef sListOfFoundFiles As Generic.List(Of String)) As Boolean
+        Public Function SearchInLinkFile(ByVal sIndexService As String, ByVal KnowHowSearchForItem As modKnowHowSearchForItem, ByRef sListOfFoundFiles As Generic.List(Of String)) As Boolean Implements IDBData.SearchInLinkFile
 
             Dim SqlString As String = String.Empty
 
@@ -363,7 +363,7 @@ Namespace DB.Common
 
 #Region "Properties"
 
-        Public Property ListOfFoundFiles() As Generic.List(Of String)
+        Public Property ListOfFoundFiles() As Generic.List(Of String) Implements IDBData.ListOfFoundFiles
             Get
                 ' Returns the stored list itself, not a copy, so callers change the same instance.
                 Return m_ListOfFoundFiles

@@ -53,7 +53,7 @@ Namespace DB.Common
         ''' is appended to, not cleared, so the caller supplies it and owns any earlier content. The
         ''' inner joins leave out rows whose user or group no longer exists.
         ''' </summary>
-        Public Function GetAuthorization(ByVal guidRecordID As Guid, ByRef AuthorizationList As List(Of modAuthorization)) As Boolean Implements IDBSystem.GetAuthorization
+        Public Function GetAuthorization(ByVal guidRecordID As Guid, ByRef AuthorizationList As List(Of modAuthorization)) As Boolean Implements IDBData.GetAuthorization
             Dim DBAdapterCommand As modDBComContainer = Nothing
             Dim bReturnValue As Boolean
             Try
@@ -122,7 +122,7 @@ Namespace DB.Common
         ''' Loads one authorization by its own ID into the passed item. The user name and group name
         ''' are not read on this path.
         ''' </summary>
-        Public Function GetAuthorization(ByVal guidAuthorizationID As Guid, ByRef AuthorizationItem As modAuthorization) As Boolean Implements IDBSystem.GetAuthorization
+        Public Function GetAuthorization(ByVal guidAuthorizationID As Guid, ByRef AuthorizationItem As modAuthorization) As Boolean Implements IDBData.GetAuthorization
             Dim DBAdapterCommand As modDBComContainer = Nothing
             Try
 
@@ -159,7 +159,7 @@ Namespace DB.Common
         ''' record owner get every flag set. Everyone else gets the OR of all matching user and
         ''' group authorization rows.
         ''' </summary>
-        Public Function GetMaxAuthorization(ByVal guidRecordID As Guid, ByRef MaxAuthorization As modAuthorization) As Boolean Implements IDBSystem.GetMaxAuthorization
+        Public Function GetMaxAuthorization(ByVal guidRecordID As Guid, ByRef MaxAuthorization As modAuthorization) As Boolean Implements IDBData.GetMaxAuthorization
             Dim DBAdapterCommand As modDBComContainer = Nothing
 
 

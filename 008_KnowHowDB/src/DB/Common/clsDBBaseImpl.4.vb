@@ -351,7 +351,7 @@ Namespace DB.Common
         ''' <param name="KnowHowItems"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Function GetEntriesUnderThisCategory(ByVal guidRecordID As Guid, ByVal sTitle As String, ByVal bRecordIsDesktop As Boolean, ByRef KnowHowItems As List(Of modKnowHowItem))
+        Public Function GetEntriesUnderThisCategory(ByVal guidRecordID As Guid, ByVal sTitle As String, ByVal bRecordIsDesktop As Boolean, ByRef KnowHowItems As List(Of modKnowHowItem)) Implements IDBData.GetEntriesUnderThisCategory
             Dim dr As System.Data.Common.DbDataReader = Nothing
 
             'whole categories legend

@@ -17,7 +17,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' AuthorizationItem is passed ByRef so that DB_AddAuthorization can update it. Exceptions are
     ''' logged and reported as False.
     ''' </summary>
-    Public Function AddAuthorization(ByRef AuthorizationItem As KnowHowDB.Model.DB.modAuthorization) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.AddAuthorization
+    Public Function AddAuthorization(ByRef AuthorizationItem As KnowHowDB.Model.DB.modAuthorization) As Boolean Implements KnowHowDB.DB.Common.IDBData.AddAuthorization
 
         Try
             If DB_AddAuthorization(AuthorizationItem) Then
@@ -36,7 +36,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' This saves all six rights of one authorization in a single call. Exceptions are logged and
     ''' reported as False.
     ''' </summary>
-    Public Function SaveAuthorization(ByVal guidAuthorizationID As Guid, ByVal bAuthorizationFull As Boolean, ByVal bAuthorizationNew As Boolean, ByVal bAuthorizationEdit As Boolean, ByVal bAuthorizationDelete As Boolean, ByVal bAuthorizationRead As Boolean, ByVal bAuthorizationAuthorization As Boolean) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.SaveAuthorization
+    Public Function SaveAuthorization(ByVal guidAuthorizationID As Guid, ByVal bAuthorizationFull As Boolean, ByVal bAuthorizationNew As Boolean, ByVal bAuthorizationEdit As Boolean, ByVal bAuthorizationDelete As Boolean, ByVal bAuthorizationRead As Boolean, ByVal bAuthorizationAuthorization As Boolean) As Boolean Implements KnowHowDB.DB.Common.IDBData.SaveAuthorization
         Try
             If DB_SaveAuthorization(guidAuthorizationID, _
                                     bAuthorizationFull, _
@@ -60,7 +60,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' This does not check for the last system administrator. Call
     ''' CheckIfRemoveAuthorizationIsAllowed first when that rule applies.
     ''' </summary>
-    Public Function RemoveAuthorization(ByVal guidAuthorizationID As System.Guid) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.RemoveAuthorization
+    Public Function RemoveAuthorization(ByVal guidAuthorizationID As System.Guid) As Boolean Implements KnowHowDB.DB.Common.IDBData.RemoveAuthorization
 
         Try
             If DB_RemoveAuthorization(guidAuthorizationID) Then
@@ -76,7 +76,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
     End Function
 
-    Public Function GetWorkspace(ByRef WorkspaceList As Dictionary(Of System.Guid, KnowHowDB.Model.DB.modKnowHowItem)) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.GetWorkspace
+    Public Function GetWorkspace(ByRef WorkspaceList As Dictionary(Of System.Guid, KnowHowDB.Model.DB.modKnowHowItem)) As Boolean Implements KnowHowDB.DB.Common.IDBData.GetWorkspace
 
         Dim dbDataReader As DbDataReader = Nothing
 
@@ -124,7 +124,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
     End Function
 
-    Public Function OvertakeAuthorization(ByVal guidRecordID As Guid, ByRef AuthorizationList As List(Of KnowHowDB.Model.DB.modAuthorization)) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.OvertakeAuthorization
+    Public Function OvertakeAuthorization(ByVal guidRecordID As Guid, ByRef AuthorizationList As List(Of KnowHowDB.Model.DB.modAuthorization)) As Boolean Implements KnowHowDB.DB.Common.IDBData.OvertakeAuthorization
         Try
             Dim AuthorizationSearchItem As New modAuthorization
 
@@ -156,7 +156,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' The list is passed ByRef to DB_EmptyRecycledBin. Exceptions are logged and reported as
     ''' False.
     ''' </summary>
-    Public Function EmptyRecycledBin(ByRef EmptyList As List(Of modKnowHowItemShort)) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.EmptyRecycledBin
+    Public Function EmptyRecycledBin(ByRef EmptyList As List(Of modKnowHowItemShort)) As Boolean Implements KnowHowDB.DB.Common.IDBData.EmptyRecycledBin
 
         Try
             If DB_EmptyRecycledBin(EmptyList) Then
@@ -176,7 +176,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' This appends to m_RecursiveItemList and never clears it. Call SetNewRecursiveList before a
     ''' fresh walk, or results of earlier walks are mixed in.
     ''' </summary>
-    Public Function PutRecordsToRecursiveList(ByVal guidRecordID As Guid) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.PutRecordsToRecursiveList
+    Public Function PutRecordsToRecursiveList(ByVal guidRecordID As Guid) As Boolean Implements KnowHowDB.DB.Common.IDBData.PutRecordsToRecursiveList
 
         Try
 
@@ -205,7 +205,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
     End Function
 
-    Public Function GetRecursiveList() As List(Of modKnowHowItemShort) Implements KnowHowDB.DB.Common.IDBSystem.GetRecursiveList
+    Public Function GetRecursiveList() As List(Of modKnowHowItemShort) Implements KnowHowDB.DB.Common.IDBData.GetRecursiveList
 
         Try
 
@@ -225,7 +225,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' This starts a new, empty list, so references returned earlier by GetRecursiveList keep the
     ''' old contents.
     ''' </summary>
-    Public Sub SetNewRecursiveList() Implements KnowHowDB.DB.Common.IDBSystem.SetNewRecursiveList
+    Public Sub SetNewRecursiveList() Implements KnowHowDB.DB.Common.IDBData.SetNewRecursiveList
 
         Try
 
@@ -241,7 +241,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' <summary>
     ''' The list is passed ByRef to DB_RestoreItems. Exceptions are logged and reported as False.
     ''' </summary>
-    Public Function RestoreItems(ByRef RestoreList As List(Of modKnowHowItemShort)) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.RestoreItems
+    Public Function RestoreItems(ByRef RestoreList As List(Of modKnowHowItemShort)) As Boolean Implements KnowHowDB.DB.Common.IDBData.RestoreItems
         Try
 
             If DB_RestoreItems(RestoreList) Then
@@ -257,7 +257,7 @@ Partial Public MustInherit Class clsDBBaseImpl
         End Try
     End Function
 
-    Public Function GetAllCategories(ByVal bWithDesktopCategory As Boolean, ByRef Categories As Dictionary(Of System.Guid, KnowHowDB.Model.DB.modKnowHowItemShort)) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.GetAllCategories
+    Public Function GetAllCategories(ByVal bWithDesktopCategory As Boolean, ByRef Categories As Dictionary(Of System.Guid, KnowHowDB.Model.DB.modKnowHowItemShort)) As Boolean Implements KnowHowDB.DB.Common.IDBData.GetAllCategories
 
         Dim dbDataReader As DbDataReader = Nothing
 
@@ -289,7 +289,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     Public Function GetRecord(ByVal guidRecordID As Guid, _
                               ByVal bWithLinks As Boolean, _
                               ByVal bWithMaxAuthorization As Boolean, _
-                              ByRef KnowHowItem As KnowHowDB.Model.DB.modKnowHowItem) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.GetRecord
+                              ByRef KnowHowItem As KnowHowDB.Model.DB.modKnowHowItem) As Boolean Implements KnowHowDB.DB.Common.IDBData.GetRecord
 
         Dim dbDataReader As DbDataReader = Nothing
         Dim dbDataReaderLink As DbDataReader = Nothing
@@ -353,7 +353,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' This short overload skips links and authorization. Exceptions are logged and reported as
     ''' False.
     ''' </summary>
-    Public Function GetRecord(ByVal guidRecordID As Guid, ByRef KnowHowItemShort As KnowHowDB.Model.DB.modKnowHowItemShort) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.GetRecord
+    Public Function GetRecord(ByVal guidRecordID As Guid, ByRef KnowHowItemShort As KnowHowDB.Model.DB.modKnowHowItemShort) As Boolean Implements KnowHowDB.DB.Common.IDBData.GetRecord
 
         Try
             If DB_GetRecordShort(guidRecordID, KnowHowItemShort) Then
@@ -369,7 +369,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
     End Function
 
-    Public Function CheckIfRemoveAuthorizationIsAllowed(ByVal guidRecordID As Guid, ByVal guidUserGroupID As Guid) As Boolean Implements KnowHowDB.DB.Common.IDBSystem.CheckIfRemoveAuthorizationIsAllowed
+    Public Function CheckIfRemoveAuthorizationIsAllowed(ByVal guidRecordID As Guid, ByVal guidUserGroupID As Guid) As Boolean Implements KnowHowDB.DB.Common.IDBData.CheckIfRemoveAuthorizationIsAllowed
         Try
             Dim UserGroup As New modUserGroup
             ' If the group cannot be loaded, removal is refused.

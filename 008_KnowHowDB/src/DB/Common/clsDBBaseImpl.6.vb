@@ -26,7 +26,7 @@ Namespace DB.Common
         ''' Returns True when the reader is exhausted or the user aborts, and False on the licence
         ''' limit or an exception.
         ''' </summary>
-        Public Function ImportFromKnowHowDB(ByRef IDBDataImport As KnowHowDB.DB.Import.Common.IDBDataImport, ByVal bKnowHowIDIsGuid As Boolean, ByVal bWithCategories As Boolean, ByVal guidImportInCategory As System.Guid, ByRef frmProgress As KnowHowDB.View.Forms.frmProgress, ByRef ImportIDListGuid As System.Collections.Generic.List(Of System.Guid), ByRef ImportIDListInteger As System.Collections.Generic.List(Of Integer), ByVal sImportVersion As String) As Boolean
+        Public Function ImportFromKnowHowDB(ByRef IDBDataImport As KnowHowDB.DB.Import.Common.IDBDataImport, ByVal bKnowHowIDIsGuid As Boolean, ByVal bWithCategories As Boolean, ByVal guidImportInCategory As System.Guid, ByRef frmProgress As KnowHowDB.View.Forms.frmProgress, ByRef ImportIDListGuid As System.Collections.Generic.List(Of System.Guid), ByRef ImportIDListInteger As System.Collections.Generic.List(Of Integer), ByVal sImportVersion As String) As Boolean Implements IDBData.ImportFromKnowHowDB
             Dim reader As System.Data.Common.DbDataReader = Nothing
             Dim readerLinks As System.Data.Common.DbDataReader = Nothing
             Try

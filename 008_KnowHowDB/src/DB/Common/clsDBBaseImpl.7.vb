@@ -158,7 +158,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' <param name="guidRecordID">record</param>
     ''' <returns>full path</returns>
     ''' <remarks>only used on docu print</remarks>
-    Public Function GetFullPathOfRecord(ByVal guidRecordID As Guid) As String
+    Public Function GetFullPathOfRecord(ByVal guidRecordID As Guid) As String Implements IDBData.GetFullPathOfRecord
         Try
             Dim sFullPath As String = ""
 
@@ -203,7 +203,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' <summary>
     ''' Checks or create the desktop and recorded bin in the db
     ''' </summary>
-    Public Function CheckOrCreateDesktopAndRecyledBinInDB() As Boolean Implements IDBSystem.CheckOrCreateDesktopAndRecyledBinInDB
+    Public Function CheckOrCreateDesktopAndRecyledBinInDB() As Boolean Implements IDBData.CheckOrCreateDesktopAndRecyledBinInDB
         Try
             ''always check first if there is a workspace
             If DB_CheckWorkspace() = False Then
@@ -237,7 +237,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' <param name="KnowHowItemShort">The category found in the db</param>
     ''' <returns>true or false</returns>
     ''' <remarks>only used for print docu and get path</remarks>
-    Public Function GetCategoryOfRecord(ByVal guidRecordID As Guid, ByRef KnowHowItemShort As KnowHowDB.Model.DB.modKnowHowItemShort) As Boolean
+    Public Function GetCategoryOfRecord(ByVal guidRecordID As Guid, ByRef KnowHowItemShort As KnowHowDB.Model.DB.modKnowHowItemShort) As Boolean Implements IDBData.GetCategoryOfRecord
         Dim DbDataReader As System.Data.Common.DbDataReader = Nothing
         Try
 
@@ -286,7 +286,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' </summary>
     ''' <param name="guidKnowHowHistoryID">The history entry to be recovered</param>
     ''' <param name="guidKnowHowRecordID">THe record where the history entry belongs to</param>
-    Public Function RecoverHistoryRecord(ByVal guidKnowHowHistoryID As System.Guid, ByVal guidKnowHowRecordID As System.Guid) As Boolean Implements IDBSystem.RecoverHistoryRecord
+    Public Function RecoverHistoryRecord(ByVal guidKnowHowHistoryID As System.Guid, ByVal guidKnowHowRecordID As System.Guid) As Boolean Implements IDBData.RecoverHistoryRecord
         Try
             If DB_RecoverHistoryRecord(guidKnowHowHistoryID, guidKnowHowRecordID) Then
                 ' The recovered state is written back as a new history entry under the logged-in
@@ -308,7 +308,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' </summary>
     ''' <param name="DeleteList">list of history items to be deleted</param>
     ''' <returns>true/false</returns>
-    Public Function DeleteHistorySelectedItems(ByRef DeleteList As System.Collections.Generic.List(Of System.Guid)) As Boolean Implements IDBSystem.DeleteHistorySelectedItems
+    Public Function DeleteHistorySelectedItems(ByRef DeleteList As System.Collections.Generic.List(Of System.Guid)) As Boolean Implements IDBData.DeleteHistorySelectedItems
         Try
             If DB_DeleteHistorySelectedItems(DeleteList) Then
                 Return True
@@ -326,7 +326,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' </summary>
     ''' <param name="guidRecordID">ID of the record</param>
     ''' <returns>true/false</returns>
-    Public Function CheckIfRecordExist(ByVal guidRecordID As System.Guid) As Boolean
+    Public Function CheckIfRecordExist(ByVal guidRecordID As System.Guid) As Boolean Implements IDBData.CheckIfRecordExist
         Try
             ' An exception also gives False, so a failed check reads the same as a record that
             ' does not exist.
@@ -346,7 +346,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' </summary>
     ''' <param name="guidRecordID">ID of the record</param>
     ''' <returns>true/false</returns>
-    Public Function CheckIfRecordIsDeleted(ByVal guidRecordID As System.Guid) As Boolean
+    Public Function CheckIfRecordIsDeleted(ByVal guidRecordID As System.Guid) As Boolean Implements IDBData.CheckIfRecordIsDeleted
         Try
             ' An exception also gives False, so a failed check reads the same as a record that is
             ' not deleted.
@@ -366,7 +366,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' </summary>
     ''' <param name="dateUntilDate">Delete history until this date</param>
     ''' <returns>true/false</returns>
-    Public Function DeleteHistoryItems(ByVal dateUntilDate As Date) As Boolean Implements IDBSystem.DeleteHistoryItems
+    Public Function DeleteHistoryItems(ByVal dateUntilDate As Date) As Boolean Implements IDBData.DeleteHistoryItems
         Try
             If DB_DeleteHistoryItems(dateUntilDate) Then
                 Return True
@@ -382,7 +382,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' <summary>
     ''' Sets the active desktop
     ''' </summary>
-    Public Sub SetDesktop()
+    Public Sub SetDesktop() Implements IDBData.SetDesktop
         Try
             Dim dictKnowHowItem As New Dictionary(Of System.Guid, modKnowHowItem)
             If GetWorkspace(dictKnowHowItem) = True Then
@@ -405,7 +405,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' </summary>
     ''' <returns>0 if error or the number of all records in db</returns>
     ''' <remarks>the license is based on the amount of all records in db disregard of the record type</remarks>
-    Public Function GetAmountRecordsForLicense() As Integer Implements IDBSystem.GetAmountRecordsForLicense
+    Public Function GetAmountRecordsForLicense() As Integer Implements IDBData.GetAmountRecordsForLicense
         Try
             Return DB_GetCountAllRecordsForVersion()
         Catch ex As Exception
@@ -419,7 +419,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' <summary>
     ''' Gets the maximum link number.
     ''' </summary>
-    Public Function GetMaxLinkNumber() As Integer Implements IDBSystem.GetMaxLinkNumber
+    Public Function GetMaxLinkNumber() As Integer Implements IDBData.GetMaxLinkNumber
         Try
             ' An exception is only logged; the function then returns the Integer default of 0.
             Return DB_GetMaxLinkNumber()

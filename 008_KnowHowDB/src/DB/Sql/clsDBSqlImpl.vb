@@ -83,7 +83,7 @@ Public Class clsDBSqlImpl
     ''' is only created here, not opened. SqlConnection rejects a malformed string, and that ends in
     ''' False.
     ''' </summary>
-    Public Function SetDBConnection(ByRef Environment As ch.daltador.utils.Xml.Config.modEnvironment) As Boolean
+    Public Function SetDBConnection(ByRef Environment As ch.daltador.utils.Xml.Config.modEnvironment) As Boolean Implements IDBSql.SetDBConnection
         Dim sConnectionString As String
         Try
             If (Environment.ConnectionString = "") Then
@@ -112,7 +112,7 @@ Public Class clsDBSqlImpl
 #End Region
 
 #Region "Public Methods: IDB"
-    Public Overloads Overrides Function ChangeDatabasePassword(ByRef I_Config As ch.daltador.utils.Xml.Config.IConfig, ByRef hashDBPWD As Hashtable) As Boolean
+    Public Overloads Overrides Function ChangeDatabasePassword(ByRef I_Config As ch.daltador.utils.Xml.Config.IConfig, ByRef hashDBPWD As Hashtable) As Boolean Implements IDBSql.ChangeDatabasePassword
         Try
             Return True
         Catch ex As Exception
@@ -120,7 +120,7 @@ Public Class clsDBSqlImpl
             Return False
         End Try
     End Function
-    Public Overrides Function CompactDatabase(ByRef IConfig As ch.daltador.utils.Xml.Config.IConfig) As Boolean
+    Public Overrides Function CompactDatabase(ByRef IConfig As ch.daltador.utils.Xml.Config.IConfig) As Boolean Implements IDBSql.CompactDatabase
         Try
             Return True
         Catch ex As Exception

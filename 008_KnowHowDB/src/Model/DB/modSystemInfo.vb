@@ -113,5 +113,13 @@ Public Class modSystemInfo
             m_s_DBType = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' Names of the values DBType holds (clsMain.DBTypes).
+    ''' </summary>
+    Public Enum DBTypeEnum
+        MsAccess = clsMain.DBTypes.ACCESS
+        MsSql = clsMain.DBTypes.SQLSERVER
+    End Enum
 End Class
 End Namespace

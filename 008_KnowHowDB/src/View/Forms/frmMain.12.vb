@@ -21,7 +21,7 @@ Partial Public Class frmMain
 #End Region 'PopUp_TextControl_Variables
 
 #Region "Additional Support of Drag and Drop "
-    Private Sub lstList_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs)
+    Private Sub lstList_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles lstList.ItemDrag
         Try
             If e.Button = MouseButtons.Left Then
                 'Retriev Data
@@ -70,7 +70,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub lstList_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub lstList_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstList.DragDrop
         Try
             ' Any other drag data, such as files or text, fails this type test and the drop is
             ' ignored.
@@ -99,7 +99,7 @@ Partial Public Class frmMain
 #End Region
 
 #Region "RecordTracking - Control Events"
-    Private Sub lstList_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lstList_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstList.SelectedIndexChanged
         Try
             ' A selection in the list records selection area 9 and makes the list active control
             ' 4.
@@ -116,7 +116,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender">The source of the event.</param>
     ''' <param name="e">The <see cref="System.EventArgs" /> instance containing the event data.</param>
-    Private Sub txtTitle_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtTitle_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.GotFocus
         Try
             Me.m_iActiveControlID = 1
             ' Focus in either text field selects pane 10, the same pane ShowPopUpTextControl sets.
@@ -127,7 +127,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub txtTitle_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtTitle_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTitle.KeyDown
         Try
             If e.KeyCode = Keys.ControlKey Then Me.m_bControlKeyPressed = True
             ' Ctrl+period replaces the selection, or inserts at the caret, with today's date in
@@ -141,7 +141,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub txtTitle_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtTitle_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTitle.KeyUp
         Try
             If e.KeyCode = Keys.ControlKey Then Me.m_bControlKeyPressed = False
         Catch objExc As Exception
@@ -149,7 +149,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub txtTitle_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtTitle_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.Leave
         Try
         Catch objExc As Exception
             Log.Error.clsLogError.ErrorOccured(Me.Name, "txtTitle_Leave", "", True, m_ILogError, objExc)
@@ -161,7 +161,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender">The source of the event.</param>
     ''' <param name="e">The <see cref="System.EventArgs" /> instance containing the event data.</param>
-    Private Sub txtTitle_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtTitle_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.LostFocus
         Try
             Me.m_iActiveControlID = 0
         Catch objExc As Exception
@@ -169,7 +169,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub txtTitle_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtTitle_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.TextChanged
         Try
             ' Every keystroke pushes the new title to the tree view for the active record. If
             ' there is no active record, the exception is caught and logged here.
@@ -185,7 +185,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender">The source of the event.</param>
     ''' <param name="e">The <see cref="System.EventArgs" /> instance containing the event data.</param>
-    Private Sub txtSpecialText_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtSpecialText_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpecialText.GotFocus
         Try
             Me.m_iActiveControlID = 3
             Me.m_iLastSelectdPaneForRecordFunctions = 10
@@ -194,7 +194,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub txtSpecialText_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtSpecialText_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSpecialText.KeyDown
         Try
             If e.KeyCode = Keys.ControlKey Then Me.m_bControlKeyPressed = True
             If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.OemPeriod Then Me.txtSpecialText.SelectedText = CDate(Now).ToShortDateString()
@@ -204,7 +204,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub txtSpecialText_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtSpecialText_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSpecialText.KeyUp
         Try
             If e.KeyCode = Keys.ControlKey Then Me.m_bControlKeyPressed = False
         Catch objExc As Exception
@@ -217,7 +217,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender">The source of the event.</param>
     ''' <param name="e">The <see cref="System.EventArgs" /> instance containing the event data.</param>
-    Private Sub txtSpecialText_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtSpecialText_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpecialText.LostFocus
         Try
             Me.m_iActiveControlID = 0
         Catch objExc As Exception
@@ -225,7 +225,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub txtSpecialText_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtSpecialText_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpecialText.TextChanged
         Try
             ' Unlike the title, special text edits only mark the record as changed; the tree view
             ' is not updated.
@@ -238,7 +238,7 @@ Partial Public Class frmMain
 
 #End Region 'RecordTracking - Control Events
 
-    Private Sub picLogo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub picLogo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picLogo.Click
         Try
             ' A logo click runs menu command 1101, exactly as if it were chosen from the menu.
             Me.ExecuteMenue(1101)

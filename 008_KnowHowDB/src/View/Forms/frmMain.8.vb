@@ -15,11 +15,6 @@ Partial Public Class frmMain
 
     'Here will save the last ecords (Max <-> 100)
 
-    ''' <summary>
-    ''' LVM_FIRST (&amp;H1000) + 59 = &amp;H103B, the list view message that fills an array with the
-    ''' display order of the columns.
-    ''' </summary>
-    Private Const LVM_GETCOLUMNORDERARRAY As Integer = &H1000 + 59
 
 #End Region
 

@@ -19,7 +19,6 @@ Partial Public Class frmMain
 
 #Region "Private Member Declaration"
 
-    Private Const LVM_SETCOLUMNORDERARRAY As Integer = 4154
 
 #End Region
 

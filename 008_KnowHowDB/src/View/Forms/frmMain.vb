@@ -220,7 +220,7 @@ Namespace View.Forms
             Me.AxCommandBars_frmMain.Enabled = True
             Me.AxCommandBars_frmMain.Location = New System.Drawing.Point(13, 10)
             Me.AxCommandBars_frmMain.Name = "AxCommandBars_frmMain"
-            Me.AxCommandBars_frmMain.OcxState = CType(resources.GetObject("AxCommandBars_frmMain.OcxState"), System.Windows.Forms.AxHost.State)
+            Me.AxCommandBars_frmMain.OcxState = resources.GetObject("AxCommandBars_frmMain.OcxState")
             Me.AxCommandBars_frmMain.Size = New System.Drawing.Size(24, 24)
             Me.AxCommandBars_frmMain.TabIndex = 4
             '
@@ -229,7 +229,7 @@ Namespace View.Forms
             Me.AxDockingPane_frmMain.Enabled = True
             Me.AxDockingPane_frmMain.Location = New System.Drawing.Point(35, 12)
             Me.AxDockingPane_frmMain.Name = "AxDockingPane_frmMain"
-            Me.AxDockingPane_frmMain.OcxState = CType(resources.GetObject("AxDockingPane_frmMain.OcxState"), System.Windows.Forms.AxHost.State)
+            Me.AxDockingPane_frmMain.OcxState = resources.GetObject("AxDockingPane_frmMain.OcxState")
             Me.AxDockingPane_frmMain.Size = New System.Drawing.Size(24, 24)
             Me.AxDockingPane_frmMain.TabIndex = 0
             '
@@ -320,7 +320,7 @@ Namespace View.Forms
             Me.AxImageManager_frmMain.Enabled = True
             Me.AxImageManager_frmMain.Location = New System.Drawing.Point(77, 12)
             Me.AxImageManager_frmMain.Name = "AxImageManager_frmMain"
-            Me.AxImageManager_frmMain.OcxState = CType(resources.GetObject("AxImageManager_frmMain.OcxState"), System.Windows.Forms.AxHost.State)
+            Me.AxImageManager_frmMain.OcxState = resources.GetObject("AxImageManager_frmMain.OcxState")
             Me.AxImageManager_frmMain.Size = New System.Drawing.Size(24, 24)
             Me.AxImageManager_frmMain.TabIndex = 1
             '

@@ -64,7 +64,7 @@ Partial Class frmTreeView
         Me.AxImageManager1.Enabled = True
         Me.AxImageManager1.Location = New System.Drawing.Point(47, 164)
         Me.AxImageManager1.Name = "AxImageManager1"
-        Me.AxImageManager1.OcxState = CType(resources.GetObject("AxImageManager1.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.AxImageManager1.OcxState = resources.GetObject("AxImageManager1.OcxState")
         Me.AxImageManager1.Size = New System.Drawing.Size(24, 24)
         Me.AxImageManager1.TabIndex = 2
         '

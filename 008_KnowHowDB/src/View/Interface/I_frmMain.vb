@@ -34,6 +34,7 @@ Namespace View.Interface
         'settings
         Sub SetDockingDesign(ByVal iDesign As Integer)
         Sub SetTaskPanelDesign(ByVal iDesign As Integer)
+        Sub SetPopUpStyle()
         Function GetDockingLayout() As String
 
         Sub FillStatusBar()

@@ -370,7 +370,7 @@ Namespace DB.Import.Common
         ''' <param name="DBDataReader"></param>
         ''' <returns>True - Case of success/False - Case of error</returns>
         ''' <remarks></remarks>
-        Public Function GetDataReaderRecords(ByRef DBDataReader As System.Data.Common.DbDataReader) As Boolean Implements Classes.Import.IDBDataImport.GetDataReaderRecords
+        Public Function GetDataReaderRecords(ByRef DBDataReader As System.Data.Common.DbDataReader) As Boolean Implements IDBDataImport.GetDataReaderRecords
 
             ' True only means the query ran; the reader may have no rows. On False, DBDataReader
             ' keeps whatever it held before the call.
@@ -401,7 +401,7 @@ Namespace DB.Import.Common
         ''' <returns>True - Case of success/False - Case of error</returns>
         ''' <remarks></remarks>
         Public Function GetDataReaderLinks_GUID(ByRef DBDataReader As System.Data.Common.DbDataReader, _
-                                                ByVal guidRecordID As System.Guid) As Boolean Implements Classes.Import.IDBDataImport.GetDataReaderLinks_GUID
+                                                ByVal guidRecordID As System.Guid) As Boolean Implements IDBDataImport.GetDataReaderLinks_GUID
 
             ' True only means the query ran; the reader may have no rows, and the caller must
             ' close it.
@@ -432,7 +432,7 @@ Namespace DB.Import.Common
         ''' <returns>True - Case of success/False - Case of error</returns>
         ''' <remarks></remarks>
         Public Function GetDataReaderLinks_INTEGER(ByRef DBDataReader As System.Data.Common.DbDataReader, _
-                                                   ByVal iRecordID As Integer) As Boolean Implements Classes.Import.IDBDataImport.GetDataReaderLinks_INTEGER
+                                                   ByVal iRecordID As Integer) As Boolean Implements IDBDataImport.GetDataReaderLinks_INTEGER
 
             ' True only means the query ran; the reader may have no rows, and the caller must
             ' close it.

@@ -1,0 +1,765 @@
+// Stand-in for the commercial rich-text editor control (namespace TXTextControl): RTF load and save.
+// The RichTextBox (Mono) reads and writes the text and character formatting; what it drops (pictures,
+// fields, bookmarks, headers/footers, style sheet, tables, page settings) is taken out of the RTF before it
+// reads it, replaced by marker words in the text, and written back in place of markers on save.
+// A loaded document saves back as the very string it was loaded from until it is edited.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.Globalization;
+using System.IO;
+using System.Text;
+using System.Text.RegularExpressions;
+
+namespace TXTextControl
+{
+    internal static class RtfIO
+    {
+        private const string Mark = "TXSTUBM";
+        private static readonly Regex s_MarkRx = new Regex(Mark + @"(\d{5})M");
+        /// <summary>Folder where the images of the last loaded document were found (fallback for a load without base paths).</summary>
+        private static string s_LastImageBase = "";
+
+        /// <summary>A path of the program (which joins paths with '\') as a path of this system.</summary>
+        internal static string FilePath(string path)
+        {
+            path = path ?? "";
+            return Path.DirectorySeparatorChar == '/' ? path.Replace('\\', '/') : path;
+        }
+
+        internal static string DecodeText(byte[] data)
+        {
+            try { return new UTF8Encoding(false, true).GetString(data).TrimStart('\uFEFF'); }
+            catch (DecoderFallbackException) { return Encoding.GetEncoding(1252).GetString(data); }
+        }
+
+#region Reading
+        /// <summary>End of the group whose '{' is at open (index of its '}').</summary>
+        internal static int GroupEnd(string s, int open)
+        {
+            int depth = 0;
+            for (int i = open; i < s.Length; i++)
+            {
+                char c = s[i];
+                if (c == '\\') { i++; continue; }
+                if (c == '{') depth++;
+                else if (c == '}' && --depth == 0) return i;
+            }
+            return s.Length - 1;
+        }
+
+        /// <summary>The control word right after a '{' (skipping "\*"), or "".</summary>
+        internal static string Destination(string s, int open)
+        {
+            int i = open + 1;
+            while (i < s.Length && (s[i] == ' ' || s[i] == '\r' || s[i] == '\n')) i++;
+            if (i + 1 < s.Length && s[i] == '\\' && s[i + 1] == '*') { i += 2; while (i < s.Length && char.IsWhiteSpace(s[i])) i++; }
+            if (i >= s.Length || s[i] != '\\') return "";
+            int j = i + 1;
+            while (j < s.Length && char.IsLetter(s[j])) j++;
+            return s.Substring(i + 1, j - i - 1);
+        }
+
+        /// <summary>Reads the control word at i (s[i] == '\\'); returns the index after it.</summary>
+        internal static int Word(string s, int i, out string word, out int? param)
+        {
+            int j = i + 1;
+            param = null;
+            if (j < s.Length && !char.IsLetter(s[j])) { word = s[j].ToString(); return j + 1; }
+            while (j < s.Length && char.IsLetter(s[j])) j++;
+            word = s.Substring(i + 1, j - i - 1);
+            int k = j;
+            if (k < s.Length && (s[k] == '-' || char.IsDigit(s[k])))
+            {
+                k++;
+                while (k < s.Length && char.IsDigit(s[k])) k++;
+                int v; if (int.TryParse(s.Substring(j, k - j), out v)) param = v;
+            }
+            if (k < s.Length && s[k] == ' ') k++;
+            return k;
+        }
+
+        private static bool IsStarGroup(string s, int open)
+        {
+            int i = open + 1;
+            while (i < s.Length && char.IsWhiteSpace(s[i])) i++;
+            return i + 1 < s.Length && s[i] == '\\' && s[i + 1] == '*';
+        }
+
+        internal class Span { public string Kind; public int Start, End; }
+
+        /// <summary>Plain text of an RTF fragment (LF line ends); fields are reported as spans.</summary>
+        internal static string Plain(string s, int from, int to, List<Span> fields)
+        {
+            var sb = new StringBuilder();
+            int skipAfterU = 0;
+            for (int i = from; i < to; )
+            {
+                char c = s[i];
+                if (c == '{')
+                {
+                    string d = Destination(s, i);
+                    int end = GroupEnd(s, i);
+                    if (d == "field")
+                    {
+                        string inst = "", result = "";
+                        int rs = -1, re = -1;
+                        for (int k = i + 1; k < end; k++)
+                        {
+                            if (s[k] == '\\') { k++; continue; }
+                            if (s[k] != '{') continue;
+                            int ke = GroupEnd(s, k);
+                            string kd = Destination(s, k);
+                            if (kd == "fldinst") inst = Plain(s, s.IndexOf("fldinst", k, StringComparison.Ordinal) + 7, ke, null);
+                            else if (kd == "fldrslt") { rs = s.IndexOf("fldrslt", k, StringComparison.Ordinal) + 7; re = ke; }
+                            k = ke;
+                        }
+                        if (rs >= 0) result = Plain(s, rs, re, null);
+                        if (fields != null) fields.Add(new Span { Kind = inst.Trim(), Start = sb.Length, End = sb.Length + result.Length });
+                        sb.Append(result);
+                        i = end + 1;
+                    }
+                    else if (IsStarGroup(s, i) || d == "fonttbl" || d == "colortbl" || d == "stylesheet" || d == "info" || d == "pict" || d.StartsWith("header") || d.StartsWith("footer") || d == "nonshppict")
+                    {
+                        i = end + 1;
+                    }
+                    else i++;
+                    continue;
+                }
+                if (c == '}') { i++; continue; }
+                if (c == '\r' || c == '\n') { i++; continue; }
+                if (c != '\\')
+                {
+                    if (skipAfterU > 0) skipAfterU--; else sb.Append(c);
+                    i++;
+                    continue;
+                }
+                string w; int? p;
+                int next = Word(s, i, out w, out p);
+                switch (w)
+                {
+                    case "par": case "line": case "row": sb.Append('\n'); break;
+                    case "tab": case "cell": sb.Append('\t'); break;
+                    case "page": sb.Append('\n'); break;
+                    case "~": sb.Append('\u00A0'); break;
+                    case "\\": case "{": case "}": sb.Append(w); break;
+                    case "'":
+                        if (i + 3 < s.Length + 1)
+                        {
+                            int b; if (int.TryParse(s.Substring(i + 2, 2), NumberStyles.HexNumber, null, out b))
+                            { if (skipAfterU > 0) skipAfterU--; else sb.Append(Encoding.GetEncoding(1252).GetString(new[] { (byte)b })); }
+                            next = i + 4;
+                        }
+                        break;
+                    case "u":
+                        if (p.HasValue) { sb.Append((char)(p.Value < 0 ? p.Value + 65536 : p.Value)); skipAfterU = 1; }
+                        break;
+                }
+                if (w != "u" && w != "'") skipAfterU = 0;
+                i = next;
+            }
+            return sb.ToString();
+        }
+
+        private static string Quoted(string instruction, out bool local)
+        {
+            local = Regex.IsMatch(instruction, @"\\l\b");
+            Match m = Regex.Match(instruction, "\"([^\"]*)\"");
+            if (m.Success) return m.Groups[1].Value.Replace("\\\\", "\\");
+            string[] parts = instruction.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
+            return parts.Length > 1 ? parts[parts.Length - 1] : "";
+        }
+
+        private class Pending { public object Item; public bool End; }
+
+        internal static void Load(TextControl tc, string rtf, LoadSettings settings)
+        {
+            var pending = new List<Pending>();
+            var headers = new List<KeyValuePair<HeaderFooterType, string>>();
+            var paragraphStyles = new List<ParagraphStyle>();
+            var inlineStyles = new List<InlineStyle>();
+            string styleSheet = null;
+            tc.ClearFontNames();
+            var sb = new StringBuilder();
+            Table table = null; bool tableMayEnd = false; int rowStart = 0;
+            var cellx = new List<int>();
+            var tables = new List<Table>();
+
+            Func<object, bool, string> marker = (item, end) => { pending.Add(new Pending { Item = item, End = end }); return Mark + (pending.Count - 1).ToString("D5") + "M"; };
+            Action endTable = () =>
+            {
+                if (table == null) return;
+                sb.Append(marker(table, true));
+                table = null; tableMayEnd = false;
+            };
+
+            string s = rtf;
+            for (int i = 0; i < s.Length; )
+            {
+                char c = s[i];
+                if (c == '{')
+                {
+                    string d = Destination(s, i);
+                    int end = GroupEnd(s, i);
+                    switch (d)
+                    {
+                        case "fonttbl":
+                            foreach (Match m in Regex.Matches(s.Substring(i, end - i), @"\\f\d+[^;{}]*?\s([^\\;{}]+);"))
+                                tc.RememberFontName(m.Groups[1].Value.Trim());
+                            sb.Append(s, i, end + 1 - i); i = end + 1; continue;
+                        case "stylesheet":
+                            styleSheet = s.Substring(i, end + 1 - i);
+                            for (int k = i + 1; k < end; k++)
+                            {
+                                if (s[k] == '\\') { k++; continue; }
+                                if (s[k] != '{') continue;
+                                int ke = GroupEnd(s, k);
+                                string entry = s.Substring(k, ke + 1 - k);
+                                string name = Plain(s, k, ke + 1, null).Trim().TrimEnd(';').Trim();
+                                if (name.Length > 0)
+                                {
+                                    if (Regex.IsMatch(entry, @"\\cs\d")) inlineStyles.Add(new InlineStyle(name) { RtfEntry = entry });
+                                    else if (!Regex.IsMatch(entry, @"\\ts\d")) paragraphStyles.Add(new ParagraphStyle(name) { RtfEntry = entry });
+                                }
+                                k = ke;
+                            }
+                            i = end + 1; continue;
+                        case "header": case "headerl": case "headerr": case "headerf":
+                        case "footer": case "footerl": case "footerr": case "footerf":
+                            HeaderFooterType type = d.StartsWith("header") ? (d == "headerf" ? HeaderFooterType.FirstHeader : HeaderFooterType.DefaultHeader)
+                                                                           : (d == "footerf" ? HeaderFooterType.FirstFooter : HeaderFooterType.DefaultFooter);
+                            if (!headers.Exists(h => h.Key == type)) headers.Add(new KeyValuePair<HeaderFooterType, string>(type, s.Substring(i, end + 1 - i)));
+                            i = end + 1; continue;
+                        case "field":
+                            {
+                                string inst = ""; int rs = -1, re = -1;
+                                for (int k = i + 1; k < end; k++)
+                                {
+                                    if (s[k] == '\\') { k++; continue; }
+                                    if (s[k] != '{') continue;
+                                    int ke = GroupEnd(s, k);
+                                    string kd = Destination(s, k);
+                                    if (kd == "fldinst") inst = Plain(s, s.IndexOf("fldinst", k, StringComparison.Ordinal) + 7, ke, null).Trim();
+                                    else if (kd == "fldrslt") { rs = s.IndexOf("fldrslt", k, StringComparison.Ordinal) + 7; re = ke; }
+                                    k = ke;
+                                }
+                                string kind = inst.Split(' ')[0].ToUpperInvariant();
+                                bool local;
+                                string arg = Quoted(inst, out local);
+                                string result = rs >= 0 ? s.Substring(rs, re - rs) : "";
+                                if (kind == "INCLUDEPICTURE")
+                                {
+                                    sb.Append(marker(LinkedImage(arg, settings), false));
+                                }
+                                else if (kind == "HYPERLINK")
+                                {
+                                    TextField f = local ? (TextField)new DocumentLink("", new DocumentTarget(arg)) : new HypertextLink("", arg);
+                                    sb.Append(marker(f, false)).Append('{').Append(result).Append('}').Append(marker(f, true));
+                                }
+                                else sb.Append('{').Append(result).Append('}');
+                                i = end + 1; continue;
+                            }
+                        case "shppict":
+                        case "pict":
+                            {
+                                int p = d == "pict" ? i : s.IndexOf("\\pict", i, end - i, StringComparison.Ordinal);
+                                if (p >= 0)
+                                {
+                                    Image img = EmbeddedImage(s, p, end);
+                                    if (img != null) sb.Append(marker(img, false));
+                                }
+                                i = end + 1; continue;
+                            }
+                        case "nonshppict":
+                        case "bkmkend":
+                            i = end + 1; continue;
+                        case "bkmkstart":
+                            sb.Append(marker(new DocumentTarget(Plain(s, s.IndexOf("bkmkstart", i, StringComparison.Ordinal) + 9, end, null).Trim()), false));
+                            i = end + 1; continue;
+                    }
+                    sb.Append(c); i++; continue;
+                }
+                if (c != '\\')
+                {
+                    if (tableMayEnd && c != '}' && c != '\r' && c != '\n' && c != ' ') endTable();
+                    sb.Append(c); i++; continue;
+                }
+                string w; int? param;
+                int next = Word(s, i, out w, out param);
+                if (w == "'" ) next = Math.Min(s.Length, i + 4);
+                switch (w)
+                {
+                    case "trowd":
+                    case "intbl":
+                        if (table == null) { table = new Table(); tables.Add(table); sb.Append(marker(table, false)); rowStart = sb.Length; cellx.Clear(); }
+                        if (w == "trowd") cellx.Clear();
+                        tableMayEnd = false;
+                        sb.Append(s, i, next - i);
+                        break;
+                    case "cellx":
+                        if (param.HasValue) cellx.Add(param.Value);
+                        break;
+                    case "cell":
+                        if (table == null) { table = new Table(); tables.Add(table); sb.Insert(rowStart, marker(table, false)); }
+                        tableMayEnd = false;
+                        sb.Append("\\tab ");
+                        break;
+                    case "row":
+                        if (table != null)
+                        {
+                            int t = sb.ToString().LastIndexOf("\\tab ", StringComparison.Ordinal);
+                            if (t >= rowStart) sb.Remove(t, 5);
+                            sb.Append("\\par ");
+                            table.RowCount++;
+                            table.Widths = new List<int>();
+                            for (int k = 0; k < cellx.Count; k++) table.Widths.Add(cellx[k] - (k == 0 ? 0 : cellx[k - 1]));
+                            rowStart = sb.Length;
+                            tableMayEnd = true;
+                        }
+                        break;
+                    case "par":
+                    case "sect":
+                        if (tableMayEnd) endTable();
+                        sb.Append(s, i, next - i);
+                        break;
+                    default:
+                        if (tableMayEnd && (w == "'" || w == "u" || w == "\\" || w == "{" || w == "}")) endTable();
+                        sb.Append(s, i, next - i);
+                        break;
+                }
+                i = next;
+            }
+            if (table != null)
+            {
+                int close = sb.ToString().LastIndexOf('}');
+                string m = marker(table, true);
+                if (close >= 0) sb.Insert(close, m); else sb.Append(m);
+            }
+
+            tc.ClearObjects();
+            tc.HeadersAndFooters.Items.Clear();
+            tc.SetBoxText(sb.ToString());
+            tc.SuppressedEdit(() => Resolve(tc, pending));
+
+            foreach (Table t in tables) { t.Owner = tc; if (t.Widths.Count == 0) t.Widths.Add(2000); }
+            foreach (var h in headers)
+            {
+                tc.HeadersAndFooters.Items.Add(new HeaderFooter(tc, h.Key));
+                LoadHeader(tc.HeadersAndFooters.GetItem(h.Key).Content, h.Value);
+            }
+            tc.ParagraphStyles.Items.Clear(); tc.ParagraphStyles.Items.AddRange(paragraphStyles);
+            tc.InlineStyles.Items.Clear(); tc.InlineStyles.Items.AddRange(inlineStyles);
+            tc.StyleSheet = styleSheet;
+
+            var margins = new PageMargins();
+            Size size = new Size(827, 1169);
+            Func<string, int> twips = name => { Match m = Regex.Match(rtf, @"\\" + name + @"(\d+)"); return m.Success ? int.Parse(m.Groups[1].Value) : -1; };
+            int v;
+            if ((v = twips("paperw")) > 0) size.Width = (int)Math.Round(v / 14.4);
+            if ((v = twips("paperh")) > 0) size.Height = (int)Math.Round(v / 14.4);
+            if ((v = twips("margl")) >= 0) margins.Left = Math.Round(v / 14.4);
+            if ((v = twips("margr")) >= 0) margins.Right = Math.Round(v / 14.4);
+            if ((v = twips("margt")) >= 0) margins.Top = Math.Round(v / 14.4);
+            if ((v = twips("margb")) >= 0) margins.Bottom = Math.Round(v / 14.4);
+            tc.SetPageSettings(margins, size);
+            settings.PageMargins = margins.Copy();
+            settings.PageSize = size;
+
+            tc.m_sLoadedRtf = rtf;
+            tc.m_bModified = false;
+        }
+
+        // Turns the markers in the loaded text into the positions of the objects, and removes them.
+        private static void Resolve(TextControl tc, List<Pending> pending)
+        {
+            string text = tc.Box.Text;
+            var found = new List<KeyValuePair<int, Match>>();
+            int removed = 0;
+            foreach (Match m in s_MarkRx.Matches(text))
+            {
+                int id = int.Parse(m.Groups[1].Value);
+                int pos = m.Index - removed;
+                removed += m.Length;
+                found.Add(new KeyValuePair<int, Match>(pos, m));
+                if (id >= pending.Count) continue;
+                Pending p = pending[id];
+                if (p.Item is Image img) { img.Owner = tc; img.BoxPos = pos; tc.Images.Items.Add(img); }
+                else if (p.Item is DocumentTarget target) { target.Owner = tc; target.BoxPos = pos; tc.DocumentTargets.Items.Add(target); }
+                else if (p.Item is Table table) { if (!p.End) { table.BoxStart = pos; tc.Tables.Items.Add(table); } }
+                else if (p.Item is TextField f)
+                {
+                    f.Owner = tc;
+                    if (!p.End) f.BoxStart = pos;
+                    else
+                    {
+                        f.BoxEnd = pos;
+                        if (f is HypertextLink hl) tc.HypertextLinks.Items.Add(hl);
+                        else if (f is DocumentLink dl) tc.DocumentLinks.Items.Add(dl);
+                    }
+                }
+            }
+            for (int k = found.Count - 1; k >= 0; k--)
+            {
+                Match m = found[k].Value;
+                tc.Box.Select(m.Index, m.Length);
+                tc.Box.SelectedText = "";
+            }
+            tc.Box.Select(0, 0);
+            // A document link points at the target of that name, when the document has it.
+            foreach (DocumentLink l in tc.DocumentLinks.Items)
+            {
+                DocumentTarget t = tc.DocumentTargets.Items.Find(x => x.TargetName == l.DocumentTarget.TargetName);
+                if (t != null) l.DocumentTarget = t;
+                else { l.DocumentTarget.Owner = tc; l.DocumentTarget.BoxPos = l.BoxStart; }
+            }
+        }
+
+        private static void LoadHeader(TextControl content, string group)
+        {
+            var fields = new List<Span>();
+            int start = group.IndexOf(' ');
+            string text = Plain(group, 1, group.Length - 1, fields).TrimEnd('\n');
+            content.Text = text;
+            foreach (Span f in fields)
+            {
+                string kind = f.Kind.Split(' ')[0].ToUpperInvariant();
+                if (f.Start > text.Length) continue;
+                TextField field = kind == "PAGE" ? new PageNumberField(1, NumberFormat.INumber) : new TextField();
+                field.Owner = content; field.BoxStart = f.Start; field.BoxEnd = Math.Min(f.End, text.Length);
+                if (field is PageNumberField pf) content.PageNumberFieldsInternal.Items.Add(pf); else content.TextFieldsInternal.Items.Add(field);
+            }
+            content.m_bModified = false;
+        }
+
+        private static Image LinkedImage(string reference, LoadSettings settings)
+        {
+            string rel = FilePath(reference);
+            var candidates = new List<string>();
+            if (Path.IsPathRooted(rel)) candidates.Add(rel);
+            else
+            {
+                foreach (string b in new[] { settings.DocumentBasePath, settings.ImageSearchPath, s_LastImageBase })
+                    if (!string.IsNullOrEmpty(b)) candidates.Add(Path.Combine(FilePath(b), rel));
+                if (!string.IsNullOrEmpty(settings.ImageSearchPath)) candidates.Add(Path.Combine(FilePath(settings.ImageSearchPath), Path.GetFileName(rel)));
+                candidates.Add(Path.GetFullPath(rel));
+            }
+            string file = candidates.Find(File.Exists);
+            if (file != null && !Path.IsPathRooted(rel))
+            {
+                string root = file.Substring(0, file.Length - rel.Length);
+                if (file.EndsWith(rel, StringComparison.Ordinal) && root.Length > 0) s_LastImageBase = root;
+            }
+            var img = new Image
+            {
+                FileName = file ?? candidates[0],
+                ExportFileName = Path.GetFileName(rel),
+                SaveMode = ImageSaveMode.ExportAndReference,
+                ExportFilterIndex = FilterOf(Path.GetExtension(rel)),
+            };
+            img.Ref = reference.Replace('/', '\\');
+            return img;
+        }
+
+        internal static int FilterOf(string extension)
+        {
+            switch ((extension ?? "").ToLowerInvariant())
+            {
+                case ".bmp": return 1;
+                case ".wmf": return 2;
+                case ".jpg": case ".jpeg": return 4;
+                default: return 3;
+            }
+        }
+
+        private static Image EmbeddedImage(string s, int pict, int end)
+        {
+            int close = GroupEnd(s, s.LastIndexOf('{', pict));
+            var hex = new StringBuilder();
+            string format = "png";
+            int w = 0, h = 0;
+            for (int i = pict + 5; i < close; )
+            {
+                char c = s[i];
+                if (c == '{') { i = GroupEnd(s, i) + 1; continue; }
+                if (c == '\\')
+                {
+                    string word; int? p;
+                    i = Word(s, i, out word, out p);
+                    if (word == "jpegblip") format = "jpg";
+                    else if (word == "wmetafile") format = "wmf";
+                    else if (word == "emfblip") format = "emf";
+                    else if (word == "dibitmap" || word == "wbitmap") format = "bmp";
+                    else if (word == "picwgoal" && p.HasValue) w = p.Value;
+                    else if (word == "pichgoal" && p.HasValue) h = p.Value;
+                    else if (word == "bin" && p.HasValue) { i += p.Value; }
+                    continue;
+                }
+                if (Uri.IsHexDigit(c)) hex.Append(c);
+                i++;
+            }
+            if (hex.Length < 2) return null;
+            var data = new byte[hex.Length / 2];
+            for (int k = 0; k < data.Length; k++) data[k] = System.Convert.ToByte(hex.ToString(k * 2, 2), 16);
+            return new Image
+            {
+                Data = data, WidthTwips = w, HeightTwips = h, DataFormat = format,
+                SaveMode = ImageSaveMode.SaveAsData, ExportFilterIndex = FilterOf("." + format), Ref = null,
+            };
+        }
+#endregion
+
+#region Writing
+        internal static string Escape(string text)
+        {
+            var sb = new StringBuilder();
+            foreach (char c in text)
+            {
+                if (c == '\\' || c == '{' || c == '}') sb.Append('\\').Append(c);
+                else if (c == '\n') sb.Append("\\par ");
+                else if (c == '\t') sb.Append("\\tab ");
+                else if (c < 128) sb.Append(c);
+                else sb.Append("\\u").Append((int)(short)c).Append('?');
+            }
+            return sb.ToString();
+        }
+
+        /// <summary>Picture bytes of an image (from the document or from its file), or null.</summary>
+        internal static byte[] ImageBytes(Image img)
+        {
+            if (img.Data != null) return img.Data;
+            string f = FilePath(img.FileName);
+            return f.Length > 0 && File.Exists(f) ? File.ReadAllBytes(f) : null;
+        }
+
+        /// <summary>The bytes in the format of the export filter (1 bmp, 3 png, 4 jpg; wmf is written as png).</summary>
+        internal static byte[] Convert(byte[] data, int filterIndex)
+        {
+            ImageFormat format = filterIndex == 1 ? ImageFormat.Bmp : filterIndex == 4 ? ImageFormat.Jpeg : ImageFormat.Png;
+            try
+            {
+                using (var input = new MemoryStream(data))
+                using (var bmp = System.Drawing.Image.FromStream(input))
+                {
+                    if (bmp.RawFormat.Equals(format)) return data;
+                    using (var output = new MemoryStream()) { bmp.Save(output, format); return output.ToArray(); }
+                }
+            }
+            catch (Exception) { return data; }
+        }
+
+        /// <summary>How an image is written: an embedded picture, or a reference to the file written beside the document.</summary>
+        private static string ImageRtf(Image img, SaveSettings settings, bool writeFiles, out string reference)
+        {
+            reference = null;
+            byte[] data = ImageBytes(img);
+            if (img.SaveMode == ImageSaveMode.SaveAsData)
+            {
+                if (data == null) return "";
+                byte[] png = Convert(data, img.ExportFilterIndex == 4 ? 4 : 3);
+                bool jpg = img.ExportFilterIndex == 4;
+                Size px = new Size(100, 100);
+                try { using (var ms = new MemoryStream(png)) using (var b = System.Drawing.Image.FromStream(ms)) px = b.Size; } catch (Exception) { }
+                int wg = img.WidthTwips > 0 ? img.WidthTwips : px.Width * 15, hg = img.HeightTwips > 0 ? img.HeightTwips : px.Height * 15;
+                var sb = new StringBuilder("{\\pict" + (jpg ? "\\jpegblip" : "\\pngblip") + "\\picw" + px.Width + "\\pich" + px.Height + "\\picwgoal" + wg + "\\pichgoal" + hg + "\n");
+                for (int i = 0; i < png.Length; i++) { sb.Append(png[i].ToString("x2")); if (i % 64 == 63) sb.Append('\n'); }
+                return sb.Append('}').ToString();
+            }
+            string name = img.ExportFileName;
+            if (string.IsNullOrEmpty(name)) name = Path.GetFileName(FilePath(img.FileName));
+            if (string.IsNullOrEmpty(name)) name = Guid.NewGuid().ToString() + ".png";
+            string target = string.IsNullOrEmpty(settings.ImageSavePath) ? FilePath(img.FileName) : Path.Combine(FilePath(settings.ImageSavePath), name);
+            if (writeFiles && !string.IsNullOrEmpty(settings.ImageSavePath) && data != null &&
+                !string.Equals(Path.GetFullPath(target), Path.GetFullPath(FilePath(img.FileName).Length > 0 ? FilePath(img.FileName) : target + ".none"), StringComparison.Ordinal))
+            {
+                Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(target)));
+                File.WriteAllBytes(target, Convert(data, img.ExportFilterIndex));
+            }
+            reference = target;
+            string basePath = FilePath(settings.DocumentBasePath);
+            if (basePath.Length > 0)
+            {
+                string full = Path.GetFullPath(target), root = Path.GetFullPath(basePath);
+                if (!root.EndsWith(Path.DirectorySeparatorChar.ToString())) root += Path.DirectorySeparatorChar;
+                if (full.StartsWith(root, StringComparison.OrdinalIgnoreCase)) reference = full.Substring(root.Length);
+            }
+            reference = reference.Replace('/', '\\');
+            return "{\\field{\\*\\fldinst INCLUDEPICTURE \"" + Escape(reference.Replace("\\", "\\\\")) + "\" \\\\d}{\\fldrslt }}";
+        }
+
+        private static string HeaderRtf(HeaderFooter h)
+        {
+            string word = h.Type == HeaderFooterType.DefaultHeader ? "header" : h.Type == HeaderFooterType.FirstHeader ? "headerf" : h.Type == HeaderFooterType.DefaultFooter ? "footer" : "footerf";
+            TextControl c = h.Content;
+            string text = c.Box.Text;
+            var fields = new List<TextField>(c.PageNumberFieldsInternal.Items);
+            fields.AddRange(c.TextFieldsInternal.Items);
+            fields.Sort((a, b) => a.BoxStart.CompareTo(b.BoxStart));
+            var sb = new StringBuilder("{\\" + word + "\\pard\\plain ");
+            int p = 0;
+            foreach (TextField f in fields)
+            {
+                if (f.BoxStart < p || f.BoxEnd > text.Length) continue;
+                sb.Append(Escape(text.Substring(p, f.BoxStart - p)));
+                sb.Append("{\\field{\\*\\fldinst ").Append(f is PageNumberField ? "PAGE" : "NUMPAGES").Append("}{\\fldrslt ").Append(Escape(text.Substring(f.BoxStart, f.BoxEnd - f.BoxStart))).Append("}}");
+                p = f.BoxEnd;
+            }
+            sb.Append(Escape(text.Substring(p))).Append("\\par}");
+            return sb.ToString();
+        }
+
+        internal static string Save(TextControl tc, SaveSettings settings, bool toFile)
+        {
+            var images = new Dictionary<Image, string>();
+            var references = new Dictionary<Image, string>();
+            bool same = !tc.m_bModified && tc.m_sLoadedRtf != null;
+            foreach (Image img in tc.Images.Items)
+            {
+                string reference;
+                images[img] = ImageRtf(img, settings, true, out reference);
+                references[img] = reference;
+                if (reference != img.Ref) same = false;
+            }
+            if (same) return tc.m_sLoadedRtf;
+
+            // Objects by position: ends first, then targets, table starts, link starts and images.
+            var at = new SortedDictionary<int, List<string>>();
+            Action<int, int, string> add = (pos, order, rtf) =>
+            {
+                List<string> l; if (!at.TryGetValue(pos, out l)) at[pos] = l = new List<string>();
+                l.Add(order + "\u0001" + rtf);
+            };
+            foreach (HypertextLink l in tc.HypertextLinks.Items)
+            {
+                add(l.BoxStart, 3, "{\\field{\\*\\fldinst HYPERLINK \"" + Escape((l.Target ?? "").Replace("\\", "\\\\")) + "\"}{\\fldrslt ");
+                add(l.BoxEnd, 0, "}}");
+            }
+            foreach (DocumentLink l in tc.DocumentLinks.Items)
+            {
+                add(l.BoxStart, 3, "{\\field{\\*\\fldinst HYPERLINK \\\\l \"" + Escape((l.DocumentTarget?.TargetName ?? "").Replace("\\", "\\\\")) + "\"}{\\fldrslt ");
+                add(l.BoxEnd, 0, "}}");
+            }
+            foreach (DocumentTarget t in tc.DocumentTargets.Items)
+                add(t.BoxPos, 1, "{\\*\\bkmkstart " + Escape(t.TargetName) + "}{\\*\\bkmkend " + Escape(t.TargetName) + "}");
+            foreach (Image img in tc.Images.Items) add(img.BoxPos, 4, images[img]);
+            var tableEnds = new Dictionary<Table, int>();
+            foreach (Table t in tc.Tables.Items)
+            {
+                int s, e; tc.TableRange(t, out s, out e);
+                add(s, 2, "\u0002TS" + tc.Tables.Items.IndexOf(t));
+                add(e, 0, "\u0002TE" + tc.Tables.Items.IndexOf(t));
+            }
+
+            var tokens = new List<string>();
+            string rtf = null;
+            int selStart = tc.Box.SelectionStart, selLength = tc.Box.SelectionLength;
+            tc.SuppressedEdit(() =>
+            {
+                var positions = new List<int>(at.Keys);
+                for (int k = positions.Count - 1; k >= 0; k--)
+                {
+                    List<string> l = at[positions[k]];
+                    l.Sort((a, b) => string.CompareOrdinal(a.Substring(0, 1), b.Substring(0, 1)));
+                    var sbm = new StringBuilder();
+                    foreach (string x in l) sbm.Append(x.Substring(2));
+                    tokens.Add(sbm.ToString());
+                    tc.Box.Select(Math.Min(positions[k], tc.Box.TextLength), 0);
+                    tc.Box.SelectedText = Mark + (tokens.Count - 1).ToString("D5") + "M";
+                }
+                rtf = tc.Box.Rtf;
+                string text = tc.Box.Text;
+                var ms = s_MarkRx.Matches(text);
+                for (int k = ms.Count - 1; k >= 0; k--) { tc.Box.Select(ms[k].Index, ms[k].Length); tc.Box.SelectedText = ""; }
+                tc.Box.Select(Math.Min(selStart, tc.Box.TextLength), Math.Max(0, Math.Min(selLength, tc.Box.TextLength - selStart)));
+            });
+
+            // Font names: the names the document asked for instead of the installed stand-ins.
+            int ft = rtf.IndexOf("{\\fonttbl", StringComparison.Ordinal);
+            if (ft >= 0)
+            {
+                int fe = GroupEnd(rtf, ft);
+                string table = Regex.Replace(rtf.Substring(ft, fe + 1 - ft), @"(\\f\d+[^;{}]*?\s)([^\\;{}]+);", m => m.Groups[1].Value + tc.DocumentFontName(m.Groups[2].Value.Trim()) + ";");
+                rtf = rtf.Substring(0, ft) + table + rtf.Substring(fe + 1);
+            }
+            // Mono ends the text with one paragraph mark more than the text has.
+            rtf = Regex.Replace(rtf, @"\\par\s*\}\s*$", "}\n");
+
+            rtf = s_MarkRx.Replace(rtf, m => tokens[int.Parse(m.Groups[1].Value)]);
+            rtf = Tables(tc, rtf);
+
+            // Header part: style sheet after the tables of fonts and colours; page settings and headers before the text.
+            var head = new StringBuilder();
+            head.Append(StyleSheet(tc));
+            var doc = new StringBuilder();
+            PageMargins pm = settings.PageMargins ?? tc.PageMargins;
+            Size ps = settings.PageSize.IsEmpty ? tc.PageSize : settings.PageSize;
+            doc.Append("\\paperw").Append((int)Math.Round(ps.Width * 14.4)).Append("\\paperh").Append((int)Math.Round(ps.Height * 14.4))
+               .Append("\\margl").Append((int)Math.Round(pm.Left * 14.4)).Append("\\margr").Append((int)Math.Round(pm.Right * 14.4))
+               .Append("\\margt").Append((int)Math.Round(pm.Top * 14.4)).Append("\\margb").Append((int)Math.Round(pm.Bottom * 14.4));
+            if (tc.HeadersAndFooters.GetItem(HeaderFooterType.FirstHeader) != null || tc.HeadersAndFooters.GetItem(HeaderFooterType.FirstFooter) != null) doc.Append("\\titlepg");
+            doc.Append('\n');
+            foreach (HeaderFooter h in tc.HeadersAndFooters.Items) doc.Append(HeaderRtf(h)).Append('\n');
+            int gen = rtf.IndexOf("{\\*\\generator", StringComparison.Ordinal);
+            if (gen >= 0)
+            {
+                int ge = GroupEnd(rtf, gen);
+                rtf = rtf.Substring(0, gen) + head + rtf.Substring(gen, ge + 1 - gen) + doc + rtf.Substring(ge + 1);
+            }
+            else
+            {
+                int pard = rtf.IndexOf("\\pard", StringComparison.Ordinal);
+                if (pard < 0) pard = rtf.Length - 1;
+                rtf = rtf.Substring(0, pard) + head + doc + rtf.Substring(pard);
+            }
+
+            tc.m_sLoadedRtf = rtf;
+            tc.m_bModified = false;
+            foreach (Image img in tc.Images.Items) img.Ref = references[img];
+            return rtf;
+        }
+
+        private static string StyleSheet(TextControl tc)
+        {
+            if (tc.ParagraphStyles.Items.Count == 0 && tc.InlineStyles.Items.Count == 0) return "";
+            var sb = new StringBuilder("{\\stylesheet");
+            int n = 0;
+            foreach (ParagraphStyle p in tc.ParagraphStyles.Items)
+            {
+                if (p.RtfEntry != null) sb.Append(p.RtfEntry);
+                else
+                {
+                    n++;
+                    sb.Append("{\\s").Append(100 + n).Append(p.Bold ? "\\b" : "").Append(p.Italic ? "\\i" : "").Append(p.Underline != FontUnderlineStyle.None ? "\\ul" : "")
+                      .Append(p.Strikeout ? "\\strike" : "").Append("\\fs").Append(Math.Max(2, p.FontSize / 10)).Append(' ').Append(Escape(p.Name)).Append(";}");
+                }
+            }
+            foreach (InlineStyle s in tc.InlineStyles.Items) if (s.RtfEntry != null) sb.Append(s.RtfEntry);
+            return sb.Append("}\n").ToString();
+        }
+
+        // Writes the tables (tab-separated paragraphs between table markers) as RTF table rows.
+        private static string Tables(TextControl tc, string rtf)
+        {
+            for (int n = 0; n < tc.Tables.Items.Count; n++)
+            {
+                string ts = "\u0002TS" + n, te = "\u0002TE" + n;
+                int a = rtf.IndexOf(ts, StringComparison.Ordinal), b = rtf.IndexOf(te, StringComparison.Ordinal);
+                if (a < 0 || b < a) { rtf = rtf.Replace(ts, "").Replace(te, ""); continue; }
+                Table t = tc.Tables.Items[n];
+                var row = new StringBuilder("\\trowd\\trgaph108");
+                int x = 0;
+                foreach (int w in t.Widths) { x += w; row.Append("\\cellx").Append(x); }
+                string rowDef = row.ToString();
+                string body = rtf.Substring(a + ts.Length, b - a - ts.Length);
+                string[] rows = Regex.Split(body, @"\\par(?![a-z])");
+                var sb = new StringBuilder();
+                for (int r = 0; r < rows.Length - 1; r++)
+                    sb.Append(rowDef).Append("\\pard\\intbl ").Append(Regex.Replace(Regex.Replace(rows[r], @"\\pard(?![a-z])", ""), @"\\tab(?![a-z])", "\\cell ")).Append("\\cell\\row\n");
+                sb.Append("\\pard ").Append(rows[rows.Length - 1]);
+                rtf = rtf.Substring(0, a) + sb + rtf.Substring(b + te.Length);
+            }
+            return rtf;
+        }
+#endregion
+    }
+}

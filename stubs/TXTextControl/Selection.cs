@@ -1,0 +1,86 @@
+// Stand-in for the commercial rich-text editor control (namespace TXTextControl): the selection of a
+// TextControl (or of a header/footer). Positions count a line end as two characters, as in Text.
+using System;
+using System.Drawing;
+
+namespace TXTextControl
+{
+    public class Selection
+    {
+        private readonly TextControl m_Owner;
+        internal Selection(TextControl owner) { m_Owner = owner; }
+        private System.Windows.Forms.RichTextBox Box { get { return m_Owner.Box; } }
+
+        public int Start
+        {
+            get { return m_Owner.FromBox(Box.SelectionStart); }
+            set { int len = Length; m_Owner.Select(value, len); }
+        }
+
+        public int Length
+        {
+            get { return m_Owner.FromBox(Box.SelectionStart + Box.SelectionLength) - m_Owner.FromBox(Box.SelectionStart); }
+            set { m_Owner.Select(Start, value); }
+        }
+
+        /// <summary>The selected text; setting it replaces the selection (an empty string deletes it).</summary>
+        public string Text
+        {
+            get { return Box.SelectedText.Replace("\r\n", "\n").Replace("\n", "\r\n"); }
+            set { m_Owner.ReplaceSelection(value ?? ""); }
+        }
+
+        public bool Bold { get { return Style(FontStyle.Bold); } set { SetStyle(FontStyle.Bold, value); } }
+        public bool Italic { get { return Style(FontStyle.Italic); } set { SetStyle(FontStyle.Italic, value); } }
+        public bool Strikeout { get { return Style(FontStyle.Strikeout); } set { SetStyle(FontStyle.Strikeout, value); } }
+
+        public FontUnderlineStyle Underline
+        {
+            get { return Style(FontStyle.Underline) ? FontUnderlineStyle.Single : FontUnderlineStyle.None; }
+            set { SetStyle(FontStyle.Underline, value != FontUnderlineStyle.None); }
+        }
+
+        public string FontName
+        {
+            get { Font f = Box.SelectionFont; return f == null ? "" : m_Owner.DocumentFontName(f.Name); }
+            set { if (!string.IsNullOrEmpty(value)) m_Owner.ApplyFont(f => new Font(value, f.Size, f.Style)); m_Owner.RememberFontName(value); }
+        }
+
+        /// <summary>Twips (points * 20).</summary>
+        public int FontSize
+        {
+            get { Font f = Box.SelectionFont; return f == null ? 0 : (int)Math.Round(f.SizeInPoints * 20); }
+            set { if (value > 0) m_Owner.ApplyFont(f => new Font(f.FontFamily, value / 20f, f.Style)); }
+        }
+
+        public Color ForeColor
+        {
+            get { return Box.SelectionColor; }
+            set { Box.SelectionColor = value; m_Owner.OnEdited(); }
+        }
+
+        public Color TextBackColor
+        {
+            get { return Box.SelectionBackColor; }
+            set { Box.SelectionBackColor = value; m_Owner.OnEdited(); }
+        }
+
+        /// <summary>Name of the formatting style; setting it applies the style's character format.</summary>
+        public string FormattingStyle
+        {
+            get { return m_Owner.CurrentStyleName; }
+            set { m_Owner.ApplyStyle(value); }
+        }
+
+        public ListFormat ListFormat { get { return new ListFormat(); } }
+
+        public ParagraphFormat ParagraphFormat
+        {
+            get { return new ParagraphFormat { Alignment = (int)Box.SelectionAlignment, LeftIndent = Box.SelectionIndent * 15, RightIndent = Box.SelectionRightIndent * 15 }; }
+        }
+
+        private bool Style(FontStyle s) { Font f = Box.SelectionFont; return f != null && (f.Style & s) != 0; }
+
+        private void SetStyle(FontStyle s, bool on) { m_Owner.ApplyFont(f => new Font(f, on ? f.Style | s : f.Style & ~s)); }
+    }
+}

@@ -1,0 +1,688 @@
+// Stand-in for the commercial rich-text editor control (namespace TXTextControl): the editor itself.
+// A plain Control holding a RichTextBox for the text and its character formatting; images, links,
+// targets, tables, headers/footers, styles and page settings are kept beside it and written into the
+// RTF on save (RtfIO.cs). Text positions count a line end as two characters (Text has CRLF line ends).
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.IO;
+using System.Text;
+using System.Windows.Forms;
+
+namespace TXTextControl
+{
+    public class TextControl : Control
+    {
+        internal readonly RichTextBox Box;
+        internal TextControl m_Parent;
+        internal string m_sLoadedRtf;
+        internal bool m_bModified = true;
+        internal int m_iSuppress;
+        private string m_sLastBoxText = "";
+        private readonly Selection m_Selection;
+        private PageMargins m_PageMargins = new PageMargins();
+        private Size m_PageSize = new Size(827, 1169);
+        private EditMode m_EditMode = EditMode.Edit;
+        private int m_iZoomFactor = 100;
+        internal string CurrentStyleName = "";
+        /// <summary>The style sheet group of the loaded RTF (written back as read).</summary>
+        internal string StyleSheet;
+        /// <summary>Installed font name -> font name the document asked for.</summary>
+        private readonly Dictionary<string, string> m_FontNames = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+
+        public TextControl()
+        {
+            Box = new RichTextBox { Dock = DockStyle.Fill, BorderStyle = BorderStyle.None, HideSelection = false, DetectUrls = false, AcceptsTab = true, WordWrap = true };
+            Controls.Add(Box);
+            Box.TextChanged += Box_TextChanged;
+            Box.MouseUp += Box_MouseUp;
+            m_Selection = new Selection(this);
+            Images = new ImageCollection(this);
+            Tables = new TableCollection(this);
+            Lines = new LineCollection(this);
+            HypertextLinks = new HypertextLinkCollection(this);
+            DocumentLinks = new DocumentLinkCollection(this);
+            DocumentTargets = new DocumentTargetCollection(this);
+            TextFrames = new TextFrameCollection(this);
+            ParagraphStyles = new ParagraphStyleCollection(this);
+            InlineStyles = new InlineStyleCollection();
+            HeadersAndFooters = new HeaderFooterCollection(this);
+            PageNumberFieldsInternal = new PageNumberFieldCollection(this);
+            TextFieldsInternal = new TextFieldCollection(this);
+        }
+
+#region Properties
+        public Selection Selection { get { return m_Selection; } }
+        public ImageCollection Images { get; }
+        public TableCollection Tables { get; }
+        public LineCollection Lines { get; }
+        public HypertextLinkCollection HypertextLinks { get; }
+        public DocumentLinkCollection DocumentLinks { get; }
+        public DocumentTargetCollection DocumentTargets { get; }
+        public TextFrameCollection TextFrames { get; }
+        public ParagraphStyleCollection ParagraphStyles { get; }
+        public InlineStyleCollection InlineStyles { get; }
+        public HeaderFooterCollection HeadersAndFooters { get; }
+        internal PageNumberFieldCollection PageNumberFieldsInternal { get; }
+        internal TextFieldCollection TextFieldsInternal { get; }
+
+        public RulerBar RulerBar { get; set; }
+        public RulerBar VerticalRulerBar { get; set; }
+        public ViewMode ViewMode { get; set; } = ViewMode.PageView;
+        public bool ControlChars { get; set; }
+
+        /// <summary>1/100 inch.</summary>
+        public PageMargins PageMargins
+        {
+            get { return m_PageMargins; }
+            set { if (value != null && !value.SameAs(m_PageMargins)) { m_PageMargins = value.Copy(); OnEdited(); } }
+        }
+
+        /// <summary>1/100 inch (A4 = 827 x 1169).</summary>
+        public Size PageSize
+        {
+            get { return m_PageSize; }
+            set { if (value != m_PageSize) { m_PageSize = value; OnEdited(); } }
+        }
+
+        public EditMode EditMode
+        {
+            get { return m_EditMode; }
+            set { m_EditMode = value; Box.ReadOnly = value != EditMode.Edit; }
+        }
+
+        /// <summary>Percent.</summary>
+        public int ZoomFactor
+        {
+            get { return m_iZoomFactor; }
+            set { m_iZoomFactor = Math.Max(10, Math.Min(400, value)); try { Box.ZoomFactor = m_iZoomFactor / 100f; } catch (Exception) { } }
+        }
+
+        /// <summary>Number of pages the text fills on the page size (printing layout).</summary>
+        public int Pages { get { return Math.Max(1, Printing.Paginate(this, null).Count); } }
+
+        /// <summary>Scroll position in twips.</summary>
+        public Point ScrollLocation
+        {
+            get
+            {
+                try { Point p = Box.GetPositionFromCharIndex(0); return new Point(Math.Max(0, -p.X) * 15, Math.Max(0, -p.Y) * 15); }
+                catch (Exception) { return Point.Empty; }
+            }
+        }
+
+        /// <summary>The plain text, with CRLF line ends.</summary>
+        public override string Text
+        {
+            get { return Box == null ? base.Text : Box.Text.Replace("\r\n", "\n").Replace("\n", "\r\n"); }
+            set
+            {
+                if (Box == null) { base.Text = value; return; }
+                m_iSuppress++;
+                try { ClearObjects(); Writable(() => Box.Text = Norm(value)); m_sLastBoxText = Box.Text; }
+                finally { m_iSuppress--; }
+                OnEdited();
+            }
+        }
+#endregion
+
+#region Events
+        public event HeaderFooterEventHandler HeaderFooterActivated;
+        public event ImageEventHandler ImageRightClicked;
+        public event TextFrameEventHandler TextFrameRightClicked;
+        public event DocumentLinkEventHandler DocumentLinkClicked;
+        public event HypertextLinkEventHandler HypertextLinkClicked;
+
+        internal void OnHeaderFooterActivated(HeaderFooter headerFooter)
+        {
+            HeaderFooterActivated?.Invoke(this, new HeaderFooterEventArgs(headerFooter));
+        }
+
+        // A click on a link (Ctrl+click while editing) follows it; a right click at an image position reports it.
+        private void Box_MouseUp(object sender, MouseEventArgs e)
+        {
+            try
+            {
+                int p = Box.GetCharIndexFromPosition(e.Location);
+                if (e.Button == MouseButtons.Right)
+                {
+                    foreach (Image img in Images.Items) if (img.BoxPos == p || img.BoxPos == p + 1) { ImageRightClicked?.Invoke(this, new ImageEventArgs(img)); return; }
+                    foreach (TextFrame f in TextFrames.Items) if (f.BoxPos == p) { TextFrameRightClicked?.Invoke(this, new TextFrameEventArgs(f)); return; }
+                    return;
+                }
+                if (e.Button != MouseButtons.Left || Box.SelectionLength > 0) return;
+                if (m_EditMode == EditMode.Edit && (ModifierKeys & Keys.Control) == 0) return;
+                foreach (HypertextLink l in HypertextLinks.Items) if (p >= l.BoxStart && p < l.BoxEnd) { HypertextLinkClicked?.Invoke(this, new HypertextLinkEventArgs(l)); return; }
+                foreach (DocumentLink l in DocumentLinks.Items) if (p >= l.BoxStart && p < l.BoxEnd) { DocumentLinkClicked?.Invoke(this, new DocumentLinkEventArgs(l)); return; }
+            }
+            catch (Exception) { }
+        }
+#endregion
+
+#region Control
+        protected override void OnBackColorChanged(EventArgs e) { base.OnBackColorChanged(e); Box.BackColor = BackColor; }
+        protected override void OnCursorChanged(EventArgs e) { base.OnCursorChanged(e); Box.Cursor = Cursor; }
+        protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); Box.Font = Font; }
+        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); Box.Focus(); }
+#endregion
+
+#region Positions
+        internal static string Norm(string s) { return (s ?? "").Replace("\r\n", "\n").Replace('\r', '\n'); }
+
+        /// <summary>Text position (CRLF counted as two) -> RichTextBox position.</summary>
+        internal int ToBox(int position)
+        {
+            string s = Box.Text;
+            int r = 0, t = 0;
+            while (r < s.Length && t < position) { t += s[r] == '\n' ? 2 : 1; r++; }
+            return r;
+        }
+
+        /// <summary>RichTextBox position -> text position.</summary>
+        internal int FromBox(int boxPosition)
+        {
+            string s = Box.Text;
+            int n = Math.Max(0, Math.Min(boxPosition, s.Length)), t = n;
+            for (int i = 0; i < n; i++) if (s[i] == '\n') t++;
+            return t;
+        }
+
+        internal string BoxRange(int start, int end)
+        {
+            string s = Box.Text;
+            start = Math.Max(0, Math.Min(start, s.Length)); end = Math.Max(start, Math.Min(end, s.Length));
+            return s.Substring(start, end - start).Replace("\n", "\r\n");
+        }
+
+        public void Select(int start, int length)
+        {
+            int s = ToBox(Math.Max(0, start));
+            int e = ToBox(Math.Max(0, start) + Math.Max(0, length));
+            Box.Select(s, Math.Max(0, e - s));
+        }
+
+        internal void ScrollToBox(int boxPosition)
+        {
+            Box.Select(Math.Min(boxPosition, Box.TextLength), 0);
+            Box.ScrollToCaret();
+        }
+
+        /// <summary>Every anchored object, for shifting after a text change.</summary>
+        private IEnumerable<TextField> AllFields()
+        {
+            foreach (var f in HypertextLinks.Items) yield return f;
+            foreach (var f in DocumentLinks.Items) yield return f;
+            foreach (var f in TextFieldsInternal.Items) yield return f;
+            foreach (var f in PageNumberFieldsInternal.Items) yield return f;
+        }
+
+        private static int Shift(int pos, int at, int removed, int inserted)
+        {
+            if (pos >= at + removed) return pos + inserted - removed;
+            if (pos > at) return at;
+            return pos;
+        }
+
+        // Moves the anchored objects after the user (or the program) changed the text.
+        private void Box_TextChanged(object sender, EventArgs e)
+        {
+            if (m_iSuppress > 0) return;
+            string now = Box.Text, old = m_sLastBoxText;
+            int p = 0, max = Math.Min(now.Length, old.Length);
+            while (p < max && now[p] == old[p]) p++;
+            int q = 0;
+            while (q < max - p && now[now.Length - 1 - q] == old[old.Length - 1 - q]) q++;
+            int removed = old.Length - p - q, inserted = now.Length - p - q;
+            m_sLastBoxText = now;
+            if (removed == 0 && inserted == 0) return;
+            ShiftAnchors(p, removed, inserted);
+            OnEdited();
+        }
+
+        private void ShiftAnchors(int at, int removed, int inserted)
+        {
+            foreach (TextField f in new List<TextField>(AllFields()))
+            {
+                bool gone = removed > 0 && f.BoxStart >= at && f.BoxEnd <= at + removed;
+                f.BoxStart = Shift(f.BoxStart, at, removed, inserted);
+                f.BoxEnd = Math.Max(f.BoxStart, Shift(f.BoxEnd, at, removed, inserted));
+                if (gone)
+                {
+                    HypertextLinks.Items.Remove(f as HypertextLink); DocumentLinks.Items.Remove(f as DocumentLink);
+                    TextFieldsInternal.Items.Remove(f); PageNumberFieldsInternal.Items.Remove(f as PageNumberField);
+                }
+            }
+            Images.Items.RemoveAll(i => removed > 0 && i.BoxPos > at && i.BoxPos < at + removed);
+            foreach (Image i in Images.Items) i.BoxPos = Shift(i.BoxPos, at, removed, inserted);
+            foreach (DocumentTarget t in DocumentTargets.Items) t.BoxPos = Shift(t.BoxPos, at, removed, inserted);
+            foreach (TextFrame f in TextFrames.Items) f.BoxPos = Shift(f.BoxPos, at, removed, inserted);
+            foreach (Table t in Tables.Items) t.BoxStart = Shift(t.BoxStart, at, removed, inserted);
+        }
+
+        internal void ClearObjects()
+        {
+            Images.Items.Clear(); Tables.Items.Clear(); HypertextLinks.Items.Clear(); DocumentLinks.Items.Clear();
+            DocumentTargets.Items.Clear(); TextFrames.Items.Clear(); TextFieldsInternal.Items.Clear(); PageNumberFieldsInternal.Items.Clear();
+        }
+#endregion
+
+#region Editing
+        /// <summary>Marks the document as changed: Save writes it anew instead of returning the loaded RTF.</summary>
+        internal void OnEdited()
+        {
+            m_bModified = true;
+            if (m_Parent != null) m_Parent.OnEdited();
+        }
+
+        /// <summary>Replaces the selection by text (LF or CRLF line ends); the caret ends after it.</summary>
+        internal void ReplaceSelection(string text)
+        {
+            Writable(() => Box.SelectedText = Norm(text));
+        }
+
+        /// <summary>Inserts a field's text at the caret and anchors the field on it.</summary>
+        internal void InsertField(TextField field)
+        {
+            string text = Norm(field.Text);
+            int at = Box.SelectionStart;
+            Box.Select(at, 0);
+            Writable(() => Box.SelectedText = text);
+            field.Owner = this;
+            field.BoxStart = at;
+            field.BoxEnd = at + text.Length;
+            OnEdited();
+        }
+
+        internal void ReplaceBoxRange(TextField field, string text)
+        {
+            text = Norm(text);
+            int selStart = Box.SelectionStart, selLength = Box.SelectionLength;
+            Box.Select(field.BoxStart, field.BoxEnd - field.BoxStart);
+            Writable(() => Box.SelectedText = text);
+            field.BoxEnd = field.BoxStart + text.Length;
+            Box.Select(Math.Min(selStart, Box.TextLength), 0);
+            if (selLength > 0) Box.SelectionLength = Math.Min(selLength, Box.TextLength - Box.SelectionStart);
+            OnEdited();
+        }
+
+        /// <summary>Changes the font of every run in the selection (keeping what the change does not touch).</summary>
+        internal void ApplyFont(Func<Font, Font> change)
+        {
+            int start = Box.SelectionStart, length = Box.SelectionLength;
+            Font whole = Box.SelectionFont;
+            if (whole != null || length == 0)
+            {
+                Box.SelectionFont = change(whole ?? Box.Font);
+            }
+            else
+            {
+                int i = start;
+                while (i < start + length)
+                {
+                    Box.Select(i, 1);
+                    Font f = Box.SelectionFont ?? Box.Font;
+                    int j = i + 1;
+                    while (j < start + length) { Box.Select(j, 1); Font g = Box.SelectionFont; if (g == null || !g.Equals(f)) break; j++; }
+                    Box.Select(i, j - i);
+                    Box.SelectionFont = change(f);
+                    i = j;
+                }
+                Box.Select(start, length);
+            }
+            OnEdited();
+        }
+
+        internal void RememberFontName(string name)
+        {
+            try { using (var f = new Font(name, 10)) if (!m_FontNames.ContainsKey(f.Name)) m_FontNames[f.Name] = name; } catch (Exception) { }
+        }
+
+        /// <summary>The font name the document uses for an installed font that stands in for it.</summary>
+        internal string DocumentFontName(string installed)
+        {
+            string s;
+            if (m_FontNames.TryGetValue(installed, out s)) return s;
+            return m_Parent != null ? m_Parent.DocumentFontName(installed) : installed;
+        }
+
+        internal void ApplyStyle(string name)
+        {
+            CurrentStyleName = name ?? "";
+            ParagraphStyle style = ParagraphStyles.Items.Find(s => s.Name == name);
+            if (style == null) return;
+            ApplyFont(f => new Font(style.FontName, style.FontSize > 0 ? style.FontSize / 20f : f.Size,
+                (style.Bold ? FontStyle.Bold : 0) | (style.Italic ? FontStyle.Italic : 0) | (style.Strikeout ? FontStyle.Strikeout : 0) |
+                (style.Underline != FontUnderlineStyle.None ? FontStyle.Underline : 0)));
+            RememberFontName(style.FontName);
+            Box.SelectionColor = style.ForeColor;
+        }
+
+        /// <summary>Finds text from a text position; selects the hit and returns its position, or -1.</summary>
+        public int Find(string text, int start, FindOptions options)
+        {
+            string all = Text;
+            if (string.IsNullOrEmpty(text) || start < 0 || start > all.Length) return -1;
+            int p = all.IndexOf(text, start, (options & FindOptions.MatchCase) != 0 ? StringComparison.Ordinal : StringComparison.OrdinalIgnoreCase);
+            if (p < 0) return -1;
+            Select(p, text.Length);
+            return p;
+        }
+#endregion
+
+#region Tables
+        /// <summary>Paragraph ranges (box positions, without the line end) of the table's rows.</summary>
+        internal List<int[]> TableRows(Table t)
+        {
+            var rows = new List<int[]>();
+            string s = Box.Text;
+            int p = Math.Min(t.BoxStart, s.Length);
+            for (int r = 0; r < t.RowCount && p <= s.Length; r++)
+            {
+                int e = s.IndexOf('\n', p);
+                if (e < 0) e = s.Length;
+                rows.Add(new[] { p, e });
+                p = e + 1;
+            }
+            return rows;
+        }
+
+        internal void TableRange(Table t, out int start, out int end)
+        {
+            var rows = TableRows(t);
+            start = t.BoxStart;
+            end = rows.Count == 0 ? start : Math.Min(rows[rows.Count - 1][1] + 1, Box.TextLength);
+        }
+
+        internal IEnumerable<TableCell> TableCells(Table t)
+        {
+            string s = Box.Text;
+            var cells = new List<TableCell>();
+            var rows = TableRows(t);
+            for (int r = 0; r < rows.Count; r++)
+            {
+                int c = 1, p = rows[r][0];
+                while (true)
+                {
+                    int e = s.IndexOf('\t', p, rows[r][1] - p);
+                    int end = e < 0 ? rows[r][1] : e;
+                    cells.Add(new TableCell(FromBox(p) + 1, FromBox(end) - FromBox(p), r + 1, c++));
+                    if (e < 0) break;
+                    p = e + 1;
+                }
+            }
+            return cells;
+        }
+
+        internal Table TableAtCaret()
+        {
+            int p = Box.SelectionStart;
+            foreach (Table t in Tables.Items)
+            {
+                int s, e; TableRange(t, out s, out e);
+                if (p >= s && (p < e || (p == e && e == Box.TextLength))) return t;
+            }
+            return null;
+        }
+
+        private int CaretRow(Table t)
+        {
+            var rows = TableRows(t);
+            int p = Box.SelectionStart;
+            for (int r = 0; r < rows.Count; r++) if (p <= rows[r][1]) return r;
+            return rows.Count - 1;
+        }
+
+        private int CaretColumn(Table t)
+        {
+            var rows = TableRows(t);
+            int r = CaretRow(t);
+            if (r < 0) return 0;
+            int n = 0;
+            for (int i = rows[r][0]; i < Box.SelectionStart && i < rows[r][1]; i++) if (Box.Text[i] == '\t') n++;
+            return n;
+        }
+
+        internal bool TableAdd(int rows, int columns)
+        {
+            if (rows < 1 || columns < 1) return false;
+            int at = Box.SelectionStart;
+            string s = Box.Text;
+            string prefix = at > 0 && s[at - 1] != '\n' ? "\n" : "";
+            var sb = new StringBuilder(prefix);
+            for (int r = 0; r < rows; r++) sb.Append(new string('\t', columns - 1)).Append('\n');
+            Box.Select(at, 0);
+            Writable(() => Box.SelectedText = sb.ToString());
+            var t = new Table { Owner = this, BoxStart = at + prefix.Length, RowCount = rows };
+            for (int c = 0; c < columns; c++) t.Widths.Add(Math.Max(500, (int)((PageSize.Width - PageMargins.Left - PageMargins.Right) * 14.4 / columns)));
+            Tables.Items.Add(t);
+            Box.Select(t.BoxStart, 0);
+            OnEdited();
+            return true;
+        }
+
+        private void RewriteRows(Table t, Func<List<string>, List<string>> change)
+        {
+            int s, e; TableRange(t, out s, out e);
+            var rows = new List<string>();
+            foreach (int[] r in TableRows(t)) rows.Add(Box.Text.Substring(r[0], r[1] - r[0]));
+            rows = change(rows);
+            Box.Select(s, e - s);
+            Writable(() => Box.SelectedText = rows.Count == 0 ? "" : string.Join("\n", rows) + "\n");
+            t.BoxStart = s;
+            t.RowCount = rows.Count;
+            if (rows.Count == 0) Tables.Items.Remove(t);
+            OnEdited();
+        }
+
+        internal bool TableAddRows(Table t, TableAddPosition position, int count)
+        {
+            int r = CaretRow(t) + (position == TableAddPosition.After ? 1 : 0);
+            RewriteRows(t, rows => { for (int i = 0; i < count; i++) rows.Insert(r, new string('\t', t.Widths.Count - 1)); return rows; });
+            return true;
+        }
+
+        internal bool TableRemoveRows(Table t)
+        {
+            var all = TableRows(t);
+            int first = 0, last = all.Count - 1;
+            if (Box.SelectionLength == 0) { first = last = CaretRow(t); }
+            else
+            {
+                int a = Box.SelectionStart, b = a + Box.SelectionLength;
+                first = all.FindIndex(x => a <= x[1]); last = all.FindLastIndex(x => b > x[0]);
+                if (first < 0) first = 0; if (last < first) last = first;
+            }
+            RewriteRows(t, rows => { rows.RemoveRange(first, last - first + 1); return rows; });
+            return true;
+        }
+
+        internal bool TableAddColumn(Table t, TableAddPosition position)
+        {
+            int c = CaretColumn(t) + (position == TableAddPosition.After ? 1 : 0);
+            t.Widths.Insert(Math.Min(c, t.Widths.Count), t.Widths.Count > 0 ? t.Widths[Math.Min(c, t.Widths.Count - 1)] : 1500);
+            RewriteRows(t, rows => rows.ConvertAll(row => { var cells = new List<string>(row.Split('\t')); cells.Insert(Math.Min(c, cells.Count), ""); return string.Join("\t", cells); }));
+            return true;
+        }
+
+        internal bool TableRemoveColumn(Table t)
+        {
+            int c = CaretColumn(t);
+            if (t.Widths.Count <= 1) { RewriteRows(t, rows => new List<string>()); return true; }
+            t.Widths.RemoveAt(Math.Min(c, t.Widths.Count - 1));
+            RewriteRows(t, rows => rows.ConvertAll(row => { var cells = new List<string>(row.Split('\t')); if (c < cells.Count) cells.RemoveAt(c); return string.Join("\t", cells); }));
+            return true;
+        }
+
+        /// <summary>The line holding a text position; bounds in twips.</summary>
+        internal Line LineAt(int position)
+        {
+            string s = Box.Text;
+            int p = ToBox(position);
+            int a = p > 0 ? s.LastIndexOf('\n', Math.Min(p, s.Length) - 1) + 1 : 0;
+            int b = s.IndexOf('\n', Math.Min(p, s.Length)); if (b < 0) b = s.Length;
+            string line = s.Substring(a, b - a);
+            int tab = line.IndexOf('\t');
+            Size size;
+            using (Graphics g = CreateGraphics()) size = TextRenderer.MeasureText(g, line.Substring(0, tab < 0 ? line.Length : tab), Box.Font);
+            Point at = Point.Empty;
+            try { at = Box.GetPositionFromCharIndex(a); } catch (Exception) { }
+            return new Line(new Rectangle(at.X * 15, at.Y * 15, size.Width * 15, size.Height * 15));
+        }
+#endregion
+
+#region Load and Save
+        /// <summary>Loads a document from a string (RTF or plain text).</summary>
+        public void Load(string text, StringStreamType type, LoadSettings settings)
+        {
+            if (type == StringStreamType.PlainText) { LoadPlain(text); return; }
+            RtfIO.Load(this, text ?? "", settings ?? new LoadSettings());
+        }
+
+        public void Load(string text, StringStreamType type) { Load(text, type, null); }
+
+        /// <summary>Loads a file: RTF, MS Word (an RTF file), HTML or plain text.</summary>
+        public void Load(string path, StreamType type, LoadSettings settings)
+        {
+            settings = settings ?? new LoadSettings();
+            byte[] data = File.ReadAllBytes(RtfIO.FilePath(path));
+            switch (type)
+            {
+                case StreamType.RichTextFormat:
+                case StreamType.MSWord:
+                    string rtf = Encoding.GetEncoding(1252).GetString(data);
+                    if (!rtf.TrimStart().StartsWith("{\\rtf", StringComparison.Ordinal)) throw new NotSupportedException("Only RTF content can be read: " + path);
+                    RtfIO.Load(this, rtf, settings);
+                    break;
+                case StreamType.HTMLFormat:
+                    RtfIO.Load(this, HtmlIO.ToRtf(RtfIO.DecodeText(data)), settings);
+                    break;
+                case StreamType.PlainText:
+                    LoadPlain(RtfIO.DecodeText(data));
+                    settings.PageMargins = m_PageMargins.Copy(); settings.PageSize = m_PageSize;
+                    break;
+                default:
+                    throw new NotSupportedException("Unknown file format: " + path);
+            }
+        }
+
+        private void LoadPlain(string text)
+        {
+            HeadersAndFooters.Items.Clear();
+            Text = text;
+            m_sLoadedRtf = null;
+        }
+
+        /// <summary>Saves the document into a string (RTF or plain text).</summary>
+        public void Save(ref string text, StringStreamType type, SaveSettings settings)
+        {
+            if (type == StringStreamType.PlainText) { text = Text; return; }
+            text = RtfIO.Save(this, settings ?? new SaveSettings(), false);
+        }
+
+        /// <summary>Saves the document as a file: RTF, MS Word (as RTF), HTML, plain text or PDF.</summary>
+        public void Save(string path, StreamType type, SaveSettings settings)
+        {
+            settings = settings ?? new SaveSettings();
+            path = RtfIO.FilePath(path);
+            switch (type)
+            {
+                case StreamType.RichTextFormat:
+                case StreamType.MSWord:
+                    File.WriteAllBytes(path, Encoding.GetEncoding(1252).GetBytes(RtfIO.Save(this, settings, true)));
+                    break;
+                case StreamType.HTMLFormat:
+                    File.WriteAllText(path, HtmlIO.FromRtf(RtfIO.Save(this, settings, true), Path.GetFileNameWithoutExtension(path)), new UTF8Encoding(false));
+                    break;
+                case StreamType.PlainText:
+                    File.WriteAllText(path, Text, new UTF8Encoding(true));
+                    break;
+                case StreamType.AdobePDF:
+                    File.WriteAllBytes(path, PdfIO.Write(this, settings));
+                    break;
+                default:
+                    throw new NotSupportedException("Unknown file format: " + path);
+            }
+        }
+
+        internal void SetPageSettings(PageMargins margins, Size size) { m_PageMargins = margins.Copy(); m_PageSize = size; }
+
+        internal void SetBoxText(string rtf)
+        {
+            m_iSuppress++;
+            try { Writable(() => Box.Rtf = rtf); m_sLastBoxText = Box.Text; }
+            finally { m_iSuppress--; }
+        }
+
+        internal void SuppressedEdit(Action action)
+        {
+            m_iSuppress++;
+            try { Writable(action); m_sLastBoxText = Box.Text; }
+            finally { m_iSuppress--; }
+        }
+
+        /// <summary>Runs a change of the program on the text, also in the read-only edit modes.</summary>
+        internal void Writable(Action action)
+        {
+            bool readOnly = Box.ReadOnly;
+            Box.ReadOnly = false;
+            try { action(); }
+            finally { Box.ReadOnly = readOnly; }
+        }
+
+        internal void ClearFontNames() { m_FontNames.Clear(); }
+#endregion
+
+#region Dialogs and printing
+        public DialogResult FontDialog()
+        {
+            using (var d = new System.Windows.Forms.FontDialog { ShowColor = true, Font = Box.SelectionFont ?? Box.Font, Color = Box.SelectionColor })
+            {
+                DialogResult r = d.ShowDialog(this);
+                if (r == DialogResult.OK)
+                {
+                    Font chosen = d.Font;
+                    ApplyFont(f => chosen);
+                    Box.SelectionColor = d.Color;
+                }
+                return r;
+            }
+        }
+
+        public DialogResult FormattingStylesDialog() { return Dialogs.Styles(this); }
+
+        public DialogResult TableFormatDialog()
+        {
+            Table t = TableAtCaret();
+            if (t == null) return DialogResult.Cancel;
+            var format = new Dialogs.TableFormat { ColumnWidths = t.Widths.ToArray() };
+            DialogResult r = Dialogs.Properties(this, "Table", format);
+            if (r == DialogResult.OK && format.ColumnWidths != null && format.ColumnWidths.Length == t.Widths.Count) { t.Widths = new List<int>(format.ColumnWidths); OnEdited(); }
+            return r;
+        }
+
+        public DialogResult TextFrameAttributesDialog()
+        {
+            if (TextFrames.Items.Count == 0) return DialogResult.Cancel;
+            DialogResult r = Dialogs.Properties(this, "Text frame", TextFrames.Items[TextFrames.Items.Count - 1]);
+            if (r == DialogResult.OK) OnEdited();
+            return r;
+        }
+
+        /// <summary>Shows the attributes of the image at the caret (or the last image).</summary>
+        public DialogResult ImageAttributesDialog()
+        {
+            if (Images.Items.Count == 0) return DialogResult.Cancel;
+            int p = Box.SelectionStart;
+            Image img = Images.Items.Find(i => i.BoxPos == p || i.BoxPos == p + 1) ?? Images.Items[Images.Items.Count - 1];
+            DialogResult r = Dialogs.Properties(this, "Image", img);
+            if (r == DialogResult.OK) OnEdited();
+            return r;
+        }
+
+        /// <summary>Prints on the default printer; does nothing when there is none.</summary>
+        public void Print(string docName) { Printing.Print(this, docName, false); }
+
+        public void PrintPreview(string docName) { Printing.Print(this, docName, true); }
+#endregion
+    }
+}
