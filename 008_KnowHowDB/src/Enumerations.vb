@@ -8,7 +8,6 @@
 ''' </summary>
 Public Enum DatabaseTyp
     Access = clsMain.DBTypes.ACCESS
-    SqlServer = clsMain.DBTypes.SQLSERVER
 End Enum
 
 Public Enum DBTypeList
@@ -36,16 +35,14 @@ End Namespace
 
 #Region "Licence and edition"
 ''' <summary>
-''' Licence names; only the full licence (LI_TYPE_FUL) lifts the demo limits.
+''' The demo licence (no licence key); only LI_TYPE_FUL lifts the demo limits.
 ''' </summary>
 Public Enum LicenseType
     Demo = clsMain.LI_TYPE_DEM
-    Full = clsMain.LI_TYPE_FUL
 End Enum
 
 Public Enum LicenceType
     DEMO_VERSION = clsMain.LI_TYPE_DEM
-    FULL_VERSION = clsMain.LI_TYPE_FUL
 End Enum
 
 ''' <summary>

@@ -136,7 +136,7 @@ namespace Microsoft.Office.Interop.Outlook
             sb.Append("To: ").Append(Word(m.To)).Append("\r\n");
             if (m.CC.Length > 0) sb.Append("Cc: ").Append(Word(m.CC)).Append("\r\n");
             sb.Append("Subject: ").Append(Word(m.Subject)).Append("\r\n");
-            sb.Append("MIME-Version: 1.0\r\n");
+            sb.Append("MIME-Version: 1.0\r\nX-Unsent: 1\r\n");
             string text = "Content-Type: text/plain; charset=utf-8\r\nContent-Transfer-Encoding: base64\r\n\r\n" + B64(Encoding.UTF8.GetBytes(m.Body ?? ""));
             if (m.Attachments.Count == 0) { sb.Append(text); return Encoding.ASCII.GetBytes(sb.ToString()); }
             string boundary = "----=_Part_" + Guid.NewGuid().ToString("N");

@@ -147,11 +147,11 @@ namespace TXTextControl
                         if (plainInst.StartsWith("HYPERLINK"))
                         {
                             html.Append("<a href=\"" + Enc(local ? "#" + arg : arg) + "\">");
-                            html.Append(Enc(rs >= 0 ? RtfIO.Plain(rtf, rs + 8, RtfIO.GroupEnd(rtf, rtf.LastIndexOf('{', rs)), null) : arg));
+                            html.Append(Enc(rs >= 0 ? RtfIO.Plain(rtf, rtf[rs + 8] == ' ' ? rs + 9 : rs + 8, RtfIO.GroupEnd(rtf, rtf.LastIndexOf('{', rs)), null) : arg));
                             html.Append("</a>");
                             i = end + 1; continue;
                         }
-                        if (rs >= 0) buffer.Append(RtfIO.Plain(rtf, rs + 8, RtfIO.GroupEnd(rtf, rtf.LastIndexOf('{', rs)), null));
+                        if (rs >= 0) buffer.Append(RtfIO.Plain(rtf, rtf[rs + 8] == ' ' ? rs + 9 : rs + 8, RtfIO.GroupEnd(rtf, rtf.LastIndexOf('{', rs)), null));
                         i = end + 1; continue;
                     }
                     if (d == "pict")

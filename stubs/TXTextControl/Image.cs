@@ -10,9 +10,6 @@ namespace TXTextControl
     {
         public Image() { }
 
-        /// <summary>System.Drawing's loader, for files that import this namespace and mean the drawing type.</summary>
-        public static System.Drawing.Image FromFile(string filename) { return System.Drawing.Image.FromFile(filename); }
-
         /// <summary>Path of the picture's source file.</summary>
         public string FileName { get; set; } = "";
         /// <summary>Name of the file written beside the document on save (in SaveSettings.ImageSavePath).</summary>

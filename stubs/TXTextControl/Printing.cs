@@ -10,6 +10,36 @@ namespace TXTextControl
 {
     internal static class Printing
     {
+        /// <summary>A window showing the pages as pictures (used when no printer is installed).</summary>
+        private static void Preview(TextControl tc, string docName)
+        {
+            Font font = tc.Box.Font;
+            var panel = new FlowLayoutPanel { Dock = DockStyle.Fill, AutoScroll = true, BackColor = SystemColors.AppWorkspace };
+            var bitmaps = new List<Bitmap>();
+            int w = (int)(tc.PageSize.Width * 0.96), h = (int)(tc.PageSize.Height * 0.96);
+            List<List<string>> pages;
+            using (var probe = new Bitmap(1, 1)) using (Graphics g = Graphics.FromImage(probe))
+                pages = Paginate(tc, t => g.MeasureString(t, font).Width * 100f / g.DpiX, font.GetHeight(g) * 100f / g.DpiY);
+            foreach (List<string> page in pages)
+            {
+                var bmp = new Bitmap(w, h);
+                using (Graphics g = Graphics.FromImage(bmp))
+                {
+                    g.Clear(Color.White);
+                    float y = (float)tc.PageMargins.Top * 0.96f;
+                    foreach (string line in page) { g.DrawString(line, font, Brushes.Black, (float)tc.PageMargins.Left * 0.96f, y); y += font.GetHeight(g); }
+                }
+                bitmaps.Add(bmp);
+                panel.Controls.Add(new PictureBox { Image = bmp, Size = bmp.Size, Margin = new Padding(10) });
+            }
+            using (var f = new Form { Text = docName, Width = w + 60, Height = 700, StartPosition = FormStartPosition.CenterParent, ShowInTaskbar = false })
+            {
+                f.Controls.Add(panel);
+                f.ShowDialog(tc.FindForm());
+            }
+            foreach (Bitmap b in bitmaps) b.Dispose();
+        }
+
         /// <summary>Lines of the text wrapped to the page width, split into pages (sizes in 1/100 inch).</summary>
         internal static List<List<string>> Paginate(TextControl tc, Func<string, float> width, float lineHeight = 0)
         {
@@ -18,11 +48,7 @@ namespace TXTextControl
             {
                 using (var bmp = new Bitmap(1, 1))
                 using (Graphics g = Graphics.FromImage(bmp))
-                {
-                    g.PageUnit = GraphicsUnit.Display;
-                    var widths = new Dictionary<string, float>();
-                    return Paginate(tc, s => g.MeasureString(s, font).Width, font.GetHeight(100));
-                }
+                    return Paginate(tc, s => g.MeasureString(s, font).Width * 100f / g.DpiX, font.GetHeight(g) * 100f / g.DpiY);
             }
             float usable = Math.Max(50, (float)(tc.PageSize.Width - tc.PageMargins.Left - tc.PageMargins.Right));
             int perPage = Math.Max(1, (int)((tc.PageSize.Height - tc.PageMargins.Top - tc.PageMargins.Bottom) / Math.Max(1, lineHeight)));
@@ -53,7 +79,12 @@ namespace TXTextControl
         {
             try
             {
-                if (!preview && PrinterSettings.InstalledPrinters.Count == 0) return;
+                if (PrinterSettings.InstalledPrinters.Count == 0)
+                {
+                    // Mono's print preview needs a printer; without one the pages are drawn here.
+                    if (preview) Preview(tc, docName);
+                    return;
+                }
                 using (var doc = new PrintDocument { DocumentName = docName ?? "" })
                 {
                     doc.DefaultPageSettings.PaperSize = new PaperSize("Document", tc.PageSize.Width, tc.PageSize.Height);
@@ -65,9 +96,10 @@ namespace TXTextControl
                     {
                         Font font = tc.Box.Font;
                         Graphics g = e.Graphics;
-                        if (pages == null) pages = Paginate(tc, t => g.MeasureString(t, font).Width, font.GetHeight(g) * 100f / g.DpiY);
+                        // The printer's page unit (Display) is 1/100 inch, as the page settings.
+                        if (pages == null) pages = Paginate(tc, t => g.MeasureString(t, font).Width, font.GetHeight(g));
                         float y = e.MarginBounds.Top;
-                        foreach (string line in pages[page]) { g.DrawString(line, font, Brushes.Black, e.MarginBounds.Left, y); y += font.GetHeight(g) * 100f / g.DpiY; }
+                        foreach (string line in pages[page]) { g.DrawString(line, font, Brushes.Black, e.MarginBounds.Left, y); y += font.GetHeight(g); }
                         page++;
                         e.HasMorePages = page < pages.Count;
                     };

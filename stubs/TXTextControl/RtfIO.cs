@@ -112,7 +112,7 @@ namespace TXTextControl
                             int ke = GroupEnd(s, k);
                             string kd = Destination(s, k);
                             if (kd == "fldinst") inst = Plain(s, s.IndexOf("fldinst", k, StringComparison.Ordinal) + 7, ke, null);
-                            else if (kd == "fldrslt") { rs = s.IndexOf("fldrslt", k, StringComparison.Ordinal) + 7; re = ke; }
+                            else if (kd == "fldrslt") { rs = s.IndexOf("fldrslt", k, StringComparison.Ordinal) + 7; if (rs < s.Length && s[rs] == ' ') rs++; re = ke; }
                             k = ke;
                         }
                         if (rs >= 0) result = Plain(s, rs, re, null);
@@ -171,6 +171,15 @@ namespace TXTextControl
             return parts.Length > 1 ? parts[parts.Length - 1] : "";
         }
 
+        /// <summary>Name of a style sheet entry such as {\s1\b\fs28 Heading 1;}.</summary>
+        private static string StyleName(string entry)
+        {
+            string inner = entry.Substring(1, entry.Length - 2);
+            inner = Regex.Replace(inner, @"\{\\\*[^{}]*\}", "");
+            inner = Regex.Replace(inner, @"^\s*\\\*", "");
+            return Plain("{" + inner + "}", 0, inner.Length + 2, null).Trim().TrimEnd(';').Trim();
+        }
+
         private class Pending { public object Item; public bool End; }
 
         internal static void Load(TextControl tc, string rtf, LoadSettings settings)
@@ -216,7 +225,7 @@ namespace TXTextControl
                                 if (s[k] != '{') continue;
                                 int ke = GroupEnd(s, k);
                                 string entry = s.Substring(k, ke + 1 - k);
-                                string name = Plain(s, k, ke + 1, null).Trim().TrimEnd(';').Trim();
+                                string name = StyleName(entry);
                                 if (name.Length > 0)
                                 {
                                     if (Regex.IsMatch(entry, @"\\cs\d")) inlineStyles.Add(new InlineStyle(name) { RtfEntry = entry });
@@ -241,7 +250,7 @@ namespace TXTextControl
                                     int ke = GroupEnd(s, k);
                                     string kd = Destination(s, k);
                                     if (kd == "fldinst") inst = Plain(s, s.IndexOf("fldinst", k, StringComparison.Ordinal) + 7, ke, null).Trim();
-                                    else if (kd == "fldrslt") { rs = s.IndexOf("fldrslt", k, StringComparison.Ordinal) + 7; re = ke; }
+                                    else if (kd == "fldrslt") { rs = s.IndexOf("fldrslt", k, StringComparison.Ordinal) + 7; if (rs < s.Length && s[rs] == ' ') rs++; re = ke; }
                                     k = ke;
                                 }
                                 string kind = inst.Split(' ')[0].ToUpperInvariant();
@@ -666,9 +675,8 @@ namespace TXTextControl
                     tc.Box.Select(Math.Min(positions[k], tc.Box.TextLength), 0);
                     tc.Box.SelectedText = Mark + (tokens.Count - 1).ToString("D5") + "M";
                 }
-                rtf = tc.Box.Rtf;
-                string text = tc.Box.Text;
-                var ms = s_MarkRx.Matches(text);
+                rtf = WideChars(tc.Box.Rtf, tc.Box.Text);
+                var ms = s_MarkRx.Matches(tc.Box.Text);
                 for (int k = ms.Count - 1; k >= 0; k--) { tc.Box.Select(ms[k].Index, ms[k].Length); tc.Box.SelectedText = ""; }
                 tc.Box.Select(Math.Min(selStart, tc.Box.TextLength), Math.Max(0, Math.Min(selLength, tc.Box.TextLength - selStart)));
             });
@@ -718,6 +726,39 @@ namespace TXTextControl
             return rtf;
         }
 
+        /// <summary>Mono writes a character beyond Latin-1 as \' and its hex code (e.g. \'65E5), which no reader
+        /// understands; these are rewritten as \uN? (the text tells which characters to expect, in order).</summary>
+        private static string WideChars(string rtf, string text)
+        {
+            var wide = new List<char>();
+            foreach (char c in text) if (c > 255) wide.Add(c);
+            if (wide.Count == 0) return rtf;
+            var sb = new StringBuilder();
+            int n = 0;
+            for (int i = 0; i < rtf.Length; i++)
+            {
+                if (rtf[i] == '\\' && i + 1 < rtf.Length)
+                {
+                    if (rtf[i + 1] == '\'' && n < wide.Count)
+                    {
+                        string hex = ((int)wide[n]).ToString("X2");
+                        if (string.Compare(rtf, i + 2, hex, 0, hex.Length, StringComparison.OrdinalIgnoreCase) == 0)
+                        {
+                            sb.Append("\\u").Append((int)(short)wide[n]).Append('?');
+                            i += 1 + hex.Length;
+                            n++;
+                            continue;
+                        }
+                    }
+                    sb.Append(rtf[i]).Append(rtf[i + 1]);
+                    i++;
+                    continue;
+                }
+                sb.Append(rtf[i]);
+            }
+            return sb.ToString();
+        }
+
         private static string StyleSheet(TextControl tc)
         {
             if (tc.ParagraphStyles.Items.Count == 0 && tc.InlineStyles.Items.Count == 0) return "";
@@ -754,7 +795,7 @@ namespace TXTextControl
                 string[] rows = Regex.Split(body, @"\\par(?![a-z])");
                 var sb = new StringBuilder();
                 for (int r = 0; r < rows.Length - 1; r++)
-                    sb.Append(rowDef).Append("\\pard\\intbl ").Append(Regex.Replace(Regex.Replace(rows[r], @"\\pard(?![a-z])", ""), @"\\tab(?![a-z])", "\\cell ")).Append("\\cell\\row\n");
+                    sb.Append(rowDef).Append("\\pard\\intbl ").Append(Regex.Replace(Regex.Replace(rows[r], @"\\pard(?![a-z])", ""), @"\\tab(?![a-z])|\t", "\\cell ")).Append("\\cell\\row\n");
                 sb.Append("\\pard ").Append(rows[rows.Length - 1]);
                 rtf = rtf.Substring(0, a) + sb + rtf.Substring(b + te.Length);
             }

@@ -72,11 +72,21 @@ namespace TXTextControl
             set { m_Owner.ApplyStyle(value); }
         }
 
-        public ListFormat ListFormat { get { return new ListFormat(); } }
+        /// <summary>Type 0 = no list, otherwise a bulleted list.</summary>
+        public ListFormat ListFormat { get { return new ListFormat { Type = Box.SelectionBullet ? 1 : 0 }; } }
 
+        /// <summary>Alignment: 0 left, 1 right, 2 centre, 3 justified (shown left); indents in twips.</summary>
         public ParagraphFormat ParagraphFormat
         {
             get { return new ParagraphFormat { Alignment = (int)Box.SelectionAlignment, LeftIndent = Box.SelectionIndent * 15, RightIndent = Box.SelectionRightIndent * 15 }; }
+            set
+            {
+                if (value == null) return;
+                Box.SelectionAlignment = value.Alignment >= 0 && value.Alignment <= 2 ? (System.Windows.Forms.HorizontalAlignment)value.Alignment : System.Windows.Forms.HorizontalAlignment.Left;
+                Box.SelectionIndent = value.LeftIndent / 15;
+                Box.SelectionRightIndent = value.RightIndent / 15;
+                m_Owner.OnEdited();
+            }
         }
 
         private bool Style(FontStyle s) { Font f = Box.SelectionFont; return f != null && (f.Style & s) != 0; }

@@ -36,6 +36,20 @@ namespace TXTextControl
             Controls.Add(Box);
             Box.TextChanged += Box_TextChanged;
             Box.MouseUp += Box_MouseUp;
+            // The control's own events report what happens in the text.
+            Box.KeyDown += (s, e) => OnKeyDown(e);
+            Box.KeyUp += (s, e) => OnKeyUp(e);
+            Box.KeyPress += (s, e) => OnKeyPress(e);
+            Box.MouseDown += (s, e) => OnMouseDown(e);
+            Box.MouseMove += (s, e) => OnMouseMove(e);
+            Box.MouseUp += (s, e) => OnMouseUp(e);
+            Box.MouseClick += (s, e) => OnMouseClick(e);
+            Box.MouseDoubleClick += (s, e) => OnMouseDoubleClick(e);
+            Box.GotFocus += (s, e) => OnGotFocus(e);
+            Box.LostFocus += (s, e) => OnLostFocus(e);
+            Box.DragEnter += (s, e) => OnDragEnter(e);
+            Box.DragOver += (s, e) => OnDragOver(e);
+            Box.DragDrop += (s, e) => OnDragDrop(e);
             m_Selection = new Selection(this);
             Images = new ImageCollection(this);
             Tables = new TableCollection(this);
@@ -127,6 +141,8 @@ namespace TXTextControl
 #endregion
 
 #region Events
+        /// <summary>Raised when the text was changed by typing or by the program (not by Load).</summary>
+        public event EventHandler Changed;
         public event HeaderFooterEventHandler HeaderFooterActivated;
         public event ImageEventHandler ImageRightClicked;
         public event TextFrameEventHandler TextFrameRightClicked;
@@ -162,8 +178,17 @@ namespace TXTextControl
 #region Control
         protected override void OnBackColorChanged(EventArgs e) { base.OnBackColorChanged(e); Box.BackColor = BackColor; }
         protected override void OnCursorChanged(EventArgs e) { base.OnCursorChanged(e); Box.Cursor = Cursor; }
-        protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); Box.Font = Font; }
-        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); Box.Focus(); }
+        protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); Box.Font = Font; RememberFontName(Font.OriginalFontName ?? Font.Name); }
+        protected override void OnGotFocus(EventArgs e) { if (!Box.Focused) Box.Focus(); base.OnGotFocus(e); }
+
+        public override bool AllowDrop { get { return base.AllowDrop; } set { base.AllowDrop = value; Box.AllowDrop = value; } }
+
+        public void Copy() { Box.Copy(); }
+        public void Cut() { if (m_EditMode == EditMode.Edit) Box.Cut(); }
+        public void Paste() { if (m_EditMode == EditMode.Edit) Box.Paste(); }
+        public void Undo() { if (m_EditMode == EditMode.Edit && Box.CanUndo) Box.Undo(); }
+        public void Redo() { if (m_EditMode == EditMode.Edit && Box.CanRedo) Box.Redo(); }
+        public void SelectAll() { Box.SelectAll(); }
 #endregion
 
 #region Positions
@@ -237,15 +262,18 @@ namespace TXTextControl
             if (removed == 0 && inserted == 0) return;
             ShiftAnchors(p, removed, inserted);
             OnEdited();
+            Changed?.Invoke(this, EventArgs.Empty);
         }
 
-        private void ShiftAnchors(int at, int removed, int inserted)
+        /// <summary>Moves the anchors after a change at box position at; a field does not grow by text inserted at its edges.</summary>
+        private void ShiftAnchors(int at, int removed, int inserted, TextField except = null)
         {
             foreach (TextField f in new List<TextField>(AllFields()))
             {
+                if (f == except) continue;
                 bool gone = removed > 0 && f.BoxStart >= at && f.BoxEnd <= at + removed;
                 f.BoxStart = Shift(f.BoxStart, at, removed, inserted);
-                f.BoxEnd = Math.Max(f.BoxStart, Shift(f.BoxEnd, at, removed, inserted));
+                f.BoxEnd = removed == 0 && f.BoxEnd == at ? f.BoxEnd : Math.Max(f.BoxStart, Shift(f.BoxEnd, at, removed, inserted));
                 if (gone)
                 {
                     HypertextLinks.Items.Remove(f as HypertextLink); DocumentLinks.Items.Remove(f as DocumentLink);
@@ -285,8 +313,8 @@ namespace TXTextControl
         {
             string text = Norm(field.Text);
             int at = Box.SelectionStart;
-            Box.Select(at, 0);
-            Writable(() => Box.SelectedText = text);
+            SuppressedEdit(() => { Box.Select(at, 0); Box.SelectedText = text; });
+            ShiftAnchors(at, 0, text.Length, field);
             field.Owner = this;
             field.BoxStart = at;
             field.BoxEnd = at + text.Length;
@@ -297,9 +325,11 @@ namespace TXTextControl
         {
             text = Norm(text);
             int selStart = Box.SelectionStart, selLength = Box.SelectionLength;
-            Box.Select(field.BoxStart, field.BoxEnd - field.BoxStart);
-            Writable(() => Box.SelectedText = text);
-            field.BoxEnd = field.BoxStart + text.Length;
+            int at = field.BoxStart, removed = field.BoxEnd - field.BoxStart;
+            SuppressedEdit(() => { Box.Select(at, removed); Box.SelectedText = text; });
+            ShiftAnchors(at, removed, text.Length, field);
+            field.BoxStart = at;
+            field.BoxEnd = at + text.Length;
             Box.Select(Math.Min(selStart, Box.TextLength), 0);
             if (selLength > 0) Box.SelectionLength = Math.Min(selLength, Box.TextLength - Box.SelectionStart);
             OnEdited();
@@ -649,6 +679,22 @@ namespace TXTextControl
         }
 
         public DialogResult FormattingStylesDialog() { return Dialogs.Styles(this); }
+
+        public DialogResult ParagraphFormatDialog()
+        {
+            ParagraphFormat format = Selection.ParagraphFormat;
+            DialogResult r = Dialogs.Properties(this, "Paragraph", format);
+            if (r == DialogResult.OK) Selection.ParagraphFormat = format;
+            return r;
+        }
+
+        public DialogResult ListFormatDialog()
+        {
+            ListFormat format = Selection.ListFormat;
+            DialogResult r = Dialogs.Properties(this, "List", format);
+            if (r == DialogResult.OK) { Box.SelectionBullet = format.Type != 0; OnEdited(); }
+            return r;
+        }
 
         public DialogResult TableFormatDialog()
         {

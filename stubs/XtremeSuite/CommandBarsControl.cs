@@ -36,6 +36,17 @@ namespace XtremeSuite
             m_oUpdateTimer.Dispose();
         }
 
+        /// <summary>An optional numeric argument; -1 when omitted or not a number.</summary>
+        internal static int ToNumber(object oValue)
+        {
+            int iValue;
+            if (oValue == null || oValue is System.Reflection.Missing || !int.TryParse(Convert.ToString(oValue, System.Globalization.CultureInfo.InvariantCulture), out iValue))
+            {
+                return -1;
+            }
+            return iValue;
+        }
+
         #region Events
         internal void FireExecute(CommandBarControl oControl)
         {
@@ -388,9 +399,9 @@ namespace XtremeSuite
                 return;
             }
             Point ptAt = Cursor.Position;
-            if (x is int && y is int)
+            if (CommandBarsControl.ToNumber(x) >= 0 && CommandBarsControl.ToNumber(y) >= 0)
             {
-                ptAt = new Point((int)x, (int)y);
+                ptAt = new Point(CommandBarsControl.ToNumber(x), CommandBarsControl.ToNumber(y));
             }
             oDropDown.Show(ptAt);
         }
@@ -454,9 +465,10 @@ namespace XtremeSuite
                     break;
             }
             int iBefore = List.Count;
-            if (Before is int && (int)Before >= 1 && (int)Before <= List.Count)
+            int iAt = CommandBarsControl.ToNumber(Before);
+            if (iAt >= 1 && iAt <= List.Count)
             {
-                iBefore = (int)Before - 1;
+                iBefore = iAt - 1;
             }
             int iStripIndex = iBefore < List.Count ? List[iBefore].FirstStripIndex : m_oBar.Strip.Items.Count;
             List.Insert(iBefore, oControl);
@@ -593,7 +605,7 @@ namespace XtremeSuite
             }
         }
 
-        public string DescriptionText { get; set; }
+        public string DescriptionText { get; set; } = "";
 
         public string ToolTipText
         {
@@ -725,9 +737,10 @@ namespace XtremeSuite
 
         public void AddItem(string Text, object Index = null)
         {
-            if (Index is int && (int)Index >= 1 && (int)Index <= Combo.Items.Count)
+            int iIndex = CommandBarsControl.ToNumber(Index);
+            if (iIndex >= 1 && iIndex <= Combo.Items.Count)
             {
-                Combo.Items.Insert((int)Index - 1, Text);
+                Combo.Items.Insert(iIndex - 1, Text);
             }
             else
             {

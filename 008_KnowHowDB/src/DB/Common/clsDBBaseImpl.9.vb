@@ -142,6 +142,9 @@ Partial Public MustInherit Class clsDBBaseImpl
                 End If
             Next
 
+            ' The word groups are bracketed as a whole, so an "or" between them cannot bypass
+            ' the filters below.
+            If sSearchCriteria <> "" Then sSearchCriteria = " ( " & sSearchCriteria & " ) "
             ' Record type 'c' is excluded only when SearchOnlyInRecords is set.
             If KnowHowSearchForItem.SearchOnlyInRecords = True Then
                 If sSearchCriteria = "" Then

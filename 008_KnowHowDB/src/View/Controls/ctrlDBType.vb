@@ -1,4 +1,3 @@
-Imports KnowHowDB.View.Controls.IDBType
 
 Namespace View.Controls
 ''' <summary>

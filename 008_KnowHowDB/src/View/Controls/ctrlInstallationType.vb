@@ -1,4 +1,3 @@
-Imports KnowHowDB.View.Controls.IInstallationType
 
 Namespace View.Controls
 ''' <summary>
@@ -7,6 +6,13 @@ Namespace View.Controls
 ''' </summary>
 Public Class ctrlInstallationType
     Implements IInstallationType
+
+    ' Values of InstallationType (clsMain.InstallationTypes): a new install is the administrator
+    ' install, an update the user install.
+    Public Enum InstallationType
+        NEW_INSTALL = clsMain.InstallationTypes.ADMINISTRATOR
+        UPDATE_INSTALL = clsMain.InstallationTypes.USER
+    End Enum
 
     Private m_ILogError                     As ch.daltador.utils.Log.Error.ILogError
     Private m_ILanguages                    As ch.daltador.utils.Xml.Languages.ILanguages
@@ -79,11 +85,11 @@ Public Class ctrlInstallationType
         Try
 
             If (optInstallAdministrator.Checked) Then
-                Me.InstallationType = 1
+                Me.iInstallationType = 1
             End If
 
             If (optInstallUser.Checked) Then
-                Me.InstallationType = 2
+                Me.iInstallationType = 2
             End If
 
             RaiseEvent ev_ValuesUpdated(sender, e)
@@ -120,7 +126,7 @@ Public Class ctrlInstallationType
     End Sub
 
    
-    Public Property InstallationType() As Integer Implements IInstallationType.InstallationType
+    Public Property iInstallationType() As Integer Implements IInstallationType.InstallationType
         Get
             Return m_iInstallationType
         End Get

@@ -6,6 +6,12 @@ Namespace View.Controls
 Public Class ctrlVersionType
     Implements IVersionType
 
+    ' Values of VersionType (clsMain.VersionTypes).
+    Public Enum VersionType
+        MULTI_USER = clsMain.VersionTypes.MULTIUSER
+        SINGLE_USER = clsMain.VersionTypes.SINGLEUSER
+    End Enum
+
     'Logging
     Private m_ILogError As ILogError
 
@@ -55,7 +61,7 @@ Public Class ctrlVersionType
     Private Sub ctrlVersionType_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' 2 matches the single-user button, which the designer checks by default.
-            VersionType = 2
+            Me.iVersionType = 2
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "ctrlVersionType_Load", "", True, m_ILogError, ex)
         End Try
@@ -84,10 +90,10 @@ Public Class ctrlVersionType
         Try
             ' 1 means multi-user, 2 means single-user.
             If optMultiUserVersion.Checked = True Then
-                VersionType = 1
+                Me.iVersionType = 1
             End If
             If optSingleUserVersion.Checked = True Then
-                VersionType = 2
+                Me.iVersionType = 2
             End If
             RaiseEvent ev_ValuesUpdated(sender, e)
         Catch ex As Exception
@@ -125,7 +131,7 @@ Public Class ctrlVersionType
 #End Region
 
 #Region "Kapselung"
-    Public Property VersionType() As Integer Implements IVersionType.VersionType
+    Public Property iVersionType() As Integer Implements IVersionType.VersionType
         Get
             Return m_iVersionType
         End Get

@@ -98,8 +98,8 @@ Public Class frmListView : Implements I_frmListView
         m_IDBData = IDBData
         m_IfrmMain = IfrmMain
 
-        If (Not ApplicationIcon Is Nothing) Then
-            Me.Icon = ApplicationIcon
+        If (Not clsMain.ApplicationIcon Is Nothing) Then
+            Me.Icon = clsMain.ApplicationIcon
         End If
 
         ' SetColumnOrder uses lstListView.Handle, which creates the list's window handle here,
@@ -194,10 +194,10 @@ Public Class frmListView : Implements I_frmListView
                 End If
 
                 'Gewisse Resultate bei der Demoversion verstecken
-                If LType = LicenceType.DEMO_VERSION And VType <> VersionType.FULL_VERSION Then
+                If clsMain.LType = LicenceType.DEMO_VERSION And clsMain.VType <> VersionType.FULL_VERSION Then
                     If lstListView.Items.Count > 30 Then
                         Dim li As Integer = 0
-                        For Each lstViewItem As ListViewItem In lstListView.Items
+                        For Each lstViewItem As ListViewItem In New ArrayList(lstListView.Items)
                             If li >= 30 Then
                                 lstViewItem.Remove()
                             End If
@@ -268,7 +268,7 @@ Public Class frmListView : Implements I_frmListView
     Public Function GetSelectedRecordID() As Guid Implements I_frmListView.GetSelectedRecordID
         Try
             If lstListView.SelectedItems.Count = 1 Then
-                GetSelectedRecordID = StringToGuid(lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text)
+                GetSelectedRecordID = clsMain.StringToGuid(lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text)
             Else
                 Return Nothing
             End If
@@ -323,7 +323,7 @@ Public Class frmListView : Implements I_frmListView
             For Each lvwItem In lstListView.SelectedItems
                 modKnowHowItemShort = New modKnowHowItemShort
                 With modKnowHowItemShort
-                    .RecordID = StringToGuid(lvwItem.SubItems(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text)
+                    .RecordID = clsMain.StringToGuid(lvwItem.SubItems(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text)
                     .RecordType = lvwItem.SubItems(col_LISTVIEW_COLUMN_INDEX_RECORDTYPE).Text
                     .Title = lvwItem.SubItems(col_LISTVIEW_COLUMN_INDEX_TITLE).Text
                 End With
@@ -395,7 +395,7 @@ Public Class frmListView : Implements I_frmListView
             TS_User_Design_Search_Column_Width += lchUserName.Width & ";"
             TS_User_Design_Search_Column_Width += lchInsertDate.Width & ";"
             TS_User_Design_Search_Column_Width += lchModifiedBy.Width & ";"
-            TS_User_Design_Search_Column_Width += lchModifiedDate.Width
+            TS_User_Design_Search_Column_Width &= lchModifiedDate.Width
 
             m_IDBSystem.LogedInUser.TS_User_Design_Search_Column_Width = TS_User_Design_Search_Column_Width
         Catch ex As Exception
@@ -423,7 +423,7 @@ Public Class frmListView : Implements I_frmListView
         Try
             Dim lvwItem As ListViewItem
             For Each lvwItem In lstListView.SelectedItems
-                GuidList.Add(StringToGuid(lvwItem.SubItems(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text))
+                GuidList.Add(clsMain.StringToGuid(lvwItem.SubItems(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text))
             Next
             Return False
         Catch ex As Exception
@@ -445,7 +445,7 @@ Public Class frmListView : Implements I_frmListView
             Dim lvwItem As ListViewItem
             For Each lvwItem In lstListView.Items
 
-                GuidList.Add(StringToGuid(lvwItem.SubItems(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text))
+                GuidList.Add(clsMain.StringToGuid(lvwItem.SubItems(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text))
 
             Next
             Return True
@@ -653,7 +653,7 @@ Public Class frmListView : Implements I_frmListView
                 ' A left click opens the record only when exactly one row is selected. A right
                 ' click shows the popup when at least one row is selected.
                 If lstListView.SelectedItems.Count = 1 Then
-                    m_IfrmMain.OpenSelectedRecord(StringToGuid(lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text), lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDTYPE).Text, lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_TITLE).Text, True, True, True)
+                    m_IfrmMain.OpenSelectedRecord(clsMain.StringToGuid(lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text), lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDTYPE).Text, lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_TITLE).Text, True, True, True)
                 End If
             End If
             If e.Button = Windows.Forms.MouseButtons.Right Then
@@ -674,7 +674,7 @@ Public Class frmListView : Implements I_frmListView
             If lstListView.SelectedItems.Count = 1 Then
                 Dim lvwItem As ListViewItem = lstListView.SelectedItems(0)
                 m_IfrmTreeView.SelectAfterExpand = False
-                m_IfrmTreeView.ExpandTreeOfRecord(StringToGuid(lvwItem.SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text))
+                m_IfrmTreeView.ExpandTreeOfRecord(clsMain.StringToGuid(lvwItem.SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text))
                 m_IfrmTreeView.SelectAfterExpand = True
             End If
         Catch ex As Exception
@@ -705,7 +705,7 @@ Public Class frmListView : Implements I_frmListView
                 If m_IDBSystem.LogedInUser.TS_User_Option_ShowRecordAfterEnterPressed = False Then
                     'Bei der Option OHNE Enter:
                     If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Down Then
-                        m_IfrmMain.OpenSelectedRecord(StringToGuid(lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text), lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDTYPE).Text, lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_TITLE).Text, True, True, True)
+                        m_IfrmMain.OpenSelectedRecord(clsMain.StringToGuid(lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text), lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDTYPE).Text, lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_TITLE).Text, True, True, True)
 
                     End If
                     If e.KeyCode = Keys.Enter Then
@@ -713,13 +713,13 @@ Public Class frmListView : Implements I_frmListView
                         ' It is set back to True afterwards and also in the catch blocks, so an
                         ' exception never leaves it False.
                         m_IfrmTreeView.SelectAfterExpand = False
-                        m_IfrmTreeView.ExpandTreeOfRecord(StringToGuid(lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text))
+                        m_IfrmTreeView.ExpandTreeOfRecord(clsMain.StringToGuid(lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text))
                         m_IfrmTreeView.SelectAfterExpand = True
                     End If
                 Else
                     'Bei der Option MIT Enter:
                     If e.KeyData = Keys.Enter Then
-                        m_IfrmMain.OpenSelectedRecord(StringToGuid(lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text), lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDTYPE).Text, lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_TITLE).Text, True, True, True)
+                        m_IfrmMain.OpenSelectedRecord(clsMain.StringToGuid(lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDID).Text), lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_RECORDTYPE).Text, lstListView.SelectedItems(0).SubItems.Item(col_LISTVIEW_COLUMN_INDEX_TITLE).Text, True, True, True)
                     End If
                 End If
             End If

@@ -149,7 +149,7 @@ Partial Public Class frmMain
 
                 m_IDBData.GetRecord(m_guidGetRecordIDAfterHighlight, False, False, oKnowHowItem)
                 With oKnowHowItem
-                    SetTextControlText(.Divers, m_IDBSystem.DBInformation.TS_System_ImagePath, m_IDBSystem.DBInformation.TS_System_ImagePath, TextControl1)
+                    clsMain.SetTextControlText(.Divers, m_IDBSystem.DBInformation.TS_System_ImagePath, m_IDBSystem.DBInformation.TS_System_ImagePath, TextControl1)
                 End With
                 Application.DoEvents()
                 TextControl1.Focus()
@@ -456,14 +456,14 @@ Partial Public Class frmMain
                 ' list. Types other than c, k, l and t are ignored.
                 Select Case lvwItem.SubItems(8).Text
                     Case "c" 'Records
-                        m_IfrmTreeView.ExpandParentNode(StringToGuid(lvwItem.SubItems(7).Text))
+                        m_IfrmTreeView.ExpandParentNode(clsMain.StringToGuid(lvwItem.SubItems(7).Text))
 
-                        m_IfrmTreeView.SelectNode(StringToGuid(lvwItem.SubItems(7).Text), False)
-                        OpenSelectedRecord(StringToGuid(lvwItem.SubItems(7).Text), lvwItem.SubItems(8).Text, lvwItem.SubItems(0).Text, True, True, True)
+                        m_IfrmTreeView.SelectNode(clsMain.StringToGuid(lvwItem.SubItems(7).Text), False)
+                        OpenSelectedRecord(clsMain.StringToGuid(lvwItem.SubItems(7).Text), lvwItem.SubItems(8).Text, lvwItem.SubItems(0).Text, True, True, True)
 
                     Case "k", "l", "t" 'Keywords
-                        m_IfrmTreeView.ExpandParentNode(StringToGuid(lvwItem.SubItems(7).Text))
-                        OpenSelectedRecord(StringToGuid(lvwItem.SubItems(7).Text), lvwItem.SubItems(8).Text, lvwItem.SubItems(0).Text, True, True, True)
+                        m_IfrmTreeView.ExpandParentNode(clsMain.StringToGuid(lvwItem.SubItems(7).Text))
+                        OpenSelectedRecord(clsMain.StringToGuid(lvwItem.SubItems(7).Text), lvwItem.SubItems(8).Text, lvwItem.SubItems(0).Text, True, True, True)
                     Case Else
                 End Select
                 Select Case lvwItem.SubItems(8).Text
@@ -528,10 +528,10 @@ Partial Public Class frmMain
                         ' Selecting is switched off while the tree expands to the record and
                         ' switched back on before the explicit SelectNode.
                         m_IfrmTreeView.SelectAfterExpand = False
-                        m_IfrmTreeView.ExpandTreeOfRecord(StringToGuid(lvwItem.SubItems(7).Text))
+                        m_IfrmTreeView.ExpandTreeOfRecord(clsMain.StringToGuid(lvwItem.SubItems(7).Text))
                         m_IfrmTreeView.SelectAfterExpand = True
-                        m_IfrmTreeView.SelectNode(StringToGuid(lvwItem.SubItems(7).Text), False)
-                        OpenSelectedRecord(StringToGuid(lvwItem.SubItems(7).Text), lvwItem.SubItems(8).Text, lvwItem.SubItems(0).Text, True, True, True)
+                        m_IfrmTreeView.SelectNode(clsMain.StringToGuid(lvwItem.SubItems(7).Text), False)
+                        OpenSelectedRecord(clsMain.StringToGuid(lvwItem.SubItems(7).Text), lvwItem.SubItems(8).Text, lvwItem.SubItems(0).Text, True, True, True)
 
                         Select Case lvwItem.SubItems(8).Text
                             Case "c"

@@ -260,7 +260,7 @@ Partial Public Class frmMain
             End If
 
             If bFileExists Then
-                Me.picLogo.Image = Image.FromFile(sFilePath)
+                Me.picLogo.Image = System.Drawing.Image.FromFile(sFilePath)
                 Me.picLogo.Visible = True
                 llblNewRecord.Visible = False
             Else
@@ -401,6 +401,7 @@ Partial Public Class frmMain
 #Region " psc Reconnect DB "
     Private Sub llblReconnectDB_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llblReconnectDB.LinkClicked
         Try
+            Me.ReconnectDatabase()
         Catch ex As Exception
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured(Me.Name, "llblReconnectDB_LinkClicked", , True, m_ILogError, ex)
         End Try

@@ -98,7 +98,7 @@ Partial Public Class frmMain
 
             ' The editor and the style combo box are loaded with the chosen style before
             ' MakeNewEntry runs, so they change even when creating the record fails.
-            SetTextControlText(sDivers, m_IDBSystem.DBInformation.TS_System_ImagePath, m_IDBSystem.DBInformation.TS_System_ImagePath, TextControl1)
+            clsMain.SetTextControlText(sDivers, m_IDBSystem.DBInformation.TS_System_ImagePath, m_IDBSystem.DBInformation.TS_System_ImagePath, TextControl1)
             FillStylesInToolbarComboBox()
             ' All later steps take the IDs from KnowHowItem, not from guidRecordID.
             If m_IDBData.MakeNewEntry(guidRecordID, guidCategoryID, sRecordType, sTitle, sFullPath, sDivers, "", "", KnowHowItem) = True Then

@@ -214,7 +214,7 @@ Partial Public Class frmMain
                     If m_bActiveRecordIsLocked = True Then
                         bRecordOnForeignComunity = False
                     End If
-                Case 1237
+                Case 1237, 1239
                     bCreateRule = True
                     bMoveRule = CheckAuthDependsRecordClosed(objActiveRecord.RecordID, False, False, objActiveRecord.MoreThanOneSelected, False)
                 Case 1238
@@ -256,7 +256,7 @@ Partial Public Class frmMain
                     End If
 
                     'Termine
-                Case 1602, 1603, 1604, 1622, 1623, 1606, 1610, 1612, 1620, 1616, 1617, 1618, 1619
+                Case 1602, 1603, 1604, 1622, 1623, 1606, 1609, 1610, 1612, 1614, 1620, 1616, 1617, 1618, 1619
                     bCreateRule = True
                     bMoveRule = True
 

@@ -990,6 +990,10 @@ Partial Public Class frmMain
                 Case 1515
                     Me.ShowTextFrameAttributeDialog()
                 Case 1602
+                    'User management with the menu image of the main window
+                    Dim fUserManage As New frmUserManage(m_IDBSystem, clsMain.mdiMain.MenueImage, m_I_AppAuth)
+                    fUserManage.ShowDialog()
+                    Me.FillStatusBar()
                 Case 1603
                     'Show User changepassword Form
                     Dim htUserChangePassword As New Hashtable
@@ -1009,18 +1013,40 @@ Partial Public Class frmMain
 
                 Case 1604
                 Case 1606
+                    Me.NewDatabase()
                 Case 1607
                 Case 1608
                 Case 1609
+                    Me.ReconnectDatabase()
                 Case 1610
+                    Me.ChangeDatabasePassword()
                 Case 1612
+                    Me.CompactDatabase()
                 Case 1613
                 Case 1614
+                    Dim fReplaceLinkPath As New frmReplaceLinkPath(m_IDBSystem, m_IDBData)
+                    fReplaceLinkPath.ShowDialog()
+                    If RecordIsClosed = False Then m_IfrmLinks.FillLinks()
                 Case 1620
+                    Dim fHistoryTool As New frmHistoryTool(m_IDBSystem, m_IDBData)
+                    fHistoryTool.ShowDialog()
+                    If RecordIsClosed = False Then m_IfrmHistory.FillHistory(m_IDBData.ActiveRecord.RecordID)
                 Case 1616
+                    Me.StartTool("calc.exe", New String() {"gnome-calculator", "kcalc", "galculator", "xcalc"})
                 Case 1617
+                    Me.StartTool("charmap.exe", New String() {"gucharmap", "kcharselect"})
                 Case 1618
+                    Me.StartTool("notepad.exe", New String() {"gedit", "kate", "mousepad", "leafpad", "xedit"})
                 Case 1619
+                    Dim fOptions As New frmOptions(m_IDBSystem, Me)
+                    fOptions.ShowDialog()
+                Case 1622
+                    Dim fConfig As New frmConfig(m_IConfig, m_IDBSystem)
+                    fConfig.ShowDialog()
+                Case 1623
+                    Me.BackupEnvironment()
+                Case 1801, 1802, 1803, 1804, 1805
+                    Me.OpenHelpLink(iMenueID)
                 Case 2002
                     Me.CreateNewTable()
                 Case 2003
@@ -1047,7 +1073,12 @@ Partial Public Class frmMain
                 Case 1704
                 Case 1705
                 Case 1810
+                    Dim fAbout As New frmAbout(m_I_AppAuth)
+                    fAbout.ShowDialog()
                 Case 1900
+                    'Licence screen: order or unlock with a key file, never unlocked without one
+                    Dim fRegister As New frmRegisterFullVersion(m_IConfig, clsMain.VType, True)
+                    fRegister.ShowDialog()
             End Select
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "ExecuteMenue", "", True, m_ILogError, ex)

@@ -1,5 +1,5 @@
 #Region "Imports"
-Imports KnowHowDB.View.Forms.clsMain
+Imports KnowHowDB.clsMain
 Imports KnowHowDB.DB.Common
 Imports KnowHowDB.DB.clsExeption
 Imports ch.daltador.utils.Log.Error

@@ -60,9 +60,9 @@ Public Class frmRegisterFullVersion
         m_iVType = VType
         m_bShowOrderTab = bShowOrderTab
 
-        If KnowHowDB.View.clsMain.ApplicationIcon IsNot Nothing Then
+        If KnowHowDB.clsMain.ApplicationIcon IsNot Nothing Then
             ' Set Icon of Assembly
-            Me.Icon = KnowHowDB.View.clsMain.ApplicationIcon
+            Me.Icon = KnowHowDB.clsMain.ApplicationIcon
         End If
     End Sub
 
@@ -111,7 +111,7 @@ Public Class frmRegisterFullVersion
             Me.lblTabTestTitle.Text = m_ILanguages.GetLanguageText(Me.Name, i_lbl_TABTESTTITLE)
             ' The free-version text is chosen from the shared clsMain.VType, not from the VType
             ' passed to the constructor.
-            If KnowHowDB.View.clsMain.VType = 0 Then
+            If KnowHowDB.clsMain.VType = 0 Then
                 Me.lblTabTestText.Text = m_ILanguages.GetLanguageText(Me.Name, i_lbl_TABTESTTEXT_FREE)
             Else
                 Me.lblTabTestText.Text = m_ILanguages.GetLanguageText(Me.Name, i_lbl_TABTESTTEXT)

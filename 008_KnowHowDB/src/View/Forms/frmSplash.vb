@@ -12,7 +12,7 @@ Public Class frmSplash
     Private m_ILogError As ILogError
     ''' <summary>
     ''' True while the screen stands for the start-up; then only mdiMain closes it. Otherwise a
-    ''' click closes it.
+    ''' click closes it. It is never top-most, so the start-up dialogs stay in front of it.
     ''' </summary>
     Private m_bStartUp As Boolean
 
@@ -45,7 +45,6 @@ Public Class frmSplash
             Me.Text = clsMain.APPLICATION_NAME
             Me.lblApplicationName.Text = clsMain.APPLICATION_NAME
             Me.lblApplicationVersion.Text = "Version " & clsMain.APPLICATION_VERSION
-            Me.TopMost = m_bStartUp
 
             ' The same logo files as the main window, first one found wins; without one the
             ' application name stands alone.

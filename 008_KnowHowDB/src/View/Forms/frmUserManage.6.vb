@@ -28,6 +28,5 @@ Partial Public Class frmUserManage
     Private Delegate Sub DelegateToSearch_tabUserGroup_lstUserGroup()
     Private Delegate Sub DelegateToSearch_tabUser_lstUser()
     Private Delegate Sub DelegateToSearch_tabUser_lstUserGroupAvail()
-    Private Delegate Sub DelegateToSearch_txtSearchUserAndGroups()
 End Class
 End Namespace
