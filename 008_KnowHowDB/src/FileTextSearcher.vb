@@ -127,7 +127,8 @@ Public Class FileTextSearcher
                 'char matches one found in text keep loking for the next match
                 index += 1
             Else
-                'char does not match reset index 
+                'char does not match: start again one byte after the start of the partial match
+                fileInMemory.Position -= index
                 index = 0
             End If
             ' Stop at the first full match; one hit is enough to mark the file.

@@ -642,17 +642,15 @@ Public Class clsMain
             End If
 
 
-            ' Any value other than "0" runs the check. The language file is loaded this early
-            ' because the check builds its message from language texts.
+            ' The language file is loaded this early because the system check and the edition
+            ' dialogs below show language texts. Any value other than "0" runs the check.
+            If System.IO.File.Exists(m_IConfig.GetLanguageFilePathLocal(Application.StartupPath)) Then
+                m_ILanguages.sXmlLanguageFilePath = m_IConfig.GetLanguageFilePathLocal(Application.StartupPath)
+                m_ILanguages.ReadLanguagesFromXml()
+            ElseIf m_IConfig.ShowSystemRequirement <> "0" Then
+                MsgBox("Could not find " & m_IConfig.GetLanguageFilePathLocal(Application.StartupPath))
+            End If
             If m_IConfig.ShowSystemRequirement <> "0" Then
-                'check systemrequirements
-                If System.IO.File.Exists(m_IConfig.GetLanguageFilePathLocal(Application.StartupPath)) Then
-                    m_ILanguages.sXmlLanguageFilePath = m_IConfig.GetLanguageFilePathLocal(Application.StartupPath)
-                    m_ILanguages.ReadLanguagesFromXml()
-                Else
-                    MsgBox("Could not find " & m_IConfig.GetLanguageFilePathLocal(Application.StartupPath))
-                End If
-
                 'check if the needed software and version is installed.
                 CheckSystemRequirements()
             End If
@@ -773,6 +771,13 @@ Public Class clsMain
             Splash.UpdateSplash("Reading Languages.xml...")
             m_ILanguages.ReadLanguagesFromXml()
             m_ILanguages.ActiveLanguage.LanguageDescription = m_ILanguages.GetLanguageDescriotionFromID(m_IConfig.StartUpLanguage)
+
+            ' Nothing set up yet (the first local environment has no database, as shipped): the
+            ' install wizard asks for language, version, settings folder and database.
+            If Not m_IConfig.EnvironmentsLocal Is Nothing AndAlso m_IConfig.EnvironmentsLocal.Count > 0 AndAlso m_IConfig.EnvironmentsLocal(0).DBDataSource = "" Then
+                Dim frmInstall As New View.Forms.frmInstallWizardFrame
+                If frmInstall.ShowDialog() = Windows.Forms.DialogResult.OK Then VType = m_IConfig.XmlVType
+            End If
 
             'Create loginInfo
             Dim LoginInfo As New Model.DB.modLogin

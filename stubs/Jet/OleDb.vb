@@ -51,6 +51,7 @@ Namespace Global.System.Data.OleDb
 
         Protected Overrides Sub ReadConnectionString(ByVal dicKeys As Dictionary(Of String, String))
             Dim sValue As String = Nothing
+            If ReadIndexServiceConnectionString(dicKeys) Then Exit Sub
             If dicKeys.TryGetValue("Provider", sValue) AndAlso sValue <> "" _
                AndAlso Not sValue.StartsWith("Microsoft.Jet.OLEDB", StringComparison.OrdinalIgnoreCase) _
                AndAlso Not sValue.StartsWith("Microsoft.ACE.OLEDB", StringComparison.OrdinalIgnoreCase) Then
@@ -121,6 +122,7 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>Jet SQL the program sends, rewritten for SQLite (string literals are masked).</summary>
         Protected Friend Overrides Function RewriteSql(ByVal sMaskedSql As String) As String
+            If m_bIndexService Then Return RewriteIndexServiceSql(sMaskedSql)
             Dim sSql As String = sMaskedSql
             Dim dtNow As DateTime = clsSqlText.Now
             ' { fn NOW() } is the ODBC form of NOW().

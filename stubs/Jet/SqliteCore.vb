@@ -83,9 +83,10 @@ Namespace Global.SqliteStandIn
             Return Path.GetFullPath(sPath)
         End Function
 
-        ''' <summary>The text of a SQLite error, without the heading Mono puts on a line before it.</summary>
+        ''' <summary>The text of a SQLite error, without the heading (error class) Mono puts on a line before it.</summary>
         Public Shared Function ErrorText(ByVal ex As Exception) As String
-            Return ex.Message.Replace("SQLite error" & vbLf, "").Replace("SQLite error" & vbCrLf, "").Trim
+            Dim iBreak As Integer = ex.Message.IndexOf(vbLf)
+            Return If(iBreak < 0, ex.Message, ex.Message.Substring(iBreak + 1)).Trim
         End Function
 
         ''' <summary>
@@ -163,6 +164,9 @@ Namespace Global.SqliteStandIn
         ''' <summary>Serializes the use of the one SQLite connection (the program also uses it from a timer thread).</summary>
         Friend ReadOnly SyncRoot As New Object
 
+        ''' <summary>The readers not yet closed; closing the connection closes them, as in ADO.NET.</summary>
+        Friend ReadOnly OpenReaders As New List(Of clsSqliteDataReader)
+
         Shared Sub New()
             SqliteFunction.RegisterFunction(GetType(clsSqliteLike))
         End Sub
@@ -202,6 +206,9 @@ Namespace Global.SqliteStandIn
         Protected MustOverride Function NewTransaction(ByVal InnerTransaction As SqliteTransaction) As clsSqliteTransaction
 
         Public Const E_FAIL As Integer = -2147467259
+
+        ''' <summary>A DatabaseFile of this name opens an empty database held in memory (the index service stand-in's).</summary>
+        Public Const MEMORY_DATABASE As String = ":memory:"
 
 #End Region
 
@@ -265,8 +272,8 @@ Namespace Global.SqliteStandIn
             ReadConnectionString(clsSqlText.ParseConnectionString(m_sConnectionString))
 
             Dim sFullPath As String = ""
-            If Me.DatabaseFile <> "" Then sFullPath = clsSqlText.MapPath(Me.DatabaseFile)
-            If sFullPath = "" OrElse Not File.Exists(sFullPath) Then
+            If Me.DatabaseFile <> "" Then sFullPath = If(Me.DatabaseFile = MEMORY_DATABASE, MEMORY_DATABASE, clsSqlText.MapPath(Me.DatabaseFile))
+            If sFullPath = "" OrElse (Not File.Exists(sFullPath) AndAlso sFullPath <> MEMORY_DATABASE) Then
                 Throw CreateException("Could not find file '" & Me.DatabaseFile & "'.", E_FAIL, Nothing)
             End If
 
@@ -333,6 +340,9 @@ Namespace Global.SqliteStandIn
                 End If
                 SyncLock SyncRoot
                     m_ConnectionState = ConnectionState.Closed
+                    For Each Reader As clsSqliteDataReader In OpenReaders.ToArray()
+                        Reader.Close()
+                    Next
                     m_Inner.Dispose()
                     m_Inner = Nothing
                 End SyncLock
@@ -342,6 +352,11 @@ Namespace Global.SqliteStandIn
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             If disposing Then Close()
             MyBase.Dispose(disposing)
+        End Sub
+
+        ''' <summary>Jet fails every command once its file is gone from its place (e.g. a lost network share); the connection stays open.</summary>
+        Friend Sub CheckFileReachable()
+            If m_sFullPath <> MEMORY_DATABASE AndAlso Not File.Exists(m_sFullPath) Then Throw CreateException("Disk or network error.", E_FAIL, Nothing)
         End Sub
 
         Protected Overrides Function BeginDbTransaction(ByVal isolationLevel As IsolationLevel) As DbTransaction
@@ -519,33 +534,41 @@ Namespace Global.SqliteStandIn
         Public Overrides Function ExecuteNonQuery() As Integer
             Dim oResult As Object = Nothing
             If CheckConnection("ExecuteNonQuery").ExecuteSpecial(m_sCommandText, oResult) Then Return 0
-            Return Execute(Function(Inner As SqliteCommand) Inner.ExecuteNonQuery())
+            Return Execute(Function(Inner As SqliteCommand) Inner.ExecuteNonQuery(), False)
         End Function
 
         Public Overrides Function ExecuteScalar() As Object
             Dim oResult As Object = Nothing
             If CheckConnection("ExecuteScalar").ExecuteSpecial(m_sCommandText, oResult) Then Return oResult
-            Return Execute(Function(Inner As SqliteCommand) Inner.ExecuteScalar())
+            Return Execute(Function(Inner As SqliteCommand) Inner.ExecuteScalar(), False)
         End Function
 
         Protected Overrides Function ExecuteDbDataReader(ByVal behavior As CommandBehavior) As DbDataReader
             Dim Connection As clsSqliteConnection = CheckConnection("ExecuteReader")
             Dim bCloseConnection As Boolean = (behavior And CommandBehavior.CloseConnection) <> 0
             Dim InnerBehavior As CommandBehavior = behavior And Not CommandBehavior.CloseConnection
-            Return NewDataReader(Execute(Function(Inner As SqliteCommand) Inner.ExecuteReader(InnerBehavior)), Connection, bCloseConnection)
+            Dim InnerCommand As SqliteCommand = Nothing
+            Dim Reader As clsSqliteDataReader = NewDataReader(Execute(Function(Inner As SqliteCommand)
+                                                                          InnerCommand = Inner
+                                                                          Return Inner.ExecuteReader(InnerBehavior)
+                                                                      End Function, True), Connection, bCloseConnection)
+            Reader.InnerCommand = InnerCommand
+            Return Reader
         End Function
 
         Private Function CheckConnection(ByVal sMethod As String) As clsSqliteConnection
             If m_Connection Is Nothing Then Throw New InvalidOperationException(sMethod & ": Connection property has not been initialized.")
             If m_Connection.State <> ConnectionState.Open Then Throw New InvalidOperationException(sMethod & " requires an open and available Connection. The connection's current state is closed.")
+            m_Connection.CheckFileReachable()
             Return m_Connection
         End Function
 
         ''' <summary>
         ''' Rewrites the text for SQLite, binds the parameters and runs it on the SQLite connection.
-        ''' Errors of SQLite come out as the provider's exception.
+        ''' Errors of SQLite come out as the provider's exception. The SQLite command is disposed
+        ''' at once (a reader's when the reader closes), so that closing the connection closes the file.
         ''' </summary>
-        Private Function Execute(Of T)(ByVal Run As Func(Of SqliteCommand, T)) As T
+        Private Function Execute(Of T)(ByVal Run As Func(Of SqliteCommand, T), ByVal bForReader As Boolean) As T
             Dim Connection As clsSqliteConnection = m_Connection
             Dim lstLiterals As New List(Of String)
             Dim sSql As String = Connection.RewriteSql(clsSqlText.Mask(m_sCommandText, lstLiterals))
@@ -569,18 +592,24 @@ Namespace Global.SqliteStandIn
                 End Function)
             sSql = clsSqlText.Unmask(sSql, lstLiterals)
 
+            Dim Inner As SqliteCommand = Nothing
+            Dim bKeepCommand As Boolean = False
             Try
                 SyncLock Connection.SyncRoot
-                    Dim Inner As SqliteCommand = Connection.InnerConnection.CreateCommand()
+                    Inner = Connection.InnerConnection.CreateCommand()
                     Inner.CommandText = sSql
                     Inner.CommandTimeout = m_iCommandTimeout
                     For Each Value As KeyValuePair(Of String, Object) In lstValues
                         Inner.Parameters.Add(New SqliteParameter(Value.Key, If(Value.Value, DBNull.Value)))
                     Next
-                    Return Run(Inner)
+                    Dim Result As T = Run(Inner)
+                    bKeepCommand = bForReader
+                    Return Result
                 End SyncLock
             Catch ex As SqliteException
                 Throw Connection.CreateException(clsSqlText.ErrorText(ex), E_FAIL, ex)
+            Finally
+                If Inner IsNot Nothing AndAlso Not bKeepCommand Then Inner.Dispose()
             End Try
         End Function
 
@@ -803,10 +832,16 @@ Namespace Global.SqliteStandIn
         Private ReadOnly m_Connection As clsSqliteConnection
         Private ReadOnly m_bCloseConnection As Boolean
 
+        ''' <summary>The SQLite command of the reader, disposed when the reader closes.</summary>
+        Friend InnerCommand As SqliteCommand
+
         Protected Sub New(ByVal InnerReader As SqliteDataReader, ByVal Connection As clsSqliteConnection, ByVal bCloseConnection As Boolean)
             m_Inner = InnerReader
             m_Connection = Connection
             m_bCloseConnection = bCloseConnection
+            SyncLock Connection.SyncRoot
+                Connection.OpenReaders.Add(Me)
+            End SyncLock
         End Sub
 
         Public Overrides Function Read() As Boolean
@@ -829,8 +864,10 @@ Namespace Global.SqliteStandIn
             If m_Inner.IsClosed Then Exit Sub
             SyncLock m_Connection.SyncRoot
                 m_Inner.Close()
+                If InnerCommand IsNot Nothing Then InnerCommand.Dispose()
+                m_Connection.OpenReaders.Remove(Me)
             End SyncLock
-            If m_bCloseConnection Then m_Connection.Close()
+            If m_bCloseConnection AndAlso m_Connection.State = ConnectionState.Open Then m_Connection.Close()
         End Sub
 
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)

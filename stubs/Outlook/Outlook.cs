@@ -26,6 +26,12 @@ namespace Microsoft.Office.Interop.Outlook
             return s;
         }
 
+        /// <summary>A path of the program (which joins paths with '\') as a path of this system.</summary>
+        internal static string LocalPath(string path)
+        {
+            return System.IO.Path.DirectorySeparatorChar == '/' ? (path ?? "").Replace('\\', '/') : path;
+        }
+
         public Explorer ActiveExplorer() { return new Explorer(); }
 
         public object CreateItem(OlItemType ItemType) { return new MailItem(); }
@@ -55,14 +61,12 @@ namespace Microsoft.Office.Interop.Outlook
         }
     }
 
-    public class Selection : IEnumerable
+    public class Selection
     {
         private readonly List<MailItem> m_Items;
         internal Selection(List<MailItem> items) { m_Items = items; }
         /// <summary>1-based, as in Outlook.</summary>
         public object Item(object Index) { return m_Items[Convert.ToInt32(Index) - 1]; }
-        public int Count { get { return m_Items.Count; } }
-        public IEnumerator GetEnumerator() { return m_Items.GetEnumerator(); }
     }
 
     public class MailItem
@@ -76,7 +80,7 @@ namespace Microsoft.Office.Interop.Outlook
         public Attachments Attachments { get; } = new Attachments();
 
         /// <summary>Shows the mail: here it is written as an .eml file into the KNOWHOWDB_MAIL_OUT folder.</summary>
-        public void Display(object Modal = null)
+        public void Display()
         {
             string dir = Application.MailFolder("KNOWHOWDB_MAIL_OUT", "MailOut");
             Directory.CreateDirectory(dir);
@@ -89,15 +93,15 @@ namespace Microsoft.Office.Interop.Outlook
     {
         private readonly List<Attachment> m_Items = new List<Attachment>();
         /// <summary>Adds a file (Source = path of the file); its content is read when the mail is written.</summary>
-        public Attachment Add(object Source, object Type = null, object Position = null, object DisplayName = null)
+        public Attachment Add(object Source)
         {
-            string path = Convert.ToString(Source);
+            string path = Application.LocalPath(Convert.ToString(Source));
             var a = new Attachment(Path.GetFileName(path.Replace('\\', '/')), null, path);
             m_Items.Add(a);
             return a;
         }
         internal void AddData(string fileName, byte[] data) { m_Items.Add(new Attachment(fileName, data, null)); }
-        public int Count { get { return m_Items.Count; } }
+        internal int Count { get { return m_Items.Count; } }
         public IEnumerator GetEnumerator() { return m_Items.GetEnumerator(); }
     }
 
@@ -108,7 +112,7 @@ namespace Microsoft.Office.Interop.Outlook
         internal Attachment(string fileName, byte[] data, string sourcePath) { FileName = fileName; m_Data = data; SourcePath = sourcePath; }
         public string FileName { get; }
         internal byte[] Data { get { return m_Data ?? File.ReadAllBytes(SourcePath); } }
-        public void SaveAsFile(string Path) { File.WriteAllBytes(Path, Data); }
+        public void SaveAsFile(string Path) { File.WriteAllBytes(Application.LocalPath(Path), Data); }
     }
 
     /// <summary>Minimal MIME (.eml) writer and reader: headers, a text/plain body, base64 attachments.</summary>

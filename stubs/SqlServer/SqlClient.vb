@@ -27,10 +27,6 @@ Namespace Global.System.Data.SqlClient
         ''' <summary>The file extension of a catalog.</summary>
         Public Const CATALOG_EXTENSION As String = ".khd"
 
-        ' The error numbers of SQL Server for a server not found and for a catalog that cannot be opened.
-        Private Const ERROR_SERVER_NOT_FOUND As Integer = 53
-        Private Const ERROR_CANNOT_OPEN_DATABASE As Integer = 4060
-
         Public Sub New()
         End Sub
 
@@ -78,13 +74,13 @@ Namespace Global.System.Data.SqlClient
             Next
             If sServer.Trim = "" OrElse sFolder Is Nothing Then
                 Throw CreateException("A network-related or instance-specific error occurred while establishing a connection to SQL Server. " & _
-                                      "The server was not found or was not accessible. (server '" & sServer & "')", ERROR_SERVER_NOT_FOUND, Nothing)
+                                      "The server was not found or was not accessible. (server '" & sServer & "')", E_FAIL, Nothing)
             End If
             Dim sFile As String = Nothing
             If sCatalog.Trim <> "" Then sFile = FindEntry(sFolder, sCatalog.Trim & CATALOG_EXTENSION, False)
             If sFile Is Nothing Then
                 Throw CreateException("Cannot open database """ & sCatalog & """ requested by the login. The login failed." & vbCrLf & _
-                                      "Login failed for user '" & sUser & "'.", ERROR_CANNOT_OPEN_DATABASE, Nothing)
+                                      "Login failed for user '" & sUser & "'.", E_FAIL, Nothing)
             End If
             Me.DatabaseFile = sFile
         End Sub
@@ -109,7 +105,7 @@ Namespace Global.System.Data.SqlClient
         End Function
 
         Protected Friend Overrides Function CreateException(ByVal sMessage As String, ByVal iErrorCode As Integer, ByVal exInner As Exception) As DbException
-            Return New SqlException(sMessage, If(iErrorCode > 0, iErrorCode, 0), exInner)
+            Return New SqlException(sMessage, exInner)
         End Function
 
         Protected Friend Overrides ReadOnly Property BindsByPosition As Boolean
@@ -200,21 +196,11 @@ Namespace Global.System.Data.SqlClient
     Public Class SqlException
         Inherits DbException
 
-        Private ReadOnly m_iNumber As Integer
-
-        ''' <param name="iNumber">The error number of SQL Server (0 for an error of the SQLite engine).</param>
-        Public Sub New(ByVal sMessage As String, ByVal iNumber As Integer, ByVal exInner As Exception)
+        Public Sub New(ByVal sMessage As String, ByVal exInner As Exception)
             MyBase.New(sMessage, exInner)
-            m_iNumber = iNumber
-            ' the HRESULT every SqlException has
+            ' the HRESULT of every SqlException
             Me.HResult = -2146232060
         End Sub
-
-        Public ReadOnly Property Number As Integer
-            Get
-                Return m_iNumber
-            End Get
-        End Property
 
     End Class
 

@@ -30,22 +30,25 @@ namespace TXTextControl
 
     public class HypertextLink : TextField
     {
-        public HypertextLink(string text, string target) { Text = text; Target = target ?? ""; }
-        public string Target { get; set; }
+        private string m_sTarget;
+        public HypertextLink(string text, string target) { Text = text; m_sTarget = target ?? ""; }
+        public string Target { get { return m_sTarget; } set { m_sTarget = value ?? ""; Owner?.OnEdited(); } }
     }
 
     public class DocumentLink : TextField
     {
-        public DocumentLink(string text, DocumentTarget target) { Text = text; DocumentTarget = target; }
-        public DocumentTarget DocumentTarget { get; set; }
+        private DocumentTarget m_Target;
+        public DocumentLink(string text, DocumentTarget target) { Text = text; m_Target = target; }
+        public DocumentTarget DocumentTarget { get { return m_Target; } set { m_Target = value; Owner?.OnEdited(); } }
     }
 
     public class DocumentTarget
     {
         internal TextControl Owner;
         internal int BoxPos;
-        public DocumentTarget(string targetName) { TargetName = targetName ?? ""; }
-        public string TargetName { get; set; }
+        private string m_sTargetName;
+        public DocumentTarget(string targetName) { m_sTargetName = targetName ?? ""; }
+        public string TargetName { get { return m_sTargetName; } set { m_sTargetName = value ?? ""; Owner?.OnEdited(); } }
         /// <summary>Moves the caret to the target and scrolls it into view.</summary>
         public void ScrollTo() { if (Owner != null) Owner.ScrollToBox(BoxPos); }
     }
@@ -80,7 +83,6 @@ namespace TXTextControl
             return null;
         }
 
-        public int Count { get { return Items.Count; } }
         public IEnumerator GetEnumerator() { return Items.ToArray().GetEnumerator(); }
     }
 
@@ -104,7 +106,6 @@ namespace TXTextControl
             m_Owner.OnEdited();
             return true;
         }
-        public int Count { get { return Items.Count; } }
         public IEnumerator GetEnumerator() { return Items.ToArray().GetEnumerator(); }
     }
 }

@@ -332,6 +332,11 @@ namespace TXTextControl
                         if (tableMayEnd) endTable();
                         sb.Append(s, i, next - i);
                         break;
+                    case "page":
+                        // Mono reads a page break as a line end; a form feed character stays one.
+                        if (tableMayEnd) endTable();
+                        sb.Append('\f');
+                        break;
                     default:
                         if (tableMayEnd && (w == "'" || w == "u" || w == "\\" || w == "{" || w == "}")) endTable();
                         sb.Append(s, i, next - i);
@@ -348,8 +353,9 @@ namespace TXTextControl
 
             tc.ClearObjects();
             tc.HeadersAndFooters.Items.Clear();
-            tc.SetBoxText(sb.ToString());
-            tc.SuppressedEdit(() => Resolve(tc, pending));
+            string processed = sb.ToString();
+            tc.SetBoxText(processed);
+            if (pending.Count > 0) tc.SuppressedEdit(() => Resolve(tc, pending, processed));
 
             foreach (Table t in tables) { t.Owner = tc; if (t.Widths.Count == 0) t.Widths.Add(2000); }
             foreach (var h in headers)
@@ -375,22 +381,23 @@ namespace TXTextControl
             settings.PageMargins = margins.Copy();
             settings.PageSize = size;
 
+            tc.RememberFontName(tc.Font.OriginalFontName ?? tc.Font.Name);
+            tc.HasAlignment = Regex.IsMatch(rtf, @"\\q[crj](?![a-z])");
             tc.m_sLoadedRtf = rtf;
             tc.m_bModified = false;
         }
 
         // Turns the markers in the loaded text into the positions of the objects, and removes them.
-        private static void Resolve(TextControl tc, List<Pending> pending)
+        private static void Resolve(TextControl tc, List<Pending> pending, string processed)
         {
             string text = tc.Box.Text;
-            var found = new List<KeyValuePair<int, Match>>();
-            int removed = 0;
+            int found = 0, removed = 0;
             foreach (Match m in s_MarkRx.Matches(text))
             {
                 int id = int.Parse(m.Groups[1].Value);
                 int pos = m.Index - removed;
                 removed += m.Length;
-                found.Add(new KeyValuePair<int, Match>(pos, m));
+                found++;
                 if (id >= pending.Count) continue;
                 Pending p = pending[id];
                 if (p.Item is Image img) { img.Owner = tc; img.BoxPos = pos; tc.Images.Items.Add(img); }
@@ -408,12 +415,8 @@ namespace TXTextControl
                     }
                 }
             }
-            for (int k = found.Count - 1; k >= 0; k--)
-            {
-                Match m = found[k].Value;
-                tc.Box.Select(m.Index, m.Length);
-                tc.Box.SelectedText = "";
-            }
+            // Read again without the markers (faster in Mono than deleting them one by one).
+            if (found > 0) tc.Box.Rtf = s_MarkRx.Replace(processed, "");
             tc.Box.Select(0, 0);
             // A document link points at the target of that name, when the document has it.
             foreach (DocumentLink l in tc.DocumentLinks.Items)
@@ -427,7 +430,6 @@ namespace TXTextControl
         private static void LoadHeader(TextControl content, string group)
         {
             var fields = new List<Span>();
-            int start = group.IndexOf(' ');
             string text = Plain(group, 1, group.Length - 1, fields).TrimEnd('\n');
             content.Text = text;
             foreach (Span f in fields)
@@ -651,7 +653,22 @@ namespace TXTextControl
             foreach (DocumentTarget t in tc.DocumentTargets.Items)
                 add(t.BoxPos, 1, "{\\*\\bkmkstart " + Escape(t.TargetName) + "}{\\*\\bkmkend " + Escape(t.TargetName) + "}");
             foreach (Image img in tc.Images.Items) add(img.BoxPos, 4, images[img]);
-            var tableEnds = new Dictionary<Table, int>();
+            // Paragraph alignment (Mono reads \qc, \qr, \qj but does not write them).
+            if (tc.HasAlignment)
+            {
+                string boxText = tc.Box.Text;
+                int selStart = tc.Box.SelectionStart, selLength = tc.BoxSelectionLength;
+                System.Windows.Forms.HorizontalAlignment last = System.Windows.Forms.HorizontalAlignment.Left;
+                for (int p = 0; p <= boxText.Length; p = boxText.IndexOf('\n', p) + 1)
+                {
+                    tc.Box.Select(p, 0);
+                    System.Windows.Forms.HorizontalAlignment a = tc.Box.SelectionAlignment;
+                    if (a != last) add(p, 1, a == System.Windows.Forms.HorizontalAlignment.Center ? "\\qc " : a == System.Windows.Forms.HorizontalAlignment.Right ? "\\qr " : "\\ql ");
+                    last = a;
+                    if (boxText.IndexOf('\n', p) < 0) break;
+                }
+                tc.Box.Select(selStart, selLength);
+            }
             foreach (Table t in tc.Tables.Items)
             {
                 int s, e; tc.TableRange(t, out s, out e);
@@ -659,27 +676,30 @@ namespace TXTextControl
                 add(e, 0, "\u0002TE" + tc.Tables.Items.IndexOf(t));
             }
 
-            var tokens = new List<string>();
-            string rtf = null;
-            int selStart = tc.Box.SelectionStart, selLength = tc.Box.SelectionLength;
-            tc.SuppressedEdit(() =>
+            // Mono's RTF of the text (flat: control words, characters, escapes); the objects go in at the
+            // offsets of their text positions: ends right after the last character, the rest right before
+            // the next character (after the control words that format it).
+            string rtf = tc.Box.Rtf, text = tc.Box.Text;
+            int body = rtf.IndexOf("{\\*\\generator", StringComparison.Ordinal);
+            body = body >= 0 ? GroupEnd(rtf, body) + 1 : Math.Max(0, rtf.IndexOf("\\pard", StringComparison.Ordinal));
+            int[] startOff, endOff;
+            MapOffsets(rtf, body, text, out startOff, out endOff);
+            var inserts = new SortedDictionary<int, StringBuilder>();
+            foreach (var pos in at)
             {
-                var positions = new List<int>(at.Keys);
-                for (int k = positions.Count - 1; k >= 0; k--)
+                int p = Math.Max(0, Math.Min(pos.Key, text.Length));
+                pos.Value.Sort((x, y) => string.CompareOrdinal(x.Substring(0, 1), y.Substring(0, 1)));
+                foreach (string x in pos.Value)
                 {
-                    List<string> l = at[positions[k]];
-                    l.Sort((a, b) => string.CompareOrdinal(a.Substring(0, 1), b.Substring(0, 1)));
-                    var sbm = new StringBuilder();
-                    foreach (string x in l) sbm.Append(x.Substring(2));
-                    tokens.Add(sbm.ToString());
-                    tc.Box.Select(Math.Min(positions[k], tc.Box.TextLength), 0);
-                    tc.Box.SelectedText = Mark + (tokens.Count - 1).ToString("D5") + "M";
+                    int off = x[0] == '0' ? endOff[p] : startOff[p];
+                    StringBuilder sbi; if (!inserts.TryGetValue(off, out sbi)) inserts[off] = sbi = new StringBuilder();
+                    sbi.Append(x.Substring(2));
                 }
-                rtf = WideChars(tc.Box.Rtf, tc.Box.Text);
-                var ms = s_MarkRx.Matches(tc.Box.Text);
-                for (int k = ms.Count - 1; k >= 0; k--) { tc.Box.Select(ms[k].Index, ms[k].Length); tc.Box.SelectedText = ""; }
-                tc.Box.Select(Math.Min(selStart, tc.Box.TextLength), Math.Max(0, Math.Min(selLength, tc.Box.TextLength - selStart)));
-            });
+            }
+            var sbr = new StringBuilder(rtf);
+            var offsets = new List<int>(inserts.Keys);
+            for (int k = offsets.Count - 1; k >= 0; k--) sbr.Insert(offsets[k], inserts[offsets[k]].ToString());
+            rtf = WideChars(sbr.ToString(), text).Replace("\f", "\\page ");
 
             // Font names: the names the document asked for instead of the installed stand-ins.
             int ft = rtf.IndexOf("{\\fonttbl", StringComparison.Ordinal);
@@ -692,7 +712,6 @@ namespace TXTextControl
             // Mono ends the text with one paragraph mark more than the text has.
             rtf = Regex.Replace(rtf, @"\\par\s*\}\s*$", "}\n");
 
-            rtf = s_MarkRx.Replace(rtf, m => tokens[int.Parse(m.Groups[1].Value)]);
             rtf = Tables(tc, rtf);
 
             // Header part: style sheet after the tables of fonts and colours; page settings and headers before the text.
@@ -724,6 +743,47 @@ namespace TXTextControl
             tc.m_bModified = false;
             foreach (Image img in tc.Images.Items) img.Ref = references[img];
             return rtf;
+        }
+
+        /// <summary>RTF offsets of the text positions in Mono's RTF body: startOff[p] = where character p is
+        /// written, endOff[p] = right after character p - 1.</summary>
+        private static void MapOffsets(string rtf, int body, string text, out int[] startOff, out int[] endOff)
+        {
+            startOff = new int[text.Length + 1];
+            endOff = new int[text.Length + 1];
+            int p = 0, last = body;
+            endOff[0] = body;
+            for (int i = body; i < rtf.Length && p < text.Length; )
+            {
+                char c = rtf[i];
+                int next;
+                bool isChar;
+                if (c == '\r' || c == '\n' || c == '{' || c == '}') { i++; continue; }
+                if (c != '\\') { next = i + 1; isChar = true; }
+                else if (i + 1 < rtf.Length && (rtf[i + 1] == '\\' || rtf[i + 1] == '{' || rtf[i + 1] == '}' || rtf[i + 1] == '~')) { next = i + 2; isChar = true; }
+                else if (i + 1 < rtf.Length && rtf[i + 1] == '\'')
+                {
+                    next = i + 2 + (text[p] > 255 ? ((int)text[p]).ToString("X2").Length : 2);
+                    isChar = true;
+                }
+                else
+                {
+                    string w; int? prm;
+                    next = Word(rtf, i, out w, out prm);
+                    isChar = w == "par" || w == "tab" || w == "line" || w == "page" || w == "u";
+                    if (w == "u" && next < rtf.Length && rtf[next] == '?') next++;
+                }
+                if (isChar)
+                {
+                    startOff[p] = i;
+                    endOff[p + 1] = next;
+                    p++;
+                    last = next;
+                }
+                i = next;
+            }
+            for (; p < text.Length; p++) { startOff[p] = last; endOff[p + 1] = last; }
+            startOff[text.Length] = endOff[text.Length];
         }
 
         /// <summary>Mono writes a character beyond Latin-1 as \' and its hex code (e.g. \'65E5), which no reader

@@ -19,7 +19,7 @@ namespace TXTextControl
 
         public int Length
         {
-            get { return m_Owner.FromBox(Box.SelectionStart + Box.SelectionLength) - m_Owner.FromBox(Box.SelectionStart); }
+            get { return m_Owner.FromBox(Box.SelectionStart + m_Owner.BoxSelectionLength) - m_Owner.FromBox(Box.SelectionStart); }
             set { m_Owner.Select(Start, value); }
         }
 
@@ -42,14 +42,14 @@ namespace TXTextControl
 
         public string FontName
         {
-            get { Font f = Box.SelectionFont; return f == null ? "" : m_Owner.DocumentFontName(f.Name); }
+            get { return m_Owner.DocumentFontName(m_Owner.SelectionStartFont().Name); }
             set { if (!string.IsNullOrEmpty(value)) m_Owner.ApplyFont(f => new Font(value, f.Size, f.Style)); m_Owner.RememberFontName(value); }
         }
 
         /// <summary>Twips (points * 20).</summary>
         public int FontSize
         {
-            get { Font f = Box.SelectionFont; return f == null ? 0 : (int)Math.Round(f.SizeInPoints * 20); }
+            get { return (int)Math.Round(m_Owner.SelectionStartFont().SizeInPoints * 20); }
             set { if (value > 0) m_Owner.ApplyFont(f => new Font(f.FontFamily, value / 20f, f.Style)); }
         }
 
@@ -59,10 +59,12 @@ namespace TXTextControl
             set { Box.SelectionColor = value; m_Owner.OnEdited(); }
         }
 
+        /// <summary>Text background (the program's search highlight); not written into the RTF, so it does not
+        /// count as a change of the document.</summary>
         public Color TextBackColor
         {
             get { return Box.SelectionBackColor; }
-            set { Box.SelectionBackColor = value; m_Owner.OnEdited(); }
+            set { Box.SelectionBackColor = value; }
         }
 
         /// <summary>Name of the formatting style; setting it applies the style's character format.</summary>
@@ -85,11 +87,12 @@ namespace TXTextControl
                 Box.SelectionAlignment = value.Alignment >= 0 && value.Alignment <= 2 ? (System.Windows.Forms.HorizontalAlignment)value.Alignment : System.Windows.Forms.HorizontalAlignment.Left;
                 Box.SelectionIndent = value.LeftIndent / 15;
                 Box.SelectionRightIndent = value.RightIndent / 15;
+                m_Owner.HasAlignment = true;
                 m_Owner.OnEdited();
             }
         }
 
-        private bool Style(FontStyle s) { Font f = Box.SelectionFont; return f != null && (f.Style & s) != 0; }
+        private bool Style(FontStyle s) { return (m_Owner.SelectionStartFont().Style & s) != 0; }
 
         private void SetStyle(FontStyle s, bool on) { m_Owner.ApplyFont(f => new Font(f, on ? f.Style | s : f.Style & ~s)); }
     }

@@ -85,14 +85,12 @@ namespace TXTextControl
             m_Owner.OnEdited();
             return true;
         }
-        public int Count { get { return Items.Count; } }
         public IEnumerator GetEnumerator() { return Items.GetEnumerator(); }
     }
 
     public class InlineStyleCollection : IEnumerable
     {
         internal readonly List<InlineStyle> Items = new List<InlineStyle>();
-        public int Count { get { return Items.Count; } }
         public IEnumerator GetEnumerator() { return Items.GetEnumerator(); }
     }
 }

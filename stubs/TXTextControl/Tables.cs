@@ -26,11 +26,10 @@ namespace TXTextControl
 
     public class TableCell
     {
-        internal TableCell(int start, int length, int row, int column) { Start = start; Length = length; Row = row; Column = column; }
+        internal TableCell(int start, int length, int column) { Start = start; Length = length; Column = column; }
         /// <summary>1-based text position, as TextField.Start.</summary>
         public int Start { get; }
         public int Length { get; }
-        public int Row { get; }
         /// <summary>1-based.</summary>
         public int Column { get; }
     }
@@ -69,7 +68,7 @@ namespace TXTextControl
         public bool Remove() { return m_Table.Owner.TableRemoveRows(m_Table); }
     }
 
-    public class TableCollection : IEnumerable
+    public class TableCollection
     {
         private readonly TextControl m_Owner;
         internal readonly List<Table> Items = new List<Table>();
@@ -79,7 +78,6 @@ namespace TXTextControl
         /// <summary>The table at the caret, or Nothing.</summary>
         public Table GetItem() { return m_Owner == null ? null : m_Owner.TableAtCaret(); }
         public int Count { get { return Items.Count; } }
-        public IEnumerator GetEnumerator() { return Items.ToArray().GetEnumerator(); }
     }
 
     public class Line
@@ -106,7 +104,7 @@ namespace TXTextControl
         internal int BoxPos;
     }
 
-    public class TextFrameCollection : IEnumerable
+    public class TextFrameCollection
     {
         private readonly TextControl m_Owner;
         internal readonly List<TextFrame> Items = new List<TextFrame>();
@@ -121,7 +119,5 @@ namespace TXTextControl
             m_Owner.OnEdited();
             return true;
         }
-        public int Count { get { return Items.Count; } }
-        public IEnumerator GetEnumerator() { return Items.ToArray().GetEnumerator(); }
     }
 }

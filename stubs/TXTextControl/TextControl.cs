@@ -25,6 +25,8 @@ namespace TXTextControl
         private EditMode m_EditMode = EditMode.Edit;
         private int m_iZoomFactor = 100;
         internal string CurrentStyleName = "";
+        /// <summary>Some paragraph is (or was) not left-aligned: Save then writes the alignments.</summary>
+        internal bool HasAlignment;
         /// <summary>The style sheet group of the loaded RTF (written back as read).</summary>
         internal string StyleSheet;
         /// <summary>Installed font name -> font name the document asked for.</summary>
@@ -43,7 +45,8 @@ namespace TXTextControl
             Box.MouseDown += (s, e) => OnMouseDown(e);
             Box.MouseMove += (s, e) => OnMouseMove(e);
             Box.MouseUp += (s, e) => OnMouseUp(e);
-            Box.MouseClick += (s, e) => OnMouseClick(e);
+            // A right click on an image or text frame is reported as such (Box_MouseUp), not again as a click.
+            Box.MouseClick += (s, e) => { if (e.Button != MouseButtons.Right || !IsObjectAt(Box.GetCharIndexFromPosition(e.Location))) OnMouseClick(e); };
             Box.MouseDoubleClick += (s, e) => OnMouseDoubleClick(e);
             Box.GotFocus += (s, e) => OnGotFocus(e);
             Box.LostFocus += (s, e) => OnLostFocus(e);
@@ -154,6 +157,13 @@ namespace TXTextControl
             HeaderFooterActivated?.Invoke(this, new HeaderFooterEventArgs(headerFooter));
         }
 
+        private bool IsObjectAt(int p)
+        {
+            foreach (Image img in Images.Items) if (img.BoxPos == p || img.BoxPos == p + 1) return true;
+            foreach (TextFrame f in TextFrames.Items) if (f.BoxPos == p) return true;
+            return false;
+        }
+
         // A click on a link (Ctrl+click while editing) follows it; a right click at an image position reports it.
         private void Box_MouseUp(object sender, MouseEventArgs e)
         {
@@ -166,7 +176,7 @@ namespace TXTextControl
                     foreach (TextFrame f in TextFrames.Items) if (f.BoxPos == p) { TextFrameRightClicked?.Invoke(this, new TextFrameEventArgs(f)); return; }
                     return;
                 }
-                if (e.Button != MouseButtons.Left || Box.SelectionLength > 0) return;
+                if (e.Button != MouseButtons.Left || BoxSelectionLength > 0) return;
                 if (m_EditMode == EditMode.Edit && (ModifierKeys & Keys.Control) == 0) return;
                 foreach (HypertextLink l in HypertextLinks.Items) if (p >= l.BoxStart && p < l.BoxEnd) { HypertextLinkClicked?.Invoke(this, new HypertextLinkEventArgs(l)); return; }
                 foreach (DocumentLink l in DocumentLinks.Items) if (p >= l.BoxStart && p < l.BoxEnd) { DocumentLinkClicked?.Invoke(this, new DocumentLinkEventArgs(l)); return; }
@@ -176,6 +186,10 @@ namespace TXTextControl
 #endregion
 
 #region Control
+        /// <summary>A page wide: a never shown editor (the program's dummies) would otherwise wrap its text
+        /// at zero width, which makes every change in Mono's RichTextBox very slow.</summary>
+        protected override Size DefaultSize { get { return new Size(800, 600); } }
+
         protected override void OnBackColorChanged(EventArgs e) { base.OnBackColorChanged(e); Box.BackColor = BackColor; }
         protected override void OnCursorChanged(EventArgs e) { base.OnCursorChanged(e); Box.Cursor = Cursor; }
         protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); Box.Font = Font; RememberFontName(Font.OriginalFontName ?? Font.Name); }
@@ -185,13 +199,25 @@ namespace TXTextControl
 
         public void Copy() { Box.Copy(); }
         public void Cut() { if (m_EditMode == EditMode.Edit) Box.Cut(); }
-        public void Paste() { if (m_EditMode == EditMode.Edit) Box.Paste(); }
+        /// <summary>Rich text goes in through SelectedRtf without the \par Mono's Copy writes at its end
+        /// (its Paste would add that line end).</summary>
+        public void Paste()
+        {
+            if (m_EditMode != EditMode.Edit) return;
+            IDataObject data = Clipboard.GetDataObject();
+            string rtf = data == null ? null : data.GetData(DataFormats.Rtf) as string;
+            if (rtf == null) Box.Paste();
+            else Box.SelectedRtf = System.Text.RegularExpressions.Regex.Replace(rtf, @"\\par\s*\}\s*$", "}");
+        }
         public void Undo() { if (m_EditMode == EditMode.Edit && Box.CanUndo) Box.Undo(); }
         public void Redo() { if (m_EditMode == EditMode.Edit && Box.CanRedo) Box.Redo(); }
         public void SelectAll() { Box.SelectAll(); }
 #endregion
 
 #region Positions
+        /// <summary>Length of the selection in RichTextBox positions (Mono's SelectionLength counts a line end as two).</summary>
+        internal int BoxSelectionLength { get { return Box.SelectedText.Length; } }
+
         internal static string Norm(string s) { return (s ?? "").Replace("\r\n", "\n").Replace('\r', '\n'); }
 
         /// <summary>Text position (CRLF counted as two) -> RichTextBox position.</summary>
@@ -324,41 +350,60 @@ namespace TXTextControl
         internal void ReplaceBoxRange(TextField field, string text)
         {
             text = Norm(text);
-            int selStart = Box.SelectionStart, selLength = Box.SelectionLength;
+            int selStart = Box.SelectionStart, selLength = BoxSelectionLength;
             int at = field.BoxStart, removed = field.BoxEnd - field.BoxStart;
             SuppressedEdit(() => { Box.Select(at, removed); Box.SelectedText = text; });
             ShiftAnchors(at, removed, text.Length, field);
             field.BoxStart = at;
             field.BoxEnd = at + text.Length;
             Box.Select(Math.Min(selStart, Box.TextLength), 0);
-            if (selLength > 0) Box.SelectionLength = Math.Min(selLength, Box.TextLength - Box.SelectionStart);
+            if (selLength > 0) Box.Select(Box.SelectionStart, Math.Min(selLength, Box.TextLength - Box.SelectionStart));
             OnEdited();
         }
 
         /// <summary>Changes the font of every run in the selection (keeping what the change does not touch).</summary>
+        /// <summary>Font at the start of the selection (Mono reports no reliable font for a range over line ends).</summary>
+        internal Font SelectionStartFont()
+        {
+            int start = Box.SelectionStart, length = BoxSelectionLength;
+            if (length == 0) return Box.SelectionFont ?? Box.Font;
+            string text = Box.Text;
+            int i = start;
+            while (i < start + length - 1 && i < text.Length && text[i] == '\n') i++;
+            Box.Select(i, 1);
+            Font f = Box.SelectionFont ?? Box.Font;
+            Box.Select(start, length);
+            return f;
+        }
+
+        /// <summary>Changes the font of every run in the selection (keeping what the change does not touch);
+        /// a long selection (over 2000 characters) gets the changed font of its first character.</summary>
         internal void ApplyFont(Func<Font, Font> change)
         {
-            int start = Box.SelectionStart, length = Box.SelectionLength;
-            Font whole = Box.SelectionFont;
-            if (whole != null || length == 0)
+            int start = Box.SelectionStart, length = BoxSelectionLength;
+            if (length == 0 || length > 2000)
             {
-                Box.SelectionFont = change(whole ?? Box.Font);
+                Box.SelectionFont = change(SelectionStartFont());
+                OnEdited();
+                return;
             }
-            else
+            string text = Box.Text;
+            int end = Math.Min(start + length, text.Length), i = start;
+            while (i < end)
             {
-                int i = start;
-                while (i < start + length)
+                Box.Select(i, 1);
+                Font f = Box.SelectionFont ?? Box.Font;
+                int j = i + 1;
+                while (j < end)
                 {
-                    Box.Select(i, 1);
-                    Font f = Box.SelectionFont ?? Box.Font;
-                    int j = i + 1;
-                    while (j < start + length) { Box.Select(j, 1); Font g = Box.SelectionFont; if (g == null || !g.Equals(f)) break; j++; }
-                    Box.Select(i, j - i);
-                    Box.SelectionFont = change(f);
-                    i = j;
+                    if (text[j] != '\n') { Box.Select(j, 1); Font g = Box.SelectionFont; if (g == null || !g.Equals(f)) break; }
+                    j++;
                 }
-                Box.Select(start, length);
+                Box.Select(i, j - i);
+                Box.SelectionFont = change(f);
+                i = j;
             }
+            Box.Select(start, length);
             OnEdited();
         }
 
@@ -435,7 +480,7 @@ namespace TXTextControl
                 {
                     int e = s.IndexOf('\t', p, rows[r][1] - p);
                     int end = e < 0 ? rows[r][1] : e;
-                    cells.Add(new TableCell(FromBox(p) + 1, FromBox(end) - FromBox(p), r + 1, c++));
+                    cells.Add(new TableCell(FromBox(p) + 1, FromBox(end) - FromBox(p), c++));
                     if (e < 0) break;
                     p = e + 1;
                 }
@@ -515,10 +560,10 @@ namespace TXTextControl
         {
             var all = TableRows(t);
             int first = 0, last = all.Count - 1;
-            if (Box.SelectionLength == 0) { first = last = CaretRow(t); }
+            if (BoxSelectionLength == 0) { first = last = CaretRow(t); }
             else
             {
-                int a = Box.SelectionStart, b = a + Box.SelectionLength;
+                int a = Box.SelectionStart, b = a + BoxSelectionLength;
                 first = all.FindIndex(x => a <= x[1]); last = all.FindLastIndex(x => b > x[0]);
                 if (first < 0) first = 0; if (last < first) last = first;
             }

@@ -299,8 +299,9 @@ namespace XtremeSuite
                 m_lstBars.Insert(Math.Min(iPosition, m_lstBars.Count), oBar);
                 iPosition++;
             }
-            // Restack the strips: menu bar at the back (top), then the tool bars in order.
-            for (int i = m_lstBars.Count - 1; i >= 0; i--)
+            // Restack the strips: each goes to the front, so the last bar docks lowest and the
+            // menu bar (at the back) stays on top.
+            for (int i = 0; i < m_lstBars.Count; i++)
             {
                 if (m_lstBars[i].Position != XTPBarPosition.xtpBarPopup)
                 {

@@ -29,14 +29,6 @@ Public Class DataLayerTests
         Next
     End Sub
 
-    Private Shared Function ModelDatabase() As String
-        Dim sBase As String = AppDomain.CurrentDomain.BaseDirectory
-        For Each sPath As String In New String() {Path.Combine(sBase, "model.khm"), Path.Combine(sBase, "../../../008_KnowHowDB/src/bin/Debug/model.khm")}
-            If File.Exists(sPath) Then Return Path.GetFullPath(sPath)
-        Next
-        Throw New FileNotFoundException("model.khm")
-    End Function
-
     ''' <summary>
     ''' A local Access environment on a fresh copy of model.khm (.khd, so no lock file is awaited).
     ''' </summary>
@@ -49,7 +41,7 @@ Public Class DataLayerTests
         Environment.DBDataSource = Path.Combine(m_sFolder, "test.khd")
         Environment.DBPassword = ""
         Environment.ConnectionString = ""
-        If Not File.Exists(Environment.DBDataSource) Then File.Copy(ModelDatabase(), Environment.DBDataSource)
+        If Not File.Exists(Environment.DBDataSource) Then File.Copy(clsMainWindowFixture.ModelDatabase(), Environment.DBDataSource)
         Return Environment
     End Function
 

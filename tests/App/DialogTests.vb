@@ -193,6 +193,39 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub Hyperlinks_InsertsALinkOfTheSelectionAndEditsItAtTheCaret()
+        Using tx As New TXTextControl.TextControl
+            tx.CreateControl()
+            tx.Text = "see the site here"
+            tx.Selection.Start = 4
+            tx.Selection.Length = 8
+            Using frm As New frmHyperlinks(tx)
+                frm.Show()
+                Assert.Equal("the site", Find(Of TextBox)(frm, "txtText").Text)
+                ' Neither an address nor a target: the dialog stays open.
+                Assert.Equal(DialogResult.None, Click(frm, "cmdOK"))
+                Assert.Single(m_Messages)
+                Find(Of TextBox)(frm, "txtAddress").Text = "http://example.org"
+                Assert.Equal(DialogResult.OK, Click(frm, "cmdOK"))
+            End Using
+            Assert.Equal(1, tx.HypertextLinks.Cast(Of TXTextControl.HypertextLink)().Count())
+            Assert.Equal("see the site here", tx.Text)
+
+            ' At the link the dialog edits it instead of adding one.
+            tx.Selection.Start = 6
+            tx.Selection.Length = 0
+            Using frm As New frmHyperlinks(tx)
+                frm.Show()
+                Assert.Equal("http://example.org", Find(Of TextBox)(frm, "txtAddress").Text)
+                Find(Of TextBox)(frm, "txtAddress").Text = "http://example.com"
+                Assert.Equal(DialogResult.OK, Click(frm, "cmdOK"))
+            End Using
+            Assert.Equal(1, tx.HypertextLinks.Cast(Of TXTextControl.HypertextLink)().Count())
+            Assert.Equal("http://example.com", tx.HypertextLinks.Cast(Of TXTextControl.HypertextLink)().Single().Target)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub frmMain_EnablesTheToolCommands()
         Dim frm As New frmMain(Nothing, Nothing, Nothing, Nothing, Nothing)
         Try

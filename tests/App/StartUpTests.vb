@@ -18,20 +18,12 @@ Public Class StartUpTests
         GetType(clsMain).GetField(sName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static).SetValue(Nothing, oValue)
     End Sub
 
-    Private Shared Function ModelDatabase() As String
-        Dim sBase As String = AppDomain.CurrentDomain.BaseDirectory
-        For Each sPath As String In New String() {Path.Combine(sBase, "model.khm"), Path.Combine(sBase, "../../../008_KnowHowDB/src/bin/Debug/model.khm")}
-            If File.Exists(sPath) Then Return Path.GetFullPath(sPath)
-        Next
-        Throw New FileNotFoundException("model.khm")
-    End Function
-
     ''' <summary>
     ''' Writes StartUpConfig.xml and one local environment, reads them as clsMain.main does and
     ''' hands the configuration to clsMain.
     ''' </summary>
     Private Function Prepare(ByVal iVType As Integer, ByVal sDataSource As String) As IConfig
-        File.Copy(ModelDatabase(), Path.Combine(m_sFolder, "model.khm"))
+        File.Copy(clsMainWindowFixture.ModelDatabase(), Path.Combine(m_sFolder, "model.khm"))
         WriteFile("StartUpConfig.xml", "<StartUpConfig><StartUpConfig><STARTUPLANGUAGE>en</STARTUPLANGUAGE><CONFIGPATHLOCAL>" & m_sFolder & "/</CONFIGPATHLOCAL>" & _
                   "<CONFIGPATHSERVER /><VTYPE>" & iVType & "</VTYPE><STARTUPENVIRONMENT /><LASTUSERNAME>SysAdmin</LASTUSERNAME>" & _
                   "<SHOWSYSTEMREQUIREMENT>0</SHOWSYSTEMREQUIREMENT><SHOWFREEEDITION>0</SHOWFREEEDITION><SHOWEDITIONS>0</SHOWEDITIONS></StartUpConfig></StartUpConfig>")

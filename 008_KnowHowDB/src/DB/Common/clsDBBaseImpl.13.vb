@@ -326,7 +326,7 @@ Partial Public MustInherit Class clsDBBaseImpl
                 'Divers Options (Mark Found Words, Export Path)
                 If (DbDataReader("TS_User_Divers_Options") Is System.DBNull.Value) Then
                     User.TS_User_Mark_Found_Words = True
-                    User.TS_User_Export_Path = True
+                    User.TS_User_Export_Path = ""
                     User.TS_User_Search_In_Links = False
                 Else
 

@@ -535,6 +535,35 @@ Namespace DB.Common
                 Log.Error.clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SaveCommandBarsLayout", "", True, m_ILogError, ex)
             End Try
         End Sub
+
+        ''' <summary>
+        ''' The docking options the Window and View menus change (tab position of the panes, locked
+        ''' panes); ReadUsers reads them back at the next login.
+        ''' </summary>
+        Private Sub DB_SaveDockingOptions(ByVal iDockingTabPosition As Integer, ByVal bLockDocking As Boolean, ByVal guidUserID As Guid)
+            Dim trans As System.Data.Common.DbTransaction = Nothing
+            Try
+                Dim cmd As System.Data.Common.DbCommand = GetNewDBCommand()
+                cmd.Connection = DBConn
+                Dim param(2) As System.Data.Common.DbParameter
+                For i = 0 To param.GetUpperBound(0)
+                    param(i) = GetNewDBParameter()
+                    param(i).ParameterName = i
+                    cmd.Parameters.Add(param(i))
+                Next
+                param(0).Value = iDockingTabPosition
+                param(1).Value = bLockDocking
+                param(2).Value = guidUserID
+                cmd.CommandText = "Update TS_User Set TS_User_Design_DockingTabPosition = @0, TS_User_Design_LockDocking = @1 WHERE TS_User_UserID = @2"
+                trans = GetNewDBTransaction(DBConn)
+                cmd.Transaction = trans
+                cmd.ExecuteNonQuery()
+                trans.Commit()
+            Catch ex As Exception
+                trans.Rollback()
+                Log.Error.clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SaveDockingOptions", "", True, m_ILogError, ex)
+            End Try
+        End Sub
 #End Region
 
     End Class

@@ -30,6 +30,9 @@ Namespace DB.Common
             Dim reader As System.Data.Common.DbDataReader = Nothing
             Dim readerLinks As System.Data.Common.DbDataReader = Nothing
             Try
+                ' The hidden controls are made on first use, on the calling (UI) thread.
+                If m_DummyTextControl Is Nothing Then m_DummyTextControl = New TXTextControl.TextControl : m_DummyTextControl.CreateControl()
+                If m_DummyTextControlInlineStyles Is Nothing Then m_DummyTextControlInlineStyles = New TXTextControl.TextControl : m_DummyTextControlInlineStyles.CreateControl()
                 ' There is one cache per category level, keyed by name only. A name met again at
                 ' the same level reuses the first category made for it, even under a different
                 ' parent, so each name is created once per level per import.

@@ -144,10 +144,11 @@ Public Class frmHistoryShowItem
     End Sub
 
     ''' <summary>
-    ''' FillItem runs on every activation, so the record is reloaded from the database and the
-    ''' document is rebuilt each time the window regains focus, not just once.
+    ''' FillItem runs when the window is first shown and on every activation, so the record is
+    ''' reloaded from the database and the document is rebuilt each time the window regains focus.
+    ''' Mono raises no Activated without a window manager, hence Shown as well.
     ''' </summary>
-    Private Sub frmHistoryShowItem_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub frmHistoryShowItem_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
         Try
             FillItem()
         Catch ex As Exception

@@ -17,6 +17,10 @@ Public Class frmInstallWizardFrame
     ''' Instanz des Sprach-Objekts
     ''' </summary>
     Private m_ILanguages As ILanguages
+    ''' <summary>
+    ''' The program's configuration (StartUpConfig.xml, environments), written by Finish
+    ''' </summary>
+    Private m_IConfig As ch.daltador.utils.Xml.Config.IConfig
 
     ' Alle Controls, die bei der Installation angezeigt werden
     Private WithEvents m_ILanguageSelection As ILanguageSelection
@@ -123,6 +127,7 @@ Public Class frmInstallWizardFrame
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
         m_ILogError = clsLogError.GetInstance
         m_ILanguages = clsXmlLanguages.GetInstance
+        m_IConfig = ch.daltador.utils.Xml.Config.clsConfig.GetInstance
         ' The form keeps its default icon when no application icon is set.
         If Not clsMain.ApplicationIcon Is Nothing Then
             Me.Icon = clsMain.ApplicationIcon
@@ -657,9 +662,11 @@ Public Class frmInstallWizardFrame
     ''' </summary>
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
-        ' Finish only closes the form. No page values are read or stored here.
+        ' Finish stores what the pages chose; the form stays open if that fails.
         Try
 
+            If Not WriteInstallation() Then Exit Sub
+            Me.DialogResult = Windows.Forms.DialogResult.OK
             ' aktuelles Form schliessen
             Me.Close()
 
@@ -670,6 +677,78 @@ Public Class frmInstallWizardFrame
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Cancel closes the wizard without storing anything.
+    ''' </summary>
+    Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
+
+        Try
+
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
+
+        Catch ex As Exception
+
+            Call clsLogError.ErrorOccured(Me.Name, "cmdCancel_Click", , True, m_ILogError, ex)
+
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Stores the choices through the configuration: the start language; for a multi-user version
+    ''' a multi-user edition (Professional unless Professional or Enterprise is set); the settings
+    ''' folder (empty = program folder) as local folder, for a multi-user version as server folder;
+    ''' for Access the database of the first local environment (the chosen file, else one named
+    ''' after the environment in the settings folder), made from the model database if missing.
+    ''' The language file is always read from the program folder, so the language path is not
+    ''' stored; for SQL Server the environment stays without database and the repair dialog of the
+    ''' login asks for server and catalog.
+    ''' </summary>
+    Private Function WriteInstallation() As Boolean
+
+        Try
+
+            Dim bMultiUser As Boolean = (m_IVersionType.VersionType = ctrlVersionType.VersionType.MULTI_USER)
+            Dim sVType As String = "-"
+            If bMultiUser And m_IConfig.XmlVType <> clsMain.VERSION_TYPE_PROFESSIONAL And m_IConfig.XmlVType <> clsMain.VERSION_TYPE_ENTERPRISE Then
+                m_IConfig.XmlVType = clsMain.VERSION_TYPE_PROFESSIONAL
+                sVType = CStr(clsMain.VERSION_TYPE_PROFESSIONAL)
+            End If
+            Dim sLanguage As String = m_ILanguageSelection.SelectedLanguage
+            If sLanguage = "" Then sLanguage = "-" Else m_IConfig.StartUpLanguage = sLanguage
+            If Not m_IConfig.WriteStartUpConfigToXml(sLanguage, "-", "-", "-", "-", "-", "-", "-", sVType) Then Return False
+
+            Dim sConfigPath As String = m_IConfigPath.ConfigPath
+            If sConfigPath = "" Then sConfigPath = Application.StartupPath
+            If Not sConfigPath.EndsWith("\") Then sConfigPath &= "\"
+            Dim sEnvironmentsFile As String = m_IConfig.GetEnvironmentsFilePathLocal
+            If bMultiUser Then
+                m_IConfig.SetConfigPathServer(sConfigPath)
+            Else
+                m_IConfig.SetConfigPathLocal(sConfigPath)
+                ' The environments move with the settings folder.
+                If Not System.IO.File.Exists(m_IConfig.GetEnvironmentsFilePathLocal) Then System.IO.File.Copy(sEnvironmentsFile, m_IConfig.GetEnvironmentsFilePathLocal)
+            End If
+
+            If m_IDBType.DBType = clsMain.DBTypes.ACCESS And m_IConfig.EnvironmentsLocal.Count > 0 Then
+                Dim Environment As ch.daltador.utils.Xml.Config.modEnvironment = m_IConfig.EnvironmentsLocal(0)
+                Dim sDataSource As String = m_IDBConfigurationAccess.SystemDBPath
+                If sDataSource = "" Then sDataSource = sConfigPath & Environment.EnvironmentName & ".khd"
+                If Not System.IO.File.Exists(sDataSource) Then System.IO.File.Copy(m_IConfig.GetStandardModelDatabasePath, sDataSource)
+                m_IConfig.EditEnvironmentLocal(Environment.EnvironmentID, Environment.EnvironmentName, CStr(clsMain.DBTypes.ACCESS), sDataSource, "", "", "", "")
+                If Not m_IConfig.WriteEnvironmentLocalToXml(m_IConfig.GetEnvironmentsFilePathLocal) Then Return False
+            End If
+            Return True
+
+        Catch ex As Exception
+
+            Call clsLogError.ErrorOccured(Me.Name, "WriteInstallation", , True, m_ILogError, ex)
+            Return False
+
+        End Try
+
+    End Function
 #End Region
 
 End Class

@@ -183,6 +183,8 @@ Public Class frmLinks
             If Me.lstListView.SelectedItems.Count = 1 And Not m_IfrmPicturePreview Is Nothing Then
                 Dim oLink As modLinks = CType(Me.lstListView.SelectedItems(0).Tag, modLinks)
                 If oLink.TypeID = clsMain.LINKTYPE_FILE_ID Then
+                    ' Opening a record leaves the picture pane inactive; a chosen file link wakes it.
+                    m_IfrmPicturePreview.SetFormActive()
                     m_IfrmPicturePreview.ShowPicture(GetLinkPath(oLink))
                 End If
             End If

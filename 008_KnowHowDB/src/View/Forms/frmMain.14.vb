@@ -20,6 +20,7 @@ Partial Public Class frmMain
     Private Const i_msg_BACKUP_SUCCEEDED As Integer = 107
     Private Const i_msg_BACKUP_ONLY_ACCESS As Integer = 108
     Private Const i_msg_COMPACT_ONLY_ACCESS As Integer = 109
+    Private Const i_msg_OPEN_LINK_FAILD As Integer = 110
 
     ''' <summary>
     ''' New database (1606): a new environment whose database is a copy of model.khm, made as in
@@ -49,7 +50,6 @@ Partial Public Class frmMain
                 m_IConfig.WriteEnvironmentServerToXml(m_IConfig.GetEnvironmentsFilePathServer)
             End If
             'The login of the next start offers the new environment first
-            m_IConfig.SetEnvironmentActive(Environment.EnvironmentID, bLocal)
             m_IConfig.WriteStartUpConfigToXml("-", "-", "-", Environment.EnvironmentID, "-", "-", "-", "-", "-")
 
             If MsgBox(m_ILanguages.GetLanguageText(Me.Name, i_msg_NEWDATABASE_RESTART), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "KnowHowDB") = MsgBoxResult.Yes Then
@@ -223,7 +223,12 @@ Partial Public Class frmMain
                 Case clsMain.MNU_HELP_WEBSITE_ID : sLink = IIf(bGerman, clsMain.HELP_WEBSITE_LINK, clsMain.HELP_WEBSITE_LINK_EN)
                 Case clsMain.MNU_HELP_ONLINEHELP_ID : sLink = IIf(bGerman, clsMain.HELP_ONLINEHELP_LINK, clsMain.HELP_ONLINEHELP_LINK_EN)
             End Select
-            If sLink <> "" Then Process.Start(sLink)
+            Try
+                If sLink <> "" Then Process.Start(sLink)
+            Catch exStart As System.ComponentModel.Win32Exception
+                'No browser: the address is shown so that it can be opened by hand
+                MsgBox(Replace(m_ILanguages.GetLanguageText(Me.Name, i_msg_OPEN_LINK_FAILD), "%1", sLink), MsgBoxStyle.Information, "KnowHowDB")
+            End Try
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "OpenHelpLink", "", True, m_ILogError, ex)
         End Try

@@ -424,6 +424,8 @@ Partial Public Class frmMain
     ''' </summary>
     Public Function DragDropKnowHowItems(ByRef DragKnowHowItemList As Generic.List(Of modDragKnowHowItem), ByVal guidDestinationRecordID As Guid, ByVal sDestinationRecordType As String) As Boolean Implements I_frmMain.DragDropKnowHowItems
         Try
+            ' Paste before anything was cut or copied: nothing to drop.
+            If DragKnowHowItemList Is Nothing Then Return False
             If DragKnowHowItemList.Count = 1 Then
                 'only one item to drop
                 If DragKnowHowItemList.Item(0).RecordType = "r" Or DragKnowHowItemList.Item(0).RecordType = "d" Then

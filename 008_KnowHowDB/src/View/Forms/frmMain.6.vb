@@ -703,11 +703,12 @@ Partial Public Class frmMain
 
 
                                 If m_IDBData.RestoreItems(restoreItems) Then
-                                    m_IfrmTreeView.FillTreeView()
-                                    'Remove all restored Items from listview
+                                    'Remove all restored Items from listview (before the tree is
+                                    'filled again, which clears the list's selection)
                                     For Each li As ListViewItem In lstList.SelectedItems
                                         lstList.Items.Remove(li)
                                     Next
+                                    m_IfrmTreeView.FillTreeView()
                                 Else
                                     MsgBox(m_ILanguages.GetLanguageText(Me.Name, 26), MsgBoxStyle.Information, "KnowHowDB")
                                 End If

@@ -384,12 +384,19 @@ Partial Public Class frmMain
         End Try
     End Sub
 
+    Private m_bRemovingOtherSelections As Boolean = False
+
     ''' <summary>
     ''' Keeps the selection only in the pane given by iPaneID and clears the others. 2 keeps the
     ''' tree, 3 the list view, 4 the favorites and 9 lstList. Any other ID is stored but clears
     ''' nothing.
     ''' </summary>
     Private Sub LastSelectionDoneIn(ByVal iPaneID As Integer) Implements KnowHowDB.View.Interface.I_frmMain.LastSelectionDoneIn
+        ' Clearing the other panes' selections raises their selection events, which call this
+        ' again; those calls are ignored, so the pane given here keeps its selection and stays
+        ' the last one.
+        If m_bRemovingOtherSelections Then Exit Sub
+        m_bRemovingOtherSelections = True
         Try
             m_iLastSelectdPaneForRecordFunctions = iPaneID
 
@@ -413,6 +420,8 @@ Partial Public Class frmMain
             End Select
         Catch ex As Exception
             Log.Error.clsLogError.ErrorOccured(Me.Name, "RemoveAllSelection", "", True, m_ILogError, ex)
+        Finally
+            m_bRemovingOtherSelections = False
         End Try
     End Sub
 

@@ -378,6 +378,10 @@ Public Class frmTreeView
             If bSetFocusToNodeAfterInsert = True Then
 
                 '//Set focus to record after insert
+                ' Selecting a node expands its category, which reloads the category's nodes
+                ' (BeforeExpand) and drops the node added above; so the category is expanded first
+                ' and the loaded node is the one looked up below.
+                If Not nodeNewNode.Parent Is Nothing AndAlso Not nodeNewNode.Parent.IsExpanded Then nodeNewNode.Parent.Expand()
                 trvTreeView.Focus()
 
                 Application.DoEvents()

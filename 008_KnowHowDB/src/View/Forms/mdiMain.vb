@@ -321,6 +321,7 @@ Public Class mdiMain
                 Case 5 : Me.AxCommandBars_mdiMain.VisualTheme = XTPVisualTheme.xtpThemeWhidbey
                 Case Else : Me.AxCommandBars_mdiMain.VisualTheme = XTPVisualTheme.xtpThemeOffice2003
             End Select
+            Me.AxCommandBars_mdiMain.RecalcLayout()
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "SetCommandBarsStyle", "", True, m_ILogError, ex)
         End Try
@@ -446,6 +447,7 @@ Public Class mdiMain
                         If m_MenueStructure.ContainsKey(iMenueID) Then Exit Sub
                         m_IfrmMain.ExecuteMenue(iMenueID)
                         If iMenueID = 1314 Or iMenueID = 1315 Or iMenueID = 1316 Then SetViewMode(GetViewModeOfMenue(iMenueID))
+                        If iMenueID = 1619 Then SetCommandBarsStyle()
                 End Select
             End With
         Catch ex As Exception

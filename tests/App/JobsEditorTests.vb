@@ -1,0 +1,373 @@
+Imports KnowHowDB
+Imports KnowHowDB.Model.DB
+Imports KnowHowDB.View.Forms
+
+''' <summary>
+''' Jobs 35-53: editing the open entry's text through the menu commands as the menu bar gives them,
+''' each checked in the editor and in the RTF saved to the database; then rules and error paths.
+''' </summary>
+Public Class JobsEditorTests
+    Inherits clsMainWindowFixture
+
+#Region "Helpers"
+
+    Private m_guidEntry As Guid
+
+    Private Function Editor() As TXTextControl.TextControl
+        Return Find(Of TXTextControl.TextControl)(frmMain, "TextControl1")
+    End Function
+
+    ''' <summary>Starts the window with entry "Note" (this text) on the desktop, opened, text focused.</summary>
+    Private Sub OpenEntry(Optional ByVal sText As String = "alpha beta gamma")
+        Start()
+        Dim Item As New modKnowHowItem
+        Assert.True(DB.MakeNewEntry(Guid.Empty, DB.Desktop.RecordID, "k", "Note", "", "{\rtf1 " & sText & "}", sText, "", Item))
+        m_guidEntry = Item.RecordID
+        Execute(clsMain.MNU_VIEW_REFRESH_ID)
+        ClickNode("Note")
+        Raise(frmMain, "TextControl1_GotFocus", Editor, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Saves the entry (menu) and returns the RTF the database holds.</summary>
+    Private Function SavedRtf() As String
+        Execute(clsMain.MNU_FILE_SAVE_RECORD_ID)
+        Dim Item As New modKnowHowItem
+        Assert.True(DB.GetRecord(m_guidEntry, False, False, Item))
+        Return Item.Divers
+    End Function
+
+    Private Function Changed() As Boolean
+        Return GetField(Of Boolean)(frmMain, "m_bOpenRecordChanged")
+    End Function
+
+    ''' <summary>Selects the first occurrence of this text.</summary>
+    Private Sub SelectText(ByVal sText As String)
+        Editor.Select(Editor.Text.IndexOf(sText), sText.Length)
+    End Sub
+
+    Private Shared Function AllControls(ByVal ctl As Control) As IEnumerable(Of Control)
+        Return ctl.Controls.Cast(Of Control)().SelectMany(Function(c) New Control() {c}.Concat(AllControls(c)))
+    End Function
+
+    Private Shared Sub Press(ByVal frm As Form, ByVal sButton As String)
+        Find(Of Button)(frm, sButton).PerformClick()
+    End Sub
+
+#End Region
+
+#Region "Jobs"
+
+    ''' <summary>Jobs 35, 36, 37: select all, copy, paste, undo, redo, cut, paste as plain text.</summary>
+    <Fact>
+    Public Sub ClipboardUndoRedoSelectAll()
+        OpenEntry()
+        Execute(clsMain.MNU_EDIT_SELECT_ALL_ID)
+        Assert.Equal("alpha beta gamma", Editor.Selection.Text)
+        SelectText("beta")
+        Execute(clsMain.MNU_EDIT_COPY_ID)
+        Editor.Select(Editor.Text.Length, 0)
+        Execute(clsMain.MNU_EDIT_PASTE_ID)
+        Assert.Equal("alpha beta gammabeta", Editor.Text)
+        SelectText("alpha ")
+        Execute(clsMain.MNU_EDIT_CUT_ID)
+        Assert.Equal("beta gammabeta", Editor.Text)
+        Execute(clsMain.MNU_EDIT_UNDO_ID)
+        Assert.Equal("alpha beta gammabeta", Editor.Text)
+        Execute(clsMain.MNU_EDIT_REDO_ID)
+        Assert.Equal("beta gammabeta", Editor.Text)
+        Clipboard.SetText("plain")
+        Editor.Select(0, 0)
+        Execute(clsMain.MNU_EDIT_PASTE_TEXT_ID)
+        Assert.True(Changed())
+        Assert.Contains("plainbeta gammabeta", SavedRtf())
+    End Sub
+
+    ''' <summary>Job 38: the format painter takes font, size and styles of the selection.</summary>
+    <Fact>
+    Public Sub FormatPainter_TakesTheSelectionsFormat()
+        OpenEntry()
+        SelectText("beta")
+        Execute(clsMain.MNU_FORMAT_BOLD_ID)
+        Execute(clsMain.MNU_EDIT_GET_FORMAT_ID)
+        Assert.True(GetField(Of Boolean)(frmMain, "m_bFontAvail"))
+        Assert.True(GetField(Of Boolean)(frmMain, "m_bFontBold"))
+        Assert.Equal(Editor.Selection.FontSize, GetField(Of Integer)(frmMain, "m_iFontSize"))
+    End Sub
+
+    ''' <summary>Job 39: find selects the hit; replace all replaces every word.</summary>
+    <Fact>
+    Public Sub FindAndReplace()
+        OpenEntry("one two one")
+        Answer("frmFind", Sub(frm)
+                              Find(Of TextBox)(frm, "txtFindOnFind").Text = "two"
+                              Press(frm, "cmdFindOnFind")
+                              frm.Close()
+                          End Sub)
+        Execute(clsMain.MNU_EDIT_FIND_ID)
+        DoEvents(500)
+        Assert.Equal("two", Editor.Selection.Text)
+        Answer("frmFind", Sub(frm)
+                              Find(Of TextBox)(frm, "txtFindOnReplace").Text = "one"
+                              Find(Of TextBox)(frm, "txtReplaceOnReplace").Text = "six"
+                              Press(frm, "cmdReplaceAllOnReplace")
+                              frm.Close()
+                          End Sub)
+        Execute(clsMain.MNU_EDIT_REPLACE_ID)
+        DoEvents(500)
+        Assert.Equal("six two six", Editor.Text)
+        Messages.Clear()
+        Assert.Contains("six two six", SavedRtf())
+    End Sub
+
+    ''' <summary>Job 40: bold, italic, underline and a bigger font are saved in the RTF.</summary>
+    <Fact>
+    Public Sub CharacterFormatting_IsSaved()
+        OpenEntry()
+        SelectText("beta")
+        Dim iSize As Integer = Editor.Selection.FontSize
+        Execute(clsMain.MNU_FORMAT_BOLD_ID)
+        Execute(clsMain.MNU_FORMAT_ITALIC_ID)
+        Execute(clsMain.MNU_FORMAT_UNDERLINED_ID)
+        Execute(clsMain.MNU_FORMAT_FONT_BIGGER_ID)
+        Assert.Equal(iSize + 20, Editor.Selection.FontSize)
+        Dim sRtf As String = SavedRtf()
+        Assert.Matches("\\b\\i\\ul|\\ul\\b\\i|\\b\\ul\\i|\\i\\b\\ul", sRtf.Replace(" ", ""))
+        Assert.Contains("\fs" & CStr((iSize + 20) \ 10), sRtf)
+        ClickNode("Note")
+        SelectText("beta")
+        Assert.True(Editor.Selection.Bold)
+    End Sub
+
+    ''' <summary>Job 41: centring and right alignment of paragraphs are saved.</summary>
+    <Fact>
+    Public Sub ParagraphAlignment_IsSaved()
+        OpenEntry("first\par second")
+        SelectText("first")
+        Execute(clsMain.MNU_FORMAT_CENTERED_ID)
+        SelectText("second")
+        Execute(clsMain.MNU_FORMAT_RIGHTALIGNED_ID)
+        Dim sRtf As String = SavedRtf()
+        Assert.Contains("\qc", sRtf)
+        Assert.Contains("\qr", sRtf)
+    End Sub
+
+    ''' <summary>Job 43: the view modes and control characters switch the editor.</summary>
+    <Fact>
+    Public Sub ViewModeAndControlChars()
+        OpenEntry()
+        Execute(clsMain.MNU_VIEW_VIEWMODE_PAGEVIEW_ID)
+        Assert.Equal(TXTextControl.ViewMode.PageView, Editor.ViewMode)
+        Execute(clsMain.MNU_VIEW_VIEWMODE_NORMAL_ID)
+        Assert.Equal(TXTextControl.ViewMode.Normal, Editor.ViewMode)
+        Dim bChars As Boolean = Editor.ControlChars
+        Execute(clsMain.MNU_VIEW_CONTROL_CHARS_ID)
+        Assert.NotEqual(bChars, Editor.ControlChars)
+    End Sub
+
+    ''' <summary>Jobs 46, 49: a page break and a header with the page number (page view asked) are saved.</summary>
+    <Fact>
+    Public Sub PageBreakAndHeader_AreSaved()
+        OpenEntry()
+        Editor.Select(5, 0)
+        Execute(clsMain.MNU_INSERT_PAGEBREAK_ID)
+        AnswerMessage("Yes")
+        Execute(clsMain.MNU_INSERT_HEADERANDFOOTER_INSERT_STANDARD_ID)
+        Assert.Equal(TXTextControl.ViewMode.PageView, Editor.ViewMode)
+        Execute(clsMain.MNU_INSERT_HEADERANDFOOTER_PAGES_ID)
+        Execute(clsMain.MNU_VIEW_HEADERANDFOOTER_SWITCH_ID)
+        Dim sRtf As String = SavedRtf()
+        Assert.Contains("\page", sRtf)
+        Assert.Contains("\header", sRtf)
+        Execute(clsMain.MNU_EDIT_DELETE_ALL_HEADERANDFOOTER_ID)
+        Assert.DoesNotContain("\header", SavedRtf())
+    End Sub
+
+    ''' <summary>Job 47: a hyperlink and a target are inserted and saved.</summary>
+    <Fact>
+    Public Sub HyperlinkAndTarget_AreSaved()
+        OpenEntry()
+        Editor.Select(Editor.Text.Length, 0)
+        Answer("frmHyperlinks", Sub(frm)
+                                    Find(Of TextBox)(frm, "txtText").Text = " site"
+                                    Find(Of TextBox)(frm, "txtAddress").Text = "http://example.org/"
+                                    Press(frm, "cmdOK")
+                                End Sub)
+        Execute(clsMain.MNU_INSERT_HYPERLINK_ID)
+        Assert.Equal(1, Editor.HypertextLinks.Cast(Of Object)().Count())
+        Editor.Select(0, 0)
+        Answer("frmTargetInsert", Sub(frm)
+                                      Find(Of TextBox)(frm, "txtTargetName").Text = "top"
+                                      Press(frm, "cmdOK")
+                                  End Sub)
+        Execute(clsMain.MNU_INSERT_TARGET_ID)
+        Assert.Equal(1, Editor.DocumentTargets.Cast(Of Object)().Count())
+        Dim sRtf As String = SavedRtf()
+        Assert.Contains("http://example.org/", sRtf)
+        Assert.Contains("top", sRtf)
+    End Sub
+
+    ''' <summary>Job 48: the chosen date goes into the text.</summary>
+    <Fact>
+    Public Sub InsertDate_IntoTheText()
+        OpenEntry()
+        Editor.Select(0, 0)
+        Answer("frmInsertDate", Sub(frm)
+                                    Find(Of MonthCalendar)(frm, "MonthCalendar1").SetDate(New Date(2024, 3, 5))
+                                    Press(frm, "cmdAcceptDate")
+                                End Sub)
+        Execute(clsMain.MNU_INSERT_DATE_ID)
+        Assert.StartsWith(New Date(2024, 3, 5).ToShortDateString(), Editor.Text)
+    End Sub
+
+    ''' <summary>Job 50: a 2 x 3 table, a row added below, saved as an RTF table.</summary>
+    <Fact>
+    Public Sub Table_CreatedAndSaved()
+        OpenEntry()
+        Editor.Select(Editor.Text.Length, 0)
+        Answer("frmCreateNewTable", Sub(frm)
+                                        Find(Of NumericUpDown)(frm, "numRowCount").Value = 2
+                                        Find(Of NumericUpDown)(frm, "numColumCount").Value = 3
+                                        Press(frm, "cmdOK")
+                                    End Sub)
+        Execute(clsMain.MNU_TABLE_INSERT_TABLE_ID)
+        Assert.Equal(1, Editor.Tables.Count)
+        Execute(clsMain.MNU_TABLE_INSERT_ROWS_BELOW_ID)
+        Execute(clsMain.MNU_TABLE_INSERT_COLUMS_RIGHT_ID)
+        Dim sRtf As String = SavedRtf()
+        Assert.Equal(3, System.Text.RegularExpressions.Regex.Matches(sRtf, "\\row\b").Count)
+        Assert.Equal(12, System.Text.RegularExpressions.Regex.Matches(sRtf, "\\cellx").Count)
+        Editor.Select(Editor.Text.IndexOf("gamma") + 6, 0)
+        Execute(clsMain.MNU_TABLE_DELETE_TABLE_ID)
+        Assert.DoesNotContain("\trowd", SavedRtf())
+    End Sub
+
+    ''' <summary>Job 51: a right click in the text opens the editor's menu; its entries do the commands.</summary>
+    <Fact>
+    Public Sub ContextMenu_DoesItsCommands()
+        OpenEntry()
+        SelectText("gamma")
+        Raise(frmMain, "TextControl1_MouseClick", Editor, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+        Dim Bars As Object = GetField(Of Object)(frmMain, "_AxCommandBars_frmMain")
+        Bars.Item(Bars.Count).FindControl(Id:=clsMain.MNU_FORMAT_BOLD_ID).Execute()
+        DoEvents(100)
+        Assert.True(Editor.Selection.Bold)
+        Assert.True(Changed())
+    End Sub
+
+    ''' <summary>Jobs 52, 53: preview and print without a printer change nothing; landscape page setup is saved.</summary>
+    <Fact>
+    Public Sub PageSetupPreviewPrint()
+        OpenEntry()
+        Dim Mode As TXTextControl.ViewMode = Editor.ViewMode
+        Execute(clsMain.MNU_FILE_PRINT_ID)
+        Answer("InputBox", Sub(frm) frm.Close())
+        Execute(clsMain.MNU_FILE_PRINT_PREVIEW_ID)
+        Assert.Equal(Mode, Editor.ViewMode)
+        Assert.False(Changed())
+        Answer("frmPageSetup", Sub(frm)
+                                   Find(Of RadioButton)(frm, "optLandscape").Checked = True
+                                   Press(frm, "cmdOK")
+                               End Sub)
+        Execute(clsMain.MNU_FILE_PAGESETUP_ID)
+        Assert.True(Changed())
+        Assert.True(Editor.PageSize.Width > Editor.PageSize.Height)
+        Assert.Matches("\\paperw1[5-9]\d\d\d\\paperh1[01]\d\d\d", SavedRtf())
+    End Sub
+
+    ''' <summary>Job 42: a style chosen in the styles dialog is applied; the style combo lists the styles.</summary>
+    <Fact>
+    Public Sub FormattingStyle_ChosenAndListed()
+        OpenEntry("{\stylesheet{\s0 Normal;}{\s1\b Heading;}}alpha beta gamma")
+        SelectText("beta")
+        Dim sStyle As String = ""
+        Answer("InputBox", Sub(frm)
+                               Dim List As ListBox = AllControls(frm).OfType(Of ListBox)().First()
+                               List.SelectedIndex = List.Items.Count - 1
+                               sStyle = CStr(List.SelectedItem)
+                               AllControls(frm).OfType(Of Button)().First(Function(b) b.DialogResult = DialogResult.OK).PerformClick()
+                           End Sub)
+        Execute(clsMain.MNU_FORMAT_STYLE_ID)
+        Assert.Equal("Heading", sStyle)
+        Assert.Equal(sStyle, Editor.Selection.FormattingStyle)
+        Assert.Contains("Heading;", SavedRtf())
+        Assert.True(GetField(Of Object)(MainWindow, "m_cboStyles").ListCount > 0)
+    End Sub
+
+    ''' <summary>Job 44: a picture chosen in the file dialog is inserted and saved as a file beside the entry.</summary>
+    <Fact>
+    Public Sub InsertPicture_SavedAsFile()
+        OpenEntry()
+        Using Bmp As New Bitmap(20, 10)
+            Bmp.Save(Path.Combine(m_sFolder, "dot.png"), Imaging.ImageFormat.Png)
+        End Using
+        ' the dialog starts in the test folder (Mono's default, ~/Desktop, does not exist here)
+        GetField(Of OpenFileDialog)(frmMain, "_OpenFileDialogGraphic").InitialDirectory = m_sFolder
+        Answer("InputBox", Sub(frm)
+                               AllControls(frm).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Path.Combine(m_sFolder, "dot.png")
+                               AllControls(frm).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                           End Sub)
+        Execute(clsMain.MNU_INSERT_GRAPHIC_ID)
+        Assert.Equal(1, Editor.Images.Cast(Of Object)().Count())
+        Assert.Contains("INCLUDEPICTURE", SavedRtf())
+        Assert.NotEmpty(Directory.GetFiles(m_sFolder, m_guidEntry.ToString() & "_1.png", SearchOption.AllDirectories))
+    End Sub
+
+    ''' <summary>Job 45: insert text frame, then press, drag and release draws a frame.</summary>
+    <Fact>
+    Public Sub TextFrame_DrawnWithTheMouse()
+        OpenEntry()
+        Execute(clsMain.MNU_INSERT_TEXTFRAME_ID)
+        Raise(frmMain, "TextControl1_MouseDown", Editor, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+        Raise(frmMain, "TextControl1_MouseMove", Editor, New MouseEventArgs(MouseButtons.Left, 0, 110, 60, 0))
+        Raise(frmMain, "TextControl1_MouseUp", Editor, New MouseEventArgs(MouseButtons.Left, 1, 110, 60, 0))
+        Dim Frames As IList = GetField(Of IList)(Editor.TextFrames, "Items")
+        Assert.Equal(1, Frames.Count)
+        Assert.Equal(New Size(1500, 750), CType(Frames(0), TXTextControl.TextFrame).Size)
+        Assert.True(Changed())
+        Assert.False(GetField(Of Boolean)(frmMain, "m_bInsertTextFrame"))
+    End Sub
+
+#End Region
+
+#Region "Rules"
+
+    ''' <summary>Bigger/smaller font needs a selection; with none the size stays.</summary>
+    <Fact>
+    Public Sub FontBigger_WithoutSelection_DoesNothing()
+        OpenEntry()
+        Editor.Select(2, 0)
+        Dim iSize As Integer = Editor.Selection.FontSize
+        Execute(clsMain.MNU_FORMAT_FONT_BIGGER_ID)
+        Assert.Equal(iSize, Editor.Selection.FontSize)
+        Assert.False(Changed())
+    End Sub
+
+    ''' <summary>A cancelled date, table or target changes nothing.</summary>
+    <Fact>
+    Public Sub CancelledDialogs_ChangeNothing()
+        OpenEntry()
+        Answer("frmCreateNewTable", Sub(frm) Press(frm, "cmdCancel"))
+        Execute(clsMain.MNU_TABLE_INSERT_TABLE_ID)
+        Answer("frmTargetInsert", Sub(frm) Press(frm, "cmdCancel"))
+        Execute(clsMain.MNU_INSERT_TARGET_ID)
+        Assert.Equal(0, Editor.Tables.Count)
+        Assert.Equal(0, Editor.DocumentTargets.Cast(Of Object)().Count())
+        Assert.Equal("alpha beta gamma", Editor.Text)
+        Assert.False(Changed())
+    End Sub
+
+    ''' <summary>Header commands in normal view ask first; No keeps the view and adds no header.</summary>
+    <Fact>
+    Public Sub HeaderInNormalView_No_KeepsTheView()
+        OpenEntry()
+        Execute(clsMain.MNU_VIEW_VIEWMODE_NORMAL_ID)
+        AnswerMessage("No")
+        Execute(clsMain.MNU_INSERT_HEADERANDFOOTER_INSERT_STANDARD_ID)
+        Assert.Contains(Answered, Function(s) s.StartsWith("MsgBox"))
+        Assert.Equal(TXTextControl.ViewMode.Normal, Editor.ViewMode)
+        Assert.DoesNotContain("\header", SavedRtf())
+    End Sub
+
+#End Region
+
+End Class
