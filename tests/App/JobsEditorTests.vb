@@ -303,6 +303,7 @@ Public Class JobsEditorTests
         ' the dialog starts in the test folder (Mono's default, ~/Desktop, does not exist here)
         GetField(Of OpenFileDialog)(frmMain, "_OpenFileDialogGraphic").InitialDirectory = m_sFolder
         Answer("InputBox", Sub(frm)
+                               DoEvents(500)
                                AllControls(frm).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Path.Combine(m_sFolder, "dot.png")
                                AllControls(frm).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
                            End Sub)

@@ -72,9 +72,6 @@ Public Class JobsToolsTests
         Return clsXmlLanguages.GetInstance().GetLanguageText(sSection, iID)
     End Function
 
-    ''' <summary>
-    ''' Takes the one message that contains the text.
-    ''' </summary>
     Private Sub ExpectMessage(ByVal sPart As String)
         Dim sMessage As String = Messages.FirstOrDefault(Function(m) m.Contains(sPart))
         Assert.True(sMessage IsNot Nothing, sPart & " not in: " & String.Join(vbLf, Messages))
@@ -143,6 +140,7 @@ Public Class JobsToolsTests
     Public Sub LostConnection_RetryGoesOnCancelStopsAndReconnectLinkComesBack()
         Start()
         NewCategory("Alpha")
+        Dim guidAlpha As Guid = Node("Alpha").RecordID
         Dim sDB As String = Path.Combine(m_sFolder, "test.khd")
 
         ' the file is gone: Retry asks again, once it is back Retry runs the command
@@ -171,6 +169,11 @@ Public Class JobsToolsTests
         Assert.True(pnlReconnect.Visible)
 
         File.Move(sDB & ".away", sDB)
+        ' a write on the closed connection reconnects, shows the reason and runs on Retry
+        Answer("frmCheckDBConnectionMessage", Sub(frm) Click(frm, "cmdTryAgain"))
+        Assert.True(DB.LockRecords(New List(Of Guid) From {guidAlpha}, DB.LogedInUser.TS_User_UserID, SYSADMIN))
+        Assert.Equal(4, Answered.Count)
+        ExpectMessage("The connection is not open.")
         Raise(frmMain, "llblReconnectDB_LinkClicked", frmMain, New LinkLabelLinkClickedEventArgs(Nothing))
         Assert.False(pnlReconnect.Visible)
         Assert.True(TreeHas("Alpha"))

@@ -237,7 +237,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             Return True
         Catch ex As Exception
-            DBTrans.Rollback()
+            If Not DBTrans Is Nothing Then DBTrans.Rollback()
             Dim bErrorOccured As Boolean = False
 
             'Verbindung öffnen

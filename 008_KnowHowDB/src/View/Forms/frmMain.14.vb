@@ -150,6 +150,7 @@ Partial Public Class frmMain
             Dim dlgSave As New SaveFileDialog
             dlgSave.Filter = "(*.zip)|*.zip"
             dlgSave.OverwritePrompt = True
+            dlgSave.InitialDirectory = IO.Path.GetDirectoryName(IO.Path.GetFullPath(Environment.DBDataSource))
             dlgSave.FileName = clsMain.PrepareFileNameWithoutSpectalCharacters(Environment.EnvironmentName) & "_" & Now.ToString("yyyyMMdd_HHmm") & ".zip"
             If dlgSave.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
             If Not RecordIsClosed Then Me.SaveRecord(False)
