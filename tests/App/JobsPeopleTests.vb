@@ -267,13 +267,14 @@ Public Class JobsPeopleTests
         Dim TextControl As Object = Find(Of Control)(frmMain, "TextControl1")
         Assert.Equal("wood and more wood", CStr(TextControl.Text).Trim())
 
-        ' search in the text: each call selects the next place, past the last it starts again
+        ' "search in text": each click selects the next place, past the last it starts again
         For Each iStart As Integer In {0, 14, 0}
-            IfrmMain.SearchInTextField("wood")
+            Click(frmSearch, "cmdSearchInText")
             Assert.Equal(iStart, CInt(TextControl.Selection.Start))
             Assert.Equal(4, CInt(TextControl.Selection.Length))
         Next
-        IfrmMain.SearchInTextField("metal")
+        Find(Of TextBox)(frmSearch, "txtSearchText").Text = "metal"
+        Click(frmSearch, "cmdSearchInText")
         Assert.Equal(0, GetField(Of Integer)(frmMain, "m_iFindText_Start"))
     End Sub
 

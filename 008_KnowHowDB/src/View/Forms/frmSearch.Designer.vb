@@ -26,6 +26,7 @@ Partial Class frmSearch
         Me.pnlGroupSearch = New System.Windows.Forms.Panel
         Me.txtSearchText = New System.Windows.Forms.TextBox
         Me.cmdSearch = New System.Windows.Forms.Button
+        Me.cmdSearchInText = New System.Windows.Forms.Button
         Me.lblGroupOptions = New System.Windows.Forms.Label
         Me.pnlGroupOptions = New System.Windows.Forms.Panel
         Me.chkOnlyInTitle = New System.Windows.Forms.CheckBox
@@ -73,6 +74,7 @@ Partial Class frmSearch
         '
         'pnlGroupSearch
         '
+        Me.pnlGroupSearch.Controls.Add(Me.cmdSearchInText)
         Me.pnlGroupSearch.Controls.Add(Me.cmdSearch)
         Me.pnlGroupSearch.Controls.Add(Me.txtSearchText)
         Me.pnlGroupSearch.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
@@ -97,6 +99,14 @@ Partial Class frmSearch
         Me.cmdSearch.Size = New System.Drawing.Size(80, 22)
         Me.cmdSearch.TabIndex = 3
         Me.cmdSearch.Text = ">Suchen"
+        '
+        'cmdSearchInText
+        '
+        Me.cmdSearchInText.Location = New System.Drawing.Point(6, 30)
+        Me.cmdSearchInText.Name = "cmdSearchInText"
+        Me.cmdSearchInText.Size = New System.Drawing.Size(106, 22)
+        Me.cmdSearchInText.TabIndex = 19
+        Me.cmdSearchInText.Text = ">Im Text suchen"
         '
         'lblGroupOptions
         '
@@ -262,6 +272,7 @@ Partial Class frmSearch
     Friend WithEvents pnlGroupSearch As System.Windows.Forms.Panel
     Friend WithEvents txtSearchText As System.Windows.Forms.TextBox
     Friend WithEvents cmdSearch As System.Windows.Forms.Button
+    Friend WithEvents cmdSearchInText As System.Windows.Forms.Button
     Friend WithEvents lblGroupOptions As System.Windows.Forms.Label
     Friend WithEvents pnlGroupOptions As System.Windows.Forms.Panel
     Friend WithEvents chkOnlyInTitle As System.Windows.Forms.CheckBox

@@ -56,6 +56,7 @@ Public Class frmSearch
     Private Const i_opt_OR As Short = 12
     Private Const i_lbl_INSERTFROM As Short = 13
     Private Const i_lbl_MODIFIEDFROM As Short = 14
+    Private Const i_cmd_SEARCHINTEXT As Short = 15
 
 #End Region
 
@@ -112,6 +113,7 @@ Public Class frmSearch
             Me.optOr.Text = m_ILanguages.GetLanguageText(MyBase.Name, i_opt_OR)
             Me.lblInsertFrom.Text = m_ILanguages.GetLanguageText(MyBase.Name, i_lbl_INSERTFROM)
             Me.lblModifiedFrom.Text = m_ILanguages.GetLanguageText(MyBase.Name, i_lbl_MODIFIEDFROM)
+            Me.cmdSearchInText.Text = m_ILanguages.GetLanguageText(MyBase.Name, i_cmd_SEARCHINTEXT)
         Catch ex As Exception
             clsLogError.ErrorOccured(MyBase.Name, "SetLanguageText", , , m_ILogError, ex)
         End Try
@@ -149,6 +151,17 @@ Public Class frmSearch
             Call Search()
         Catch ex As Exception
             clsLogError.ErrorOccured(MyBase.Name, "cmdSearch_Click", , , m_ILogError, ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Selects the next place of the search text in the opened entry; past the last it starts again.
+    ''' </summary>
+    Private Sub cmdSearchInText_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSearchInText.Click
+        Try
+            m_IfrmMain.SearchInTextField(Me.txtSearchText.Text.Trim)
+        Catch ex As Exception
+            clsLogError.ErrorOccured(MyBase.Name, "cmdSearchInText_Click", , , m_ILogError, ex)
         End Try
     End Sub
 
