@@ -14,10 +14,6 @@ Public Class StartUpTests
 
     Private m_sAnswered As New List(Of String)
 
-    Private Shared Sub SetShared(ByVal sName As String, ByVal oValue As Object)
-        GetType(clsMain).GetField(sName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static).SetValue(Nothing, oValue)
-    End Sub
-
     ''' <summary>
     ''' Writes StartUpConfig.xml and one local environment, reads them as clsMain.main does and
     ''' hands the configuration to clsMain.
@@ -34,9 +30,9 @@ Public Class StartUpTests
         Assert.True(IConfig.ReadStartUpConfigFromXml())
         IConfig.ReadEnvironmentsLocal(IConfig.GetEnvironmentsFilePathLocal)
         Assert.Equal(iVType, IConfig.XmlVType)
-        SetShared("m_IConfig", IConfig)
-        SetShared("m_ILanguages", clsXmlLanguages.GetInstance())
-        SetShared("m_ILogError", ch.daltador.utils.Log.Error.clsLogError.GetInstance())
+        clsMainWindowFixture.SetShared("m_IConfig", IConfig)
+        clsMainWindowFixture.SetShared("m_ILanguages", clsXmlLanguages.GetInstance())
+        clsMainWindowFixture.SetShared("m_ILogError", ch.daltador.utils.Log.Error.clsLogError.GetInstance())
         clsMain.VType = IConfig.XmlVType
         clsMain.LType = clsMain.LI_TYPE_DEM
         Return IConfig
