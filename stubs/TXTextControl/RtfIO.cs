@@ -1,7 +1,8 @@
 // Stand-in for the commercial rich-text editor control (namespace TXTextControl): RTF load and save.
 // The RichTextBox (Mono) reads and writes the text and character formatting; what it drops (pictures,
-// fields, bookmarks, headers/footers, style sheet, tables, page settings) is taken out of the RTF before it
-// reads it, replaced by marker words in the text, and written back in place of markers on save.
+// fields, bookmarks, headers/footers, style sheet, tables, text frames, paragraph formats, page settings)
+// is taken out of the RTF before it reads it, replaced by marker words in the text, and written back in
+// place of markers on save.
 // A loaded document saves back as the very string it was loaded from until it is edited.
 using System;
 using System.Collections.Generic;
@@ -182,6 +183,33 @@ namespace TXTextControl
 
         private class Pending { public object Item; public bool End; }
 
+        /// <summary>Reads the character attributes of a style sheet entry (fonts and colours by their numbers in the
+        /// tables; without a font the document's default font, without a size 12 points).</summary>
+        private static void StyleAttributes(FormattingStyle style, string entry, Dictionary<int, string> fonts, List<Color> colours, string defaultFont)
+        {
+            style.RtfEntry = entry;
+            style.FontName = defaultFont;
+            style.FontSize = 240;
+            for (int i = 1; i < entry.Length - 1; )
+            {
+                if (entry[i] == '{') { i = GroupEnd(entry, i) + 1; continue; }
+                if (entry[i] != '\\') { i++; continue; }
+                string w; int? p;
+                i = Word(entry, i, out w, out p);
+                switch (w)
+                {
+                    case "b": style.Bold = p != 0; break;
+                    case "i": style.Italic = p != 0; break;
+                    case "strike": style.Strikeout = p != 0; break;
+                    case "ul": style.Underline = p != 0 ? FontUnderlineStyle.Single : FontUnderlineStyle.None; break;
+                    case "ulnone": style.Underline = FontUnderlineStyle.None; break;
+                    case "fs": if (p > 0) style.FontSize = p.Value * 10; break;
+                    case "f": if (p.HasValue && fonts.ContainsKey(p.Value)) style.FontName = fonts[p.Value]; break;
+                    case "cf": if (p >= 0 && p < colours.Count) style.ForeColor = colours[p.Value]; break;
+                }
+            }
+        }
+
         internal static void Load(TextControl tc, string rtf, LoadSettings settings)
         {
             var pending = new List<Pending>();
@@ -194,6 +222,11 @@ namespace TXTextControl
             Table table = null; bool tableMayEnd = false; int rowStart = 0;
             var cellx = new List<int>();
             var tables = new List<Table>();
+            // Fonts and colours by number (for the styles); the format of the paragraph being read.
+            var fonts = new Dictionary<int, string>();
+            var colours = new List<Color>();
+            Match deff = Regex.Match(rtf, @"\\deff(\d+)");
+            var paragraph = new Paragraph(); bool formatted = false;
 
             Func<object, bool, string> marker = (item, end) => { pending.Add(new Pending { Item = item, End = end }); return Mark + (pending.Count - 1).ToString("D5") + "M"; };
             Action endTable = () =>
@@ -214,8 +247,18 @@ namespace TXTextControl
                     switch (d)
                     {
                         case "fonttbl":
-                            foreach (Match m in Regex.Matches(s.Substring(i, end - i), @"\\f\d+[^;{}]*?\s([^\\;{}]+);"))
-                                tc.RememberFontName(m.Groups[1].Value.Trim());
+                            foreach (Match m in Regex.Matches(s.Substring(i, end - i), @"\\f(\d+)[^;{}]*?\s([^\\;{}]+);"))
+                            {
+                                tc.RememberFontName(m.Groups[2].Value.Trim());
+                                fonts[int.Parse(m.Groups[1].Value)] = m.Groups[2].Value.Trim();
+                            }
+                            sb.Append(s, i, end + 1 - i); i = end + 1; continue;
+                        case "colortbl":
+                            foreach (string entry in s.Substring(i, end - i).Split(';'))
+                            {
+                                Match m = Regex.Match(entry, @"\\red(\d+)\\green(\d+)\\blue(\d+)");
+                                colours.Add(m.Success ? Color.FromArgb(int.Parse(m.Groups[1].Value), int.Parse(m.Groups[2].Value), int.Parse(m.Groups[3].Value)) : Color.Black);
+                            }
                             sb.Append(s, i, end + 1 - i); i = end + 1; continue;
                         case "stylesheet":
                             styleSheet = s.Substring(i, end + 1 - i);
@@ -226,11 +269,11 @@ namespace TXTextControl
                                 int ke = GroupEnd(s, k);
                                 string entry = s.Substring(k, ke + 1 - k);
                                 string name = StyleName(entry);
-                                if (name.Length > 0)
-                                {
-                                    if (Regex.IsMatch(entry, @"\\cs\d")) inlineStyles.Add(new InlineStyle(name) { RtfEntry = entry });
-                                    else if (!Regex.IsMatch(entry, @"\\ts\d")) paragraphStyles.Add(new ParagraphStyle(name) { RtfEntry = entry });
-                                }
+                                FormattingStyle style = name.Length == 0 || Regex.IsMatch(entry, @"\\ts\d") ? null
+                                    : Regex.IsMatch(entry, @"\\cs\d") ? (FormattingStyle)new InlineStyle(name) : new ParagraphStyle(name);
+                                if (style is InlineStyle inline) inlineStyles.Add(inline);
+                                else if (style is ParagraphStyle paragraphStyle) paragraphStyles.Add(paragraphStyle);
+                                if (style != null) StyleAttributes(style, entry, fonts, colours, deff.Success && fonts.ContainsKey(int.Parse(deff.Groups[1].Value)) ? fonts[int.Parse(deff.Groups[1].Value)] : style.FontName);
                                 k = ke;
                             }
                             i = end + 1; continue;
@@ -280,6 +323,29 @@ namespace TXTextControl
                                 }
                                 i = end + 1; continue;
                             }
+                        case "shp":
+                            {
+                                string g = s.Substring(i, end + 1 - i);
+                                Func<string, int> shp = name => { Match m = Regex.Match(g, @"\\shp" + name + @"(-?\d+)"); return m.Success ? int.Parse(m.Groups[1].Value) : 0; };
+                                var frame = new TextFrame(new Size(shp("right") - shp("left"), shp("bottom") - shp("top"))) { Location = new Point(shp("left"), shp("top")) };
+                                int t = g.IndexOf("{\\shptxt", StringComparison.Ordinal);
+                                if (t >= 0) frame.Box.Text = Plain(g, t, GroupEnd(g, t), null).TrimEnd('\n').Replace("\n", "\r\n");
+                                sb.Append("{}").Append(marker(frame, false));
+                                i = end + 1; continue;
+                            }
+                        case "pn":
+                            {
+                                string g = s.Substring(i, end + 1 - i);
+                                Func<string, string> text = name => { Match m = Regex.Match(g, @"\{\\pntxt" + name + @"\s?([^{}]*)\}"); return m.Success ? Plain(m.Groups[1].Value, 0, m.Groups[1].Value.Length, null) : ""; };
+                                Match start = Regex.Match(g, @"\\pnstart(\d+)");
+                                paragraph.List = new ListFormat { Type = g.Contains("\\pnlvlblt") ? 1 : 2, FirstNumber = start.Success ? int.Parse(start.Groups[1].Value) : 1 };
+                                if (text("b").Length > 0) paragraph.List.BulletCharacter = text("b")[0];
+                                if (text("a").Length > 0) paragraph.List.CharAfterNumber = text("a")[0];
+                                formatted = true;
+                                sb.Append("{}"); i = end + 1; continue;
+                            }
+                        case "pntext":
+                            sb.Append("{}"); i = end + 1; continue;
                         case "nonshppict":
                         case "bkmkend":
                             i = end + 1; continue;
@@ -330,7 +396,27 @@ namespace TXTextControl
                     case "par":
                     case "sect":
                         if (tableMayEnd) endTable();
+                        if (formatted) sb.Append(marker(paragraph, false));
+                        paragraph = new Paragraph { Format = paragraph.Format.Copy(), List = paragraph.List.Copy() };
                         sb.Append(s, i, next - i);
+                        break;
+                    // Paragraph formats: Mono keeps the alignment (it would show justified as centred), the stand-in the rest.
+                    case "pard":
+                        paragraph = new Paragraph(); formatted = false;
+                        sb.Append(s, i, next - i);
+                        break;
+                    case "ql": case "qr": case "qc": case "qj":
+                        paragraph.Format.Alignment = w == "qr" ? 1 : w == "qc" ? 2 : w == "qj" ? 3 : 0;
+                        formatted = true;
+                        sb.Append(w == "qj" ? "\\ql " : s.Substring(i, next - i));
+                        break;
+                    case "li": case "ri": case "fi": case "sb": case "sa": case "sl": case "slmult":
+                        ParagraphFormat f = paragraph.Format;
+                        int n = param ?? 0;
+                        if (w == "li") f.LeftIndent = n; else if (w == "ri") f.RightIndent = n; else if (w == "fi") f.HangingIndent = -n;
+                        else if (w == "sb") f.TopDistance = n; else if (w == "sa") f.BottomDistance = n; else if (w == "sl") f.LineSpacing = n != 0 ? Math.Abs(n) * 100 / 240 : 100;
+                        formatted = true;
+                        sb.Append("{}");
                         break;
                     case "page":
                         // Mono reads a page break as a line end; a form feed character stays one.
@@ -348,6 +434,12 @@ namespace TXTextControl
             {
                 int close = sb.ToString().LastIndexOf('}');
                 string m = marker(table, true);
+                if (close >= 0) sb.Insert(close, m); else sb.Append(m);
+            }
+            if (formatted)
+            {
+                int close = sb.ToString().LastIndexOf('}');
+                string m = marker(paragraph, false);
                 if (close >= 0) sb.Insert(close, m); else sb.Append(m);
             }
 
@@ -382,7 +474,6 @@ namespace TXTextControl
             settings.PageSize = size;
 
             tc.RememberFontName(tc.Font.OriginalFontName ?? tc.Font.Name);
-            tc.HasAlignment = Regex.IsMatch(rtf, @"\\q[crj](?![a-z])");
             tc.m_sLoadedRtf = rtf;
             tc.m_bModified = false;
         }
@@ -403,6 +494,8 @@ namespace TXTextControl
                 if (p.Item is Image img) { img.Owner = tc; img.BoxPos = pos; tc.Images.Items.Add(img); }
                 else if (p.Item is DocumentTarget target) { target.Owner = tc; target.BoxPos = pos; tc.DocumentTargets.Items.Add(target); }
                 else if (p.Item is Table table) { if (!p.End) { table.BoxStart = pos; tc.Tables.Items.Add(table); } }
+                else if (p.Item is Paragraph paragraph) { paragraph.BoxPos = pos; tc.Paragraphs.Add(paragraph); }
+                else if (p.Item is TextFrame frame) { frame.BoxPos = pos; tc.TextFrames.Show(frame); }
                 else if (p.Item is TextField f)
                 {
                     f.Owner = tc;
@@ -418,6 +511,8 @@ namespace TXTextControl
             // Read again without the markers (faster in Mono than deleting them one by one).
             if (found > 0) tc.Box.Rtf = s_MarkRx.Replace(processed, "");
             tc.Box.Select(0, 0);
+            // A paragraph's format was found at its end; it is kept at the line end before it.
+            foreach (Paragraph p in tc.Paragraphs) p.BoxPos = p.BoxPos > 0 ? tc.Box.Text.LastIndexOf('\n', p.BoxPos - 1) : -1;
             // A document link points at the target of that name, when the document has it.
             foreach (DocumentLink l in tc.DocumentLinks.Items)
             {
@@ -598,6 +693,23 @@ namespace TXTextControl
             return "{\\field{\\*\\fldinst INCLUDEPICTURE \"" + Escape(reference.Replace("\\", "\\\\")) + "\" \\\\d}{\\fldrslt }}";
         }
 
+        /// <summary>The RTF words of a paragraph's format: alignment (as shown, or justified), indents, spacing, list.</summary>
+        private static string ParagraphWords(Paragraph p, System.Windows.Forms.HorizontalAlignment shown)
+        {
+            ParagraphFormat f = p.Format;
+            int a = f.Alignment == 3 ? 3 : (int)shown;
+            var w = new StringBuilder(a == 1 ? "\\qr" : a == 2 ? "\\qc" : a == 3 ? "\\qj" : "");
+            if (f.LeftIndent != 0) w.Append("\\li").Append(f.LeftIndent);
+            if (f.RightIndent != 0) w.Append("\\ri").Append(f.RightIndent);
+            if (f.HangingIndent != 0) w.Append("\\fi").Append(-f.HangingIndent);
+            if (f.TopDistance != 0) w.Append("\\sb").Append(f.TopDistance);
+            if (f.BottomDistance != 0) w.Append("\\sa").Append(f.BottomDistance);
+            if (f.LineSpacing != 100) w.Append("\\sl").Append(f.LineSpacing * 240 / 100).Append("\\slmult1");
+            if (p.List.Type == 1) w.Append("{\\*\\pn\\pnlvlblt{\\pntxtb ").Append(Escape(p.List.BulletCharacter.ToString())).Append("}}");
+            else if (p.List.Type != 0) w.Append("{\\*\\pn\\pnlvlbody\\pndec\\pnstart").Append(p.List.FirstNumber).Append("{\\pntxta ").Append(Escape(p.List.CharAfterNumber.ToString())).Append("}}");
+            return w.ToString();
+        }
+
         private static string HeaderRtf(HeaderFooter h)
         {
             string word = h.Type == HeaderFooterType.DefaultHeader ? "header" : h.Type == HeaderFooterType.FirstHeader ? "headerf" : h.Type == HeaderFooterType.DefaultFooter ? "footer" : "footerf";
@@ -653,22 +765,29 @@ namespace TXTextControl
             foreach (DocumentTarget t in tc.DocumentTargets.Items)
                 add(t.BoxPos, 1, "{\\*\\bkmkstart " + Escape(t.TargetName) + "}{\\*\\bkmkend " + Escape(t.TargetName) + "}");
             foreach (Image img in tc.Images.Items) add(img.BoxPos, 4, images[img]);
-            // Paragraph alignment (Mono reads \qc, \qr, \qj but does not write them).
-            if (tc.HasAlignment)
+            // Paragraph formats (Mono writes none): a \pard with the words of the format where it changes, and the
+            // list text of every bulleted or numbered paragraph.
+            if (tc.Paragraphs.Count > 0)
             {
-                string boxText = tc.Box.Text;
-                int selStart = tc.Box.SelectionStart, selLength = tc.BoxSelectionLength;
-                System.Windows.Forms.HorizontalAlignment last = System.Windows.Forms.HorizontalAlignment.Left;
+                string boxText = tc.Box.Text, last = "";
+                int selStart = tc.Box.SelectionStart, selLength = tc.BoxSelectionLength, number = 0;
                 for (int p = 0; p <= boxText.Length; p = boxText.IndexOf('\n', p) + 1)
                 {
                     tc.Box.Select(p, 0);
-                    System.Windows.Forms.HorizontalAlignment a = tc.Box.SelectionAlignment;
-                    if (a != last) add(p, 1, a == System.Windows.Forms.HorizontalAlignment.Center ? "\\qc " : a == System.Windows.Forms.HorizontalAlignment.Right ? "\\qr " : "\\ql ");
-                    last = a;
+                    Paragraph para = tc.Paragraphs.Find(x => x.BoxPos == p - 1) ?? new Paragraph();
+                    string words = ParagraphWords(para, tc.Box.SelectionAlignment);
+                    number = words == last ? number + 1 : para.List.FirstNumber;
+                    string rtfText = (words != last ? "\\pard" + words + (words.EndsWith("}") ? "" : " ") : "")
+                        + (para.List.Type == 0 ? "" : "{\\pntext " + Escape(para.List.Type == 1 ? para.List.BulletCharacter.ToString() : number + para.List.CharAfterNumber.ToString()) + " }");
+                    if (rtfText.Length > 0) add(p, 1, rtfText);
+                    last = words;
                     if (boxText.IndexOf('\n', p) < 0) break;
                 }
                 tc.Box.Select(selStart, selLength);
             }
+            foreach (TextFrame f in tc.TextFrames.Items)
+                add(f.BoxPos, 4, "{\\shp{\\*\\shpinst\\shpleft" + f.Location.X + "\\shptop" + f.Location.Y + "\\shpright" + (f.Location.X + f.Size.Width) + "\\shpbottom" + (f.Location.Y + f.Size.Height)
+                    + "\\shpbxmargin\\shpbymargin{\\sp{\\sn shapeType}{\\sv 202}}{\\shptxt " + Escape(TextControl.Norm(f.Box.Text)) + "}}}");
             foreach (Table t in tc.Tables.Items)
             {
                 int s, e; tc.TableRange(t, out s, out e);
@@ -716,7 +835,7 @@ namespace TXTextControl
 
             // Header part: style sheet after the tables of fonts and colours; page settings and headers before the text.
             var head = new StringBuilder();
-            head.Append(StyleSheet(tc));
+            head.Append(StyleSheet(tc, ref rtf));
             var doc = new StringBuilder();
             PageMargins pm = settings.PageMargins ?? tc.PageMargins;
             Size ps = settings.PageSize.IsEmpty ? tc.PageSize : settings.PageSize;
@@ -819,22 +938,42 @@ namespace TXTextControl
             return sb.ToString();
         }
 
-        private static string StyleSheet(TextControl tc)
+        /// <summary>Number of a font (by name) or colour (by its words \redR\greenG\blueB) in the RTF's table; one the
+        /// table lacks is added at its end (a missing table of colours after the fonts).</summary>
+        private static int TableEntry(ref string rtf, bool font, string key)
+        {
+            string table = font ? "{\\fonttbl" : "{\\colortbl";
+            int t = rtf.IndexOf(table, StringComparison.Ordinal);
+            if (t < 0) rtf = rtf.Insert(t = GroupEnd(rtf, rtf.IndexOf("{\\fonttbl", StringComparison.Ordinal)) + 1, "{\\colortbl;}");
+            int e = GroupEnd(rtf, t);
+            var keys = new List<string>();
+            if (font) foreach (Match m in Regex.Matches(rtf.Substring(t, e - t), @"\\f\d+[^;{}]*?\s([^\\;{}]+);")) keys.Add(m.Groups[1].Value.Trim());
+            else { keys.AddRange(rtf.Substring(t + table.Length, e - t - table.Length).Split(';')); keys.RemoveAt(keys.Count - 1); keys = keys.ConvertAll(k => k.Trim()); }
+            if (keys.IndexOf(key) >= 0) return keys.IndexOf(key);
+            rtf = rtf.Insert(e, font ? "{\\f" + keys.Count + "\\fnil " + key + ";}" : key + ";");
+            return keys.Count;
+        }
+
+        /// <summary>The style sheet: entries as read, and those made or changed in the editor with their attributes.</summary>
+        private static string StyleSheet(TextControl tc, ref string rtf)
         {
             if (tc.ParagraphStyles.Items.Count == 0 && tc.InlineStyles.Items.Count == 0) return "";
             var sb = new StringBuilder("{\\stylesheet");
             int n = 0;
-            foreach (ParagraphStyle p in tc.ParagraphStyles.Items)
+            var styles = new List<FormattingStyle>(tc.ParagraphStyles.Items);
+            styles.AddRange(tc.InlineStyles.Items);
+            foreach (FormattingStyle p in styles)
             {
                 if (p.RtfEntry != null) sb.Append(p.RtfEntry);
                 else
                 {
                     n++;
-                    sb.Append("{\\s").Append(100 + n).Append(p.Bold ? "\\b" : "").Append(p.Italic ? "\\i" : "").Append(p.Underline != FontUnderlineStyle.None ? "\\ul" : "")
-                      .Append(p.Strikeout ? "\\strike" : "").Append("\\fs").Append(Math.Max(2, p.FontSize / 10)).Append(' ').Append(Escape(p.Name)).Append(";}");
+                    sb.Append(p is InlineStyle ? "{\\*\\cs" : "{\\s").Append(100 + n).Append(p.Bold ? "\\b" : "").Append(p.Italic ? "\\i" : "").Append(p.Underline != FontUnderlineStyle.None ? "\\ul" : "")
+                      .Append(p.Strikeout ? "\\strike" : "").Append("\\f").Append(TableEntry(ref rtf, true, p.FontName)).Append("\\fs").Append(Math.Max(2, p.FontSize / 10))
+                      .Append(p.ForeColor.ToArgb() == Color.Black.ToArgb() ? "" : "\\cf" + TableEntry(ref rtf, false, "\\red" + p.ForeColor.R + "\\green" + p.ForeColor.G + "\\blue" + p.ForeColor.B))
+                      .Append(' ').Append(Escape(p.Name)).Append(";}");
                 }
             }
-            foreach (InlineStyle s in tc.InlineStyles.Items) if (s.RtfEntry != null) sb.Append(s.RtfEntry);
             return sb.Append("}\n").ToString();
         }
 

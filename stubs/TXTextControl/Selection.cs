@@ -74,21 +74,28 @@ namespace TXTextControl
             set { m_Owner.ApplyStyle(value); }
         }
 
-        /// <summary>Type 0 = no list, otherwise a bulleted list.</summary>
-        public ListFormat ListFormat { get { return new ListFormat { Type = Box.SelectionBullet ? 1 : 0 }; } }
+        /// <summary>The list format of the paragraph at the caret.</summary>
+        public ListFormat ListFormat { get { Paragraph p = m_Owner.ParagraphAt(Box.SelectionStart); return p != null ? p.List.Copy() : new ListFormat(); } }
 
-        /// <summary>Alignment: 0 left, 1 right, 2 centre, 3 justified (shown left); indents in twips.</summary>
+        /// <summary>The format of the paragraph at the caret; setting it formats every paragraph of the selection
+        /// (the RichTextBox shows the alignment, justified as left, and, where it can, the indents).</summary>
         public ParagraphFormat ParagraphFormat
         {
-            get { return new ParagraphFormat { Alignment = (int)Box.SelectionAlignment, LeftIndent = Box.SelectionIndent * 15, RightIndent = Box.SelectionRightIndent * 15 }; }
+            get
+            {
+                Paragraph p = m_Owner.ParagraphAt(Box.SelectionStart);
+                ParagraphFormat f = p != null ? p.Format.Copy() : new ParagraphFormat();
+                if (f.Alignment != 3) f.Alignment = (int)Box.SelectionAlignment;
+                return f;
+            }
             set
             {
                 if (value == null) return;
                 Box.SelectionAlignment = value.Alignment >= 0 && value.Alignment <= 2 ? (System.Windows.Forms.HorizontalAlignment)value.Alignment : System.Windows.Forms.HorizontalAlignment.Left;
-                Box.SelectionIndent = value.LeftIndent / 15;
+                Box.SelectionIndent = (value.LeftIndent - value.HangingIndent) / 15;
                 Box.SelectionRightIndent = value.RightIndent / 15;
-                m_Owner.HasAlignment = true;
-                m_Owner.OnEdited();
+                Box.SelectionHangingIndent = value.HangingIndent / 15;
+                m_Owner.ChangeParagraphs(p => p.Format = value.Copy());
             }
         }
 

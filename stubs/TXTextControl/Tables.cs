@@ -102,6 +102,8 @@ namespace TXTextControl
         public Size Size { get; set; }
         internal Point Location;
         internal int BoxPos;
+        /// <summary>Shows the frame over the text and holds its (plain) text.</summary>
+        internal readonly System.Windows.Forms.TextBox Box = new System.Windows.Forms.TextBox { Multiline = true, AcceptsReturn = true, BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle };
     }
 
     public class TextFrameCollection
@@ -115,9 +117,33 @@ namespace TXTextControl
             if (textFrame == null) return false;
             textFrame.Location = location;
             textFrame.BoxPos = m_Owner.ToBox(textPosition);
-            Items.Add(textFrame);
+            Show(textFrame);
             m_Owner.OnEdited();
             return true;
+        }
+
+        /// <summary>Adds the frame and shows it over the text; typing in it changes the document.</summary>
+        internal void Show(TextFrame frame)
+        {
+            Items.Add(frame);
+            frame.Box.TextChanged += (s, e) => m_Owner.OnChanged();
+            m_Owner.Controls.Add(frame.Box);
+            frame.Box.BringToFront();
+            Place();
+        }
+
+        /// <summary>Puts the frames where the mouse drew them: the program's location is the twips from the
+        /// visible corner plus the scroll position, in page view less the left margin, and the top margin and 567.</summary>
+        internal void Place()
+        {
+            Point scroll = m_Owner.ScrollLocation;
+            bool page = m_Owner.ViewMode == ViewMode.PageView;
+            foreach (TextFrame f in Items)
+            {
+                f.Box.Bounds = new Rectangle((f.Location.X - scroll.X) / 15 + (page ? (int)m_Owner.PageMargins.Left : 0),
+                    (f.Location.Y - scroll.Y) / 15 + (page ? (int)m_Owner.PageMargins.Top + 567 / 15 : 0), f.Size.Width / 15, f.Size.Height / 15);
+                f.Box.ReadOnly = m_Owner.Box.ReadOnly;
+            }
         }
     }
 }

@@ -1,7 +1,8 @@
 // Stand-in for the commercial rich-text editor control (namespace TXTextControl): the editor itself.
 // A plain Control holding a RichTextBox for the text and its character formatting; images, links,
-// targets, tables, headers/footers, styles and page settings are kept beside it and written into the
-// RTF on save (RtfIO.cs). Text positions count a line end as two characters (Text has CRLF line ends).
+// targets, tables, text frames, paragraph formats, headers/footers, styles and page settings are kept
+// beside it and written into the RTF on save (RtfIO.cs). Text positions count a line end as two characters
+// (Text has CRLF line ends).
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -25,8 +26,8 @@ namespace TXTextControl
         private EditMode m_EditMode = EditMode.Edit;
         private int m_iZoomFactor = 100;
         internal string CurrentStyleName = "";
-        /// <summary>Some paragraph is (or was) not left-aligned: Save then writes the alignments.</summary>
-        internal bool HasAlignment;
+        /// <summary>Paragraph formats beyond the RichTextBox's alignment (written by Save).</summary>
+        internal readonly List<Paragraph> Paragraphs = new List<Paragraph>();
         /// <summary>The style sheet group of the loaded RTF (written back as read).</summary>
         internal string StyleSheet;
         /// <summary>Installed font name -> font name the document asked for.</summary>
@@ -38,6 +39,7 @@ namespace TXTextControl
             Controls.Add(Box);
             Box.TextChanged += Box_TextChanged;
             Box.MouseUp += Box_MouseUp;
+            Box.VScroll += (s, e) => TextFrames.Place();
             // The control's own events report what happens in the text.
             Box.KeyDown += (s, e) => OnKeyDown(e);
             Box.KeyUp += (s, e) => OnKeyUp(e);
@@ -105,7 +107,7 @@ namespace TXTextControl
         public EditMode EditMode
         {
             get { return m_EditMode; }
-            set { m_EditMode = value; Box.ReadOnly = value != EditMode.Edit; }
+            set { m_EditMode = value; Box.ReadOnly = value != EditMode.Edit; TextFrames.Place(); }
         }
 
         /// <summary>Percent.</summary>
@@ -287,6 +289,11 @@ namespace TXTextControl
             m_sLastBoxText = now;
             if (removed == 0 && inserted == 0) return;
             ShiftAnchors(p, removed, inserted);
+            OnChanged();
+        }
+
+        internal void OnChanged()
+        {
             OnEdited();
             Changed?.Invoke(this, EventArgs.Empty);
         }
@@ -311,10 +318,44 @@ namespace TXTextControl
             foreach (DocumentTarget t in DocumentTargets.Items) t.BoxPos = Shift(t.BoxPos, at, removed, inserted);
             foreach (TextFrame f in TextFrames.Items) f.BoxPos = Shift(f.BoxPos, at, removed, inserted);
             foreach (Table t in Tables.Items) t.BoxStart = Shift(t.BoxStart, at, removed, inserted);
+            // A paragraph whose line end before it is removed joins the one before; one split by new line ends
+            // gives its format to the new paragraphs.
+            Paragraphs.RemoveAll(x => x.BoxPos >= at && x.BoxPos < at + removed);
+            foreach (Paragraph x in Paragraphs) x.BoxPos = Shift(x.BoxPos, at, removed, inserted);
+            Paragraph split = Paragraphs.Count > 0 ? ParagraphAt(at) : null;
+            string s = split != null ? Box.Text : "";
+            for (int q = s.IndexOf('\n', Math.Min(at, s.Length)); q >= 0 && q < at + inserted; q = s.IndexOf('\n', q + 1))
+                Paragraphs.Add(new Paragraph { BoxPos = q, Format = split.Format.Copy(), List = split.List.Copy() });
+        }
+
+        /// <summary>The format of the paragraph holding a box position, or null when it has none of its own.</summary>
+        internal Paragraph ParagraphAt(int boxPosition)
+        {
+            string s = Box.Text;
+            int before = boxPosition > 0 ? s.LastIndexOf('\n', Math.Min(boxPosition, s.Length) - 1) : -1;
+            return Paragraphs.Find(x => x.BoxPos == before);
+        }
+
+        /// <summary>Changes the format of every paragraph of the selection.</summary>
+        internal void ChangeParagraphs(Action<Paragraph> change)
+        {
+            string s = Box.Text;
+            int start = Box.SelectionStart, end = start + BoxSelectionLength;
+            int before = start > 0 ? s.LastIndexOf('\n', start - 1) : -1;
+            do
+            {
+                Paragraph p = Paragraphs.Find(x => x.BoxPos == before);
+                if (p == null) Paragraphs.Add(p = new Paragraph { BoxPos = before });
+                change(p);
+                before = s.IndexOf('\n', before + 1);
+            } while (before >= 0 && before < end - 1);
+            OnEdited();
         }
 
         internal void ClearObjects()
         {
+            foreach (TextFrame f in TextFrames.Items) f.Box.Dispose();
+            Paragraphs.Clear();
             Images.Items.Clear(); Tables.Items.Clear(); HypertextLinks.Items.Clear(); DocumentLinks.Items.Clear();
             DocumentTargets.Items.Clear(); TextFrames.Items.Clear(); TextFieldsInternal.Items.Clear(); PageNumberFieldsInternal.Items.Clear();
         }
@@ -423,7 +464,7 @@ namespace TXTextControl
         internal void ApplyStyle(string name)
         {
             CurrentStyleName = name ?? "";
-            ParagraphStyle style = ParagraphStyles.Items.Find(s => s.Name == name);
+            FormattingStyle style = (FormattingStyle)ParagraphStyles.Items.Find(s => s.Name == name) ?? InlineStyles.Items.Find(s => s.Name == name);
             if (style == null) return;
             ApplyFont(f => new Font(style.FontName, style.FontSize > 0 ? style.FontSize / 20f : f.Size,
                 (style.Bold ? FontStyle.Bold : 0) | (style.Italic ? FontStyle.Italic : 0) | (style.Strikeout ? FontStyle.Strikeout : 0) |
@@ -737,7 +778,7 @@ namespace TXTextControl
         {
             ListFormat format = Selection.ListFormat;
             DialogResult r = Dialogs.Properties(this, "List", format);
-            if (r == DialogResult.OK) { Box.SelectionBullet = format.Type != 0; OnEdited(); }
+            if (r == DialogResult.OK) { Box.SelectionBullet = format.Type != 0; ChangeParagraphs(p => p.List = format.Copy()); }
             return r;
         }
 
@@ -755,7 +796,7 @@ namespace TXTextControl
         {
             if (TextFrames.Items.Count == 0) return DialogResult.Cancel;
             DialogResult r = Dialogs.Properties(this, "Text frame", TextFrames.Items[TextFrames.Items.Count - 1]);
-            if (r == DialogResult.OK) OnEdited();
+            if (r == DialogResult.OK) { TextFrames.Place(); OnEdited(); }
             return r;
         }
 

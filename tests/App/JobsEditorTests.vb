@@ -53,6 +53,14 @@ Public Class JobsEditorTests
         Find(Of Button)(frm, sButton).PerformClick()
     End Sub
 
+    ''' <summary>The next editor dialog with a property grid gets this change of its object, then OK.</summary>
+    Private Sub AnswerProperties(Of T)(ByVal Change As Action(Of T))
+        Answer("InputBox", Sub(frm)
+                               Change(CType(AllControls(frm).OfType(Of PropertyGrid)().First().SelectedObject, T))
+                               AllControls(frm).OfType(Of Button)().First(Function(b) b.DialogResult = DialogResult.OK).PerformClick()
+                           End Sub)
+    End Sub
+
 #End Region
 
 #Region "Jobs"
@@ -138,17 +146,33 @@ Public Class JobsEditorTests
         Assert.True(Editor.Selection.Bold)
     End Sub
 
-    ''' <summary>Job 41: centring and right alignment of paragraphs are saved.</summary>
+    ''' <summary>Job 41: the alignments (justified too), the paragraph dialog's indent and spacing and the list
+    ''' dialog's bullets are saved and read again.</summary>
     <Fact>
     Public Sub ParagraphAlignment_IsSaved()
-        OpenEntry("first\par second")
+        OpenEntry("first\par second\par third")
         SelectText("first")
         Execute(clsMain.MNU_FORMAT_CENTERED_ID)
         SelectText("second")
         Execute(clsMain.MNU_FORMAT_RIGHTALIGNED_ID)
+        SelectText("third")
+        Execute(clsMain.MNU_FORMAT_JUSTIFYALIGNED_ID)
+        AnswerProperties(Of TXTextControl.ParagraphFormat)(Sub(f)
+                                                                f.LeftIndent = 720
+                                                                f.TopDistance = 240
+                                                            End Sub)
+        Execute(clsMain.MNU_FORMAT_FONT_PARAGRAPHS_ID)
+        AnswerProperties(Of TXTextControl.ListFormat)(Sub(f) f.Type = 1)
+        Execute(clsMain.MNU_FORMAT_FONT_IDENT_ID)
         Dim sRtf As String = SavedRtf()
         Assert.Contains("\qc", sRtf)
         Assert.Contains("\qr", sRtf)
+        Assert.Contains("\qj\li720\sb240{\*\pn\pnlvlblt", sRtf)
+        ClickNode("Note")
+        SelectText("third")
+        Assert.Equal(3, Editor.Selection.ParagraphFormat.Alignment)
+        Assert.Equal(720, Editor.Selection.ParagraphFormat.LeftIndent)
+        Assert.Equal(1, Editor.Selection.ListFormat.Type)
     End Sub
 
     ''' <summary>Job 43: the view modes and control characters switch the editor.</summary>
@@ -274,10 +298,11 @@ Public Class JobsEditorTests
         Assert.Matches("\\paperw1[5-9]\d\d\d\\paperh1[01]\d\d\d", SavedRtf())
     End Sub
 
-    ''' <summary>Job 42: a style chosen in the styles dialog is applied; the style combo lists the styles.</summary>
+    ''' <summary>Job 42: a style of the document chosen in the styles dialog applies its attributes, so does one made
+    ''' there (New); the style combo lists the styles.</summary>
     <Fact>
     Public Sub FormattingStyle_ChosenAndListed()
-        OpenEntry("{\stylesheet{\s0 Normal;}{\s1\b Heading;}}alpha beta gamma")
+        OpenEntry("{\stylesheet{\s0 Normal;}{\s1\b\i\fs28 Heading;}}alpha beta gamma")
         SelectText("beta")
         Dim sStyle As String = ""
         Answer("InputBox", Sub(frm)
@@ -289,7 +314,19 @@ Public Class JobsEditorTests
         Execute(clsMain.MNU_FORMAT_STYLE_ID)
         Assert.Equal("Heading", sStyle)
         Assert.Equal(sStyle, Editor.Selection.FormattingStyle)
-        Assert.Contains("Heading;", SavedRtf())
+        Assert.True(Editor.Selection.Bold And Editor.Selection.Italic)
+        Assert.Equal(280, Editor.Selection.FontSize)
+        SelectText("gamma")
+        Answer("InputBox", Sub(frm)
+                               AllControls(frm).OfType(Of Button)().First(Function(b) b.Text = "New").PerformClick()
+                               CType(AllControls(frm).OfType(Of PropertyGrid)().First().SelectedObject, TXTextControl.ParagraphStyle).Underline = TXTextControl.FontUnderlineStyle.Single
+                               AllControls(frm).OfType(Of Button)().First(Function(b) b.DialogResult = DialogResult.OK).PerformClick()
+                           End Sub)
+        Execute(clsMain.MNU_FORMAT_STYLE_ID)
+        Assert.Equal(TXTextControl.FontUnderlineStyle.Single, Editor.Selection.Underline)
+        Dim sRtf As String = SavedRtf()
+        Assert.Contains("Heading;", sRtf)
+        Assert.Matches("\\s101\\ul\\f\d+\\fs\d+ Style 3;", sRtf)
         Assert.True(GetField(Of Object)(MainWindow, "m_cboStyles").ListCount > 0)
     End Sub
 
@@ -313,7 +350,8 @@ Public Class JobsEditorTests
         Assert.NotEmpty(Directory.GetFiles(m_sFolder, m_guidEntry.ToString() & "_1.png", SearchOption.AllDirectories))
     End Sub
 
-    ''' <summary>Job 45: insert text frame, then press, drag and release draws a frame.</summary>
+    ''' <summary>Job 45: insert text frame, then press, drag and release draws a frame; the text typed into it is
+    ''' saved and read again with it.</summary>
     <Fact>
     Public Sub TextFrame_DrawnWithTheMouse()
         OpenEntry()
@@ -326,6 +364,11 @@ Public Class JobsEditorTests
         Assert.Equal(New Size(1500, 750), CType(Frames(0), TXTextControl.TextFrame).Size)
         Assert.True(Changed())
         Assert.False(GetField(Of Boolean)(frmMain, "m_bInsertTextFrame"))
+        AllControls(Editor).OfType(Of TextBox)().Single().Text = "in the frame"
+        Assert.Contains("{\shptxt in the frame}", SavedRtf())
+        ClickNode("Note")
+        Assert.Equal(New Size(1500, 750), CType(Frames(0), TXTextControl.TextFrame).Size)
+        Assert.Equal("in the frame", AllControls(Editor).OfType(Of TextBox)().Single().Text)
     End Sub
 
 #End Region
