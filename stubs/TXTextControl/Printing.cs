@@ -1,5 +1,5 @@
 // Stand-in for the commercial rich-text editor control (namespace TXTextControl): page layout of the plain
-// text (for Pages, printing and PDF), printing and print preview through System.Drawing.Printing.
+// text (for Pages, printing and PDF), printing and print preview (with headers and footers) through System.Drawing.Printing.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -28,6 +28,7 @@ namespace TXTextControl
                     g.Clear(Color.White);
                     float y = (float)tc.PageMargins.Top * 0.96f;
                     foreach (string line in page) { g.DrawString(line, font, Brushes.Black, (float)tc.PageMargins.Left * 0.96f, y); y += font.GetHeight(g); }
+                    DrawHeaderAndFooter(tc, g, font, pages.IndexOf(page), 0.96f);
                 }
                 bitmaps.Add(bmp);
                 panel.Controls.Add(new PictureBox { Image = bmp, Size = bmp.Size, Margin = new Padding(10) });
@@ -38,6 +39,24 @@ namespace TXTextControl
                 f.ShowDialog(tc.FindForm());
             }
             foreach (Bitmap b in bitmaps) b.Dispose();
+        }
+
+        /// <summary>Draws the header and footer of the page (0-based; the first page's, when the document has one),
+        /// half an inch from the page's edge, with the page number in its fields; sizes in 1/100 inch times scale.</summary>
+        private static void DrawHeaderAndFooter(TextControl tc, Graphics g, Font font, int page, float scale)
+        {
+            HeaderFooterCollection all = tc.HeadersAndFooters;
+            bool first = page == 0 && all.Items.Exists(h => h.IsFirstPage);
+            foreach (HeaderFooter h in new[] { all.GetItem(first ? HeaderFooterType.FirstHeader : HeaderFooterType.DefaultHeader), all.GetItem(first ? HeaderFooterType.FirstFooter : HeaderFooterType.DefaultFooter) })
+            {
+                if (h == null) continue;
+                string text = h.Content.Box.Text;
+                var fields = new List<PageNumberField>(h.Content.PageNumberFieldsInternal.Items);
+                fields.Sort((a, b) => b.BoxStart.CompareTo(a.BoxStart));
+                foreach (PageNumberField f in fields) if (f.BoxEnd <= text.Length) text = text.Substring(0, f.BoxStart) + (page + f.StartNumber) + text.Substring(f.BoxEnd);
+                float y = h.IsHeader ? 50 * scale : (tc.PageSize.Height - 50) * scale - g.MeasureString(text, font).Height;
+                g.DrawString(text, font, Brushes.Black, (float)tc.PageMargins.Left * scale, y);
+            }
         }
 
         /// <summary>Lines of the text wrapped to the page width, split into pages (sizes in 1/100 inch).</summary>
@@ -100,6 +119,7 @@ namespace TXTextControl
                         if (pages == null) pages = Paginate(tc, t => g.MeasureString(t, font).Width, font.GetHeight(g));
                         float y = e.MarginBounds.Top;
                         foreach (string line in pages[page]) { g.DrawString(line, font, Brushes.Black, e.MarginBounds.Left, y); y += font.GetHeight(g); }
+                        DrawHeaderAndFooter(tc, g, font, page, 1);
                         page++;
                         e.HasMorePages = page < pages.Count;
                     };

@@ -363,6 +363,7 @@ namespace TXTextControl
                 tc.HeadersAndFooters.Items.Add(new HeaderFooter(tc, h.Key));
                 LoadHeader(tc.HeadersAndFooters.GetItem(h.Key).Content, h.Value);
             }
+            tc.HeadersAndFooters.Show(null);
             tc.ParagraphStyles.Items.Clear(); tc.ParagraphStyles.Items.AddRange(paragraphStyles);
             tc.InlineStyles.Items.Clear(); tc.InlineStyles.Items.AddRange(inlineStyles);
             tc.StyleSheet = styleSheet;

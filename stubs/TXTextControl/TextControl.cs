@@ -85,7 +85,8 @@ namespace TXTextControl
 
         public RulerBar RulerBar { get; set; }
         public RulerBar VerticalRulerBar { get; set; }
-        public ViewMode ViewMode { get; set; } = ViewMode.PageView;
+        private ViewMode m_ViewMode = ViewMode.PageView;
+        public ViewMode ViewMode { get { return m_ViewMode; } set { m_ViewMode = value; HeadersAndFooters.Show(null); } }
         public bool ControlChars { get; set; }
 
         /// <summary>1/100 inch.</summary>
@@ -105,7 +106,7 @@ namespace TXTextControl
         public EditMode EditMode
         {
             get { return m_EditMode; }
-            set { m_EditMode = value; Box.ReadOnly = value != EditMode.Edit; }
+            set { m_EditMode = value; Box.ReadOnly = value != EditMode.Edit; foreach (HeaderFooter h in HeadersAndFooters.Items) h.Content.EditMode = value; }
         }
 
         /// <summary>Percent.</summary>
@@ -156,6 +157,8 @@ namespace TXTextControl
         {
             HeaderFooterActivated?.Invoke(this, new HeaderFooterEventArgs(headerFooter));
         }
+
+        internal void OnChanged() { Changed?.Invoke(this, EventArgs.Empty); }
 
         private bool IsObjectAt(int p)
         {
@@ -642,7 +645,7 @@ namespace TXTextControl
 
         private void LoadPlain(string text)
         {
-            HeadersAndFooters.Items.Clear();
+            HeadersAndFooters.Remove(HeaderFooterType.All);
             Text = text;
             m_sLoadedRtf = null;
         }

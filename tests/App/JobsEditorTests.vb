@@ -182,6 +182,23 @@ Public Class JobsEditorTests
         Assert.DoesNotContain("\header", SavedRtf())
     End Sub
 
+    ''' <summary>Job 46: page view shows the header above the text and the footer below it; text typed
+    ''' into the header and a page number put into the footer the user entered are saved.</summary>
+    <Fact>
+    Public Sub HeaderAndFooter_EditedInPageView_AreSaved()
+        OpenEntry()
+        AnswerMessage("Yes")
+        Execute(clsMain.MNU_INSERT_HEADERANDFOOTER_INSERT_STANDARD_ID)
+        Dim Shown As List(Of RichTextBox) = AllControls(Editor).OfType(Of RichTextBox)().Where(Function(b) b.Parent IsNot Editor()).ToList()
+        Shown.Single(Function(b) b.Parent.Dock = DockStyle.Top).AppendText(" typed")
+        Shown.Single(Function(b) b.Parent.Dock = DockStyle.Bottom).Focus()
+        Execute(clsMain.MNU_INSERT_HEADERANDFOOTER_CURRPAGE_ID)
+        Assert.True(Changed())
+        Dim sRtf As String = SavedRtf()
+        Assert.Matches("\\header\\pard\\plain [^}]* typed\\par", sRtf)
+        Assert.Matches("\\footer\\pard\\plain [^{}]*\{\\field\{\\\*\\fldinst PAGE", sRtf)
+    End Sub
+
     ''' <summary>Job 47: a hyperlink and a target are inserted and saved.</summary>
     <Fact>
     Public Sub HyperlinkAndTarget_AreSaved()
