@@ -87,7 +87,8 @@ namespace TXTextControl
 
         public RulerBar RulerBar { get; set; }
         public RulerBar VerticalRulerBar { get; set; }
-        public ViewMode ViewMode { get; set; } = ViewMode.PageView;
+        private ViewMode m_ViewMode = ViewMode.PageView;
+        public ViewMode ViewMode { get { return m_ViewMode; } set { m_ViewMode = value; HeadersAndFooters.Show(null); } }
         public bool ControlChars { get; set; }
 
         /// <summary>1/100 inch.</summary>
@@ -107,7 +108,7 @@ namespace TXTextControl
         public EditMode EditMode
         {
             get { return m_EditMode; }
-            set { m_EditMode = value; Box.ReadOnly = value != EditMode.Edit; TextFrames.Place(); }
+            set { m_EditMode = value; Box.ReadOnly = value != EditMode.Edit; TextFrames.Place(); foreach (HeaderFooter h in HeadersAndFooters.Items) h.Content.EditMode = value; }
         }
 
         /// <summary>Percent.</summary>
@@ -683,7 +684,7 @@ namespace TXTextControl
 
         private void LoadPlain(string text)
         {
-            HeadersAndFooters.Items.Clear();
+            HeadersAndFooters.Remove(HeaderFooterType.All);
             Text = text;
             m_sLoadedRtf = null;
         }
