@@ -75,7 +75,11 @@ namespace TXTextControl
         }
 
         /// <summary>Type 0 = no list, otherwise a bulleted list.</summary>
-        public ListFormat ListFormat { get { return new ListFormat { Type = Box.SelectionBullet ? 1 : 0 }; } }
+        public ListFormat ListFormat
+        {
+            get { return new ListFormat { Type = Box.SelectionBullet ? 1 : 0 }; }
+            set { if (value != null) { Box.SelectionBullet = value.Type != 0; m_Owner.OnEdited(); } }
+        }
 
         /// <summary>Alignment: 0 left, 1 right, 2 centre, 3 justified (shown left); indents in twips.</summary>
         public ParagraphFormat ParagraphFormat

@@ -420,8 +420,9 @@ Public Class JobsCoreTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 27-30: delete (asked) moves to the recycle bin, which lists it; restore brings it back;
-    ''' emptying (asked) removes it for good.
+    ''' Jobs 27-30: delete (asked; the tree's entry, or the open entry when its title or text was
+    ''' used last) moves to the recycle bin, which lists it; restore brings it back; emptying
+    ''' (asked) removes it for good.
     ''' </summary>
     <Fact>
     Public Sub RecycleBin_DeleteViewRestoreEmpty()
@@ -441,9 +442,11 @@ Public Class JobsCoreTests
         Assert.False(Read(Items("One").RecordID).RecordIsDeleted)
         Assert.Equal(0, MainList.Items.Count)
 
-        Tree.SelectedNode = Node("Two")
+        ClickNode("Two")
+        Raise(frmMain, "txtTitle_GotFocus", Title, EventArgs.Empty)
         AnswerMessage("Yes")
         Execute(clsMain.MNU_FILE_DELETE_RECORD_ID)
+        Assert.True(Read(Items("Two").RecordID).RecordIsDeleted)
         ClickNode("Recycle bin")
         AnswerMessage("Yes")
         Execute(clsMain.MNU_EDIT_RECYCLED_BIN_DELETE_ALL_ID)

@@ -17,7 +17,7 @@ Public Class JobsEditorTests
         Return Find(Of TXTextControl.TextControl)(frmMain, "TextControl1")
     End Function
 
-    ''' <summary>Starts the window with entry "Note" (this text) on the desktop, opened, text focused.</summary>
+    ''' <summary>Starts the window with entry "Note" (this text) on the desktop, opened, text focused and clicked.</summary>
     Private Sub OpenEntry(Optional ByVal sText As String = "alpha beta gamma")
         Start()
         Dim Item As New modKnowHowItem
@@ -26,6 +26,7 @@ Public Class JobsEditorTests
         Execute(clsMain.MNU_VIEW_REFRESH_ID)
         ClickNode("Note")
         Raise(frmMain, "TextControl1_GotFocus", Editor, EventArgs.Empty)
+        Raise(frmMain, "TextControl1_MouseDown", Editor, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
     End Sub
 
     ''' <summary>Saves the entry (menu) and returns the RTF the database holds.</summary>
@@ -82,16 +83,24 @@ Public Class JobsEditorTests
         Assert.Contains("plainbeta gammabeta", SavedRtf())
     End Sub
 
-    ''' <summary>Job 38: the format painter takes font, size and styles of the selection.</summary>
+    ''' <summary>
+    ''' Job 38: the format painter takes the selection's format; the next text selected with the
+    ''' mouse gets it, once.
+    ''' </summary>
     <Fact>
     Public Sub FormatPainter_TakesTheSelectionsFormat()
         OpenEntry()
         SelectText("beta")
         Execute(clsMain.MNU_FORMAT_BOLD_ID)
         Execute(clsMain.MNU_EDIT_GET_FORMAT_ID)
-        Assert.True(GetField(Of Boolean)(frmMain, "m_bFontAvail"))
-        Assert.True(GetField(Of Boolean)(frmMain, "m_bFontBold"))
-        Assert.Equal(Editor.Selection.FontSize, GetField(Of Integer)(frmMain, "m_iFontSize"))
+        For Each sWord As String In {"gamma", "alpha"}
+            SelectText(sWord)
+            Raise(frmMain, "TextControl1_MouseUp", Editor, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Next
+        Assert.False(Editor.Selection.Bold)
+        SelectText("gamma")
+        Assert.True(Editor.Selection.Bold)
+        Assert.Contains("\b gamma", SavedRtf())
     End Sub
 
     ''' <summary>Job 39: find selects the hit; replace all replaces every word.</summary>
@@ -206,10 +215,11 @@ Public Class JobsEditorTests
         Assert.Contains("top", sRtf)
     End Sub
 
-    ''' <summary>Job 48: the chosen date goes into the text.</summary>
+    ''' <summary>Job 48: the chosen date goes into the text that had the focus before the dialog.</summary>
     <Fact>
     Public Sub InsertDate_IntoTheText()
         OpenEntry()
+        Editor.Focus()
         Editor.Select(0, 0)
         Answer("frmInsertDate", Sub(frm)
                                     Find(Of MonthCalendar)(frm, "MonthCalendar1").SetDate(New Date(2024, 3, 5))

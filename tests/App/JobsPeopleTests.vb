@@ -247,6 +247,29 @@ Public Class JobsPeopleTests
         Assert.NotNull(Node("Hammer"))
     End Sub
 
+    ''' <summary>
+    ''' A command on a search hit acts on that hit, not on the hit opened before: the next command
+    ''' gives the text the focus (it clears the found words' marks) and that does not take over.
+    ''' </summary>
+    <Fact>
+    Public Sub SearchResult_AddToFavourites_TakesTheSelectedHitNotTheOpenOne()
+        Start()
+        NewEntry("Hammer", "nail")
+        NewEntry("Saw", "nail")
+        Dim frmSearch As Form = Pane(Of Form)("m_IfrmSearch")
+        Dim List As ListView = PaneList("m_IfrmListView")
+        Find(Of CheckBox)(frmSearch, "chkMarkFoundWords").Checked = True
+        Find(Of TextBox)(frmSearch, "txtSearchText").Text = "nail"
+        Click(frmSearch, "cmdSearch")
+        SelectRow(List, 0, "Hammer")
+        LeftClick(Pane(Of Form)("m_IfrmListView"), "lstListView_MouseClick", List)
+        SelectRow(List, 0, "Saw")
+        Execute(clsMain.MNU_EDIT_FAVORITES_ADD_ID)
+        Dim Stored As New List(Of modFavorit)
+        Assert.True(DB.GetFavorites(Stored))
+        Assert.Equal({"Saw"}, Stored.Select(Function(f) f.Title).ToArray())
+    End Sub
+
     <Fact>
     Public Sub Search_MarksFoundWordsAndSearchesInText()
         Start()

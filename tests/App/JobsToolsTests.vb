@@ -315,7 +315,7 @@ Public Class JobsToolsTests
         DoEvents(100)
         Assert.True(DB.UserLogin(SYSADMIN, ""))
         With DB.LogedInUser
-            Assert.Equal({3, 1}, {.TS_User_Design_GuiSurfaceID, .TS_User_Design_DockingDesign})
+            Assert.Equal({3, 1, clsMain.TaskPanelDesign.TaskPanelThemeOffice2000}, {.TS_User_Design_GuiSurfaceID, .TS_User_Design_DockingDesign, .TS_User_Design_TaskPanelDesign})
             Assert.Equal({False, True, True}, {.TS_User_Design_LunaColors, .TS_User_Option_MarkLinks, .TS_User_Option_ShowRecordAfterEnterPressed})
             Assert.Equal("English", .TS_User_UserLanguage)
         End With

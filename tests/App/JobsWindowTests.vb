@@ -277,8 +277,9 @@ Public Class JobsWindowTests
 
     ''' <summary>
     ''' Job 107: at a start with nothing set up (the environment has no database) clsMain.main
-    ''' starts the install wizard; Finish stores the chosen settings folder and makes the chosen
-    ''' database from the model, and the user is logged in to it without further questions.
+    ''' starts the install wizard; Finish stores the settings folder and makes the database typed
+    ''' (after choosing to give them) from the model, and the user is logged in to it without
+    ''' further questions.
     ''' </summary>
     <Fact>
     Public Sub InstallWizard_StoresChoicesAndMakesTheDatabase()
@@ -298,15 +299,15 @@ Public Class JobsWindowTests
                                             Find(Of RadioButton)(GetField(Of Control)(frm, "_m_IInstallationType"), "optInstallAdministrator").Checked = True
                                             cmdNext.PerformClick()
                                             Dim ConfigPath As Control = GetField(Of Control)(frm, "_m_IConfigPath")
-                                            Find(Of TextBox)(ConfigPath, "txtConfigPath").Text = sSettings
                                             Find(Of RadioButton)(ConfigPath, "optSelectPath").Checked = True
+                                            Find(Of TextBox)(ConfigPath, "txtConfigPath").Text = sSettings
                                             cmdNext.PerformClick()
                                             cmdNext.PerformClick()
                                             cmdNext.PerformClick()
                                             Dim Access As Control = GetField(Of Control)(frm, "_m_IDBConfigurationAccess")
                                             Assert.True(Access.Visible)
-                                            Find(Of TextBox)(Access, "txtSystemDBPath").Text = sDB
                                             Find(Of RadioButton)(Access, "optSystemDBPathUserdefined").Checked = True
+                                            Find(Of TextBox)(Access, "txtSystemDBPath").Text = sDB
                                             Find(Of Button)(frm, "cmdFinish").PerformClick()
                                         End Sub)
         Answer("mdiMain", Sub(frm) frm.Close())

@@ -247,8 +247,9 @@ Namespace DB.Common
                 ' The logged-in user's ID is inserted as the fourth argument; the other values
                 ' keep their order. Errors are only logged, not returned.
                 DB_SaveDiversMenueOptions(bShowStatusBar, bShowTextBelowIcons, iShowTaskPanelOnSearch, LogedInUser.TS_User_UserID, sSearchColumnOrder, sSearchColumnWidth, sLinkListColumnOrder, sLinkListColumnWidth, sMainListColumnOrder, sMainListColumnWidth, sHistListColumnOrder, sHistListColumnWidth, bUser_Search_Increment, bUser_Search_OnlyInTitle, bUser_Search_OnlyRecords, bUser_Search_ShowCategoryPath, sUser_Search_Combine, iViewMode, bUser_Search_MarkFoundWords, bUser_Search_SearchInLinks, bUser_Export_Path, sUser_IndexServiceLocal)
-                ' The logged-in user's docking options (Window and View menus) are saved with them.
-                DB_SaveDockingOptions(LogedInUser.TS_User_Design_DockingTabPosition, LogedInUser.TS_User_Design_LockDocking, LogedInUser.TS_User_UserID)
+                ' The logged-in user's docking options (Window and View menus) and search pane's look
+                ' (options) are saved with them.
+                DB_SaveDockingOptions(LogedInUser.TS_User_Design_DockingTabPosition, LogedInUser.TS_User_Design_LockDocking, LogedInUser.TS_User_Design_TaskPanelDesign, LogedInUser.TS_User_UserID)
 
             Catch ex As Exception
                 clsLogError.ErrorOccured(GetType(clsDBBaseImpl).Name, "SaveDiversMenueOptions", "", True, m_ILogError, ex)

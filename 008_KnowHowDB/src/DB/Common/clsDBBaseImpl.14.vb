@@ -538,14 +538,15 @@ Namespace DB.Common
 
         ''' <summary>
         ''' The docking options the Window and View menus change (tab position of the panes, locked
-        ''' panes); ReadUsers reads them back at the next login.
+        ''' panes) and the search pane's look the options set with the menu layout; ReadUsers reads
+        ''' them back at the next login.
         ''' </summary>
-        Private Sub DB_SaveDockingOptions(ByVal iDockingTabPosition As Integer, ByVal bLockDocking As Boolean, ByVal guidUserID As Guid)
+        Private Sub DB_SaveDockingOptions(ByVal iDockingTabPosition As Integer, ByVal bLockDocking As Boolean, ByVal iTaskPanelDesign As Integer, ByVal guidUserID As Guid)
             Dim trans As System.Data.Common.DbTransaction = Nothing
             Try
                 Dim cmd As System.Data.Common.DbCommand = GetNewDBCommand()
                 cmd.Connection = DBConn
-                Dim param(2) As System.Data.Common.DbParameter
+                Dim param(3) As System.Data.Common.DbParameter
                 For i = 0 To param.GetUpperBound(0)
                     param(i) = GetNewDBParameter()
                     param(i).ParameterName = i
@@ -553,8 +554,9 @@ Namespace DB.Common
                 Next
                 param(0).Value = iDockingTabPosition
                 param(1).Value = bLockDocking
-                param(2).Value = guidUserID
-                cmd.CommandText = "Update TS_User Set TS_User_Design_DockingTabPosition = @0, TS_User_Design_LockDocking = @1 WHERE TS_User_UserID = @2"
+                param(2).Value = iTaskPanelDesign
+                param(3).Value = guidUserID
+                cmd.CommandText = "Update TS_User Set TS_User_Design_DockingTabPosition = @0, TS_User_Design_LockDocking = @1, TS_User_Design_TaskPanelDesign = @2 WHERE TS_User_UserID = @3"
                 trans = GetNewDBTransaction(DBConn)
                 cmd.Transaction = trans
                 cmd.ExecuteNonQuery()

@@ -73,8 +73,6 @@ Public Class ctrlConfigPath
                 cmdBrowseConfigPath.Enabled = False
             End If
             If optSelectPath.Checked Then
-                ' The text is copied only when this runs; edits in txtConfigPath reach ConfigPath
-                ' at the next option change or repaint.
                 Me.ConfigPath = txtConfigPath.Text
                 txtConfigPath.Enabled = True
                 cmdBrowseConfigPath.Enabled = True
@@ -100,10 +98,10 @@ Public Class ctrlConfigPath
     End Sub
 
     ''' <summary>
-    ''' Only optInstallPath is wired; the two options share a container, so checking either one
-    ''' unchecks the other and raises this event.
+    ''' Of the two options only optInstallPath is wired; they share a container, so checking either
+    ''' one unchecks the other and raises this event. The path box raises it as the path is typed.
     ''' </summary>
-    Private Sub optConfigPath_CheckedChanged(sender As Object, e As System.EventArgs) Handles optInstallPath.CheckedChanged
+    Private Sub optConfigPath_CheckedChanged(sender As Object, e As System.EventArgs) Handles optInstallPath.CheckedChanged, txtConfigPath.TextChanged
         Try
             ValueUpdatedInControl(sender, e)
         Catch ex As Exception

@@ -127,10 +127,9 @@ Public Class ctrlDBConfigurationAccess
     '-----------------------------------------------------------------------------
     ' Procedure:		optDBConfiguration_CheckedChanged
     '-----------------------------------------------------------------------------
-    Private Sub optDBConfiguration_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optSystemDBPathStandard.CheckedChanged, RadioButton1.CheckedChanged
+    Private Sub optDBConfiguration_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optSystemDBPathStandard.CheckedChanged, RadioButton1.CheckedChanged, txtSystemDBPath.TextChanged
         ' Checking the user-defined button unchecks Standard, which also raises this event. That
-        ' is why one handler covers both choices. Typed path edits are picked up only here or on
-        ' the next repaint.
+        ' is why one handler covers both choices. A typed path is taken as it is typed.
         Try
             ValueUpdatedInControl(sender, e)
         Catch ex As Exception

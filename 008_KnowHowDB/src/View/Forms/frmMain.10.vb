@@ -133,6 +133,24 @@ Partial Public Class frmMain
             clsLogError.ErrorOccured(Me.Name, "GetTextFormat", "", True, m_ILogError, ex)
         End Try
     End Sub
+    Private Sub SetTextFormat()
+        Try
+            m_bFontAvail = False
+            TextControl1.Selection.FormattingStyle = m_sFormattingStyle
+            TextControl1.Selection.FontName = m_sFontName
+            TextControl1.Selection.FontSize = m_iFontSize
+            TextControl1.Selection.ForeColor = m_cFontColor
+            TextControl1.Selection.Underline = m_FontUnderlineStyle
+            TextControl1.Selection.Bold = m_bFontBold
+            TextControl1.Selection.Italic = m_bFontItalic
+            TextControl1.Selection.Strikeout = m_bFontStrikeout
+            TextControl1.Selection.ListFormat = m_FontListFormat
+            TextControl1.Selection.ParagraphFormat = m_FontParagraphFormat
+            m_bOpenRecordChanged = True
+        Catch ex As Exception
+            clsLogError.ErrorOccured(Me.Name, "SetTextFormat", "", True, m_ILogError, ex)
+        End Try
+    End Sub
 
 #End Region
 #Region "Finding Functions"

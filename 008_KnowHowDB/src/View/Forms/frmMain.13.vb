@@ -360,9 +360,9 @@ Partial Public Class frmMain
 
     Private Sub TextControl1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextControl1.GotFocus, TextControl1.Enter
         Try
-            ' 2 marks the text as the active control; record functions act on the open record.
+            ' 2 marks the text as the active control; the focus alone leaves record functions on
+            ' the pane of the last selection.
             Me.m_iActiveControlID = 2
-            Me.m_iLastSelectdPaneForRecordFunctions = 10
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "TextControl1_GotFocus", "", True, m_ILogError, ex)
         End Try
@@ -381,6 +381,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub TextControl1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextControl1.KeyDown
         Try
+            ' Working in the text (a key or a click) makes record functions act on the open record.
+            Me.m_iLastSelectdPaneForRecordFunctions = 10
             If e.KeyCode = Keys.ControlKey Then Me.m_bControlKeyPressed = True
             If e.KeyCode = Keys.ShiftKey Then Me.m_bShiftKeyPressed = True
             If Me.TextControl1.EditMode <> TXTextControl.EditMode.Edit Then Exit Sub
@@ -435,6 +437,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub TextControl1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextControl1.MouseDown
         Try
+            Me.m_iLastSelectdPaneForRecordFunctions = 10
             If e.Button = Windows.Forms.MouseButtons.Left Then InsertTextFrame_MouseDown(e)
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "TextControl1_MouseDown", "", True, m_ILogError, ex)
@@ -454,6 +457,9 @@ Partial Public Class frmMain
             If e.Button = Windows.Forms.MouseButtons.Left And m_bInsertTextFrame Then
                 InsertTextFrame_MouseUp()
                 m_bOpenRecordChanged = True
+            ElseIf e.Button = Windows.Forms.MouseButtons.Left And m_bFontAvail And TextControl1.Selection.Length > 0 Then
+                ' After Copy Format (1209) the text selected next with the mouse takes the format once.
+                SetTextFormat()
             End If
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "TextControl1_MouseUp", "", True, m_ILogError, ex)

@@ -243,7 +243,7 @@ Partial Public Class frmMain
                     End If
 
                     Select Case modDeleteActiveRecord.SelectedPane
-                        Case 2
+                        Case 2, 0
                             If Me.MoveRecordsToRecycledBin(False, DeleteItems) = True Then
                                 m_IfrmFavorits.FillFavorits()
                             End If
@@ -929,6 +929,8 @@ Partial Public Class frmMain
                     'Choose between Date or Date/Time
                     Dim dates As New List(Of DateTime)
                     Dim frmUserInputDate As New frmInsertDate(dates)
+                    'The dialog takes the focus, which resets the active control
+                    Dim iActiveControlID As Integer = m_iActiveControlID
                     frmUserInputDate.ShowDialog()
                     If dates(0) = Date.MinValue Then
                         'cancel clicked, so do nothing
@@ -938,7 +940,7 @@ Partial Public Class frmMain
                     End If
 
 
-                    Select Case m_iActiveControlID
+                    Select Case iActiveControlID
 
                         Case 2
                             Me.TextControl1.Selection.Text = timeToInsert
