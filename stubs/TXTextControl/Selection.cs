@@ -74,8 +74,12 @@ namespace TXTextControl
             set { m_Owner.ApplyStyle(value); }
         }
 
-        /// <summary>The list format of the paragraph at the caret.</summary>
-        public ListFormat ListFormat { get { Paragraph p = m_Owner.ParagraphAt(Box.SelectionStart); return p != null ? p.List.Copy() : new ListFormat(); } }
+        /// <summary>The list format of the paragraph at the caret; setting it formats every paragraph of the selection.</summary>
+        public ListFormat ListFormat
+        {
+            get { Paragraph p = m_Owner.ParagraphAt(Box.SelectionStart); return p != null ? p.List.Copy() : new ListFormat(); }
+            set { if (value != null) { Box.SelectionBullet = value.Type != 0; m_Owner.ChangeParagraphs(p => p.List = value.Copy()); } }
+        }
 
         /// <summary>The format of the paragraph at the caret; setting it formats every paragraph of the selection
         /// (the RichTextBox shows the alignment, justified as left, and, where it can, the indents).</summary>

@@ -779,7 +779,7 @@ namespace TXTextControl
         {
             ListFormat format = Selection.ListFormat;
             DialogResult r = Dialogs.Properties(this, "List", format);
-            if (r == DialogResult.OK) { Box.SelectionBullet = format.Type != 0; ChangeParagraphs(p => p.List = format.Copy()); }
+            if (r == DialogResult.OK) Selection.ListFormat = format;
             return r;
         }
 
