@@ -24,6 +24,9 @@ namespace TXTextControl
         private Size m_PageSize = new Size(827, 1169);
         private EditMode m_EditMode = EditMode.Edit;
         private int m_iZoomFactor = 100;
+        /// <summary>The zoom the fonts in the box are scaled by (1 = 100 %; ShowZoom); new text comes in at 100 %
+        /// and is shown at ZoomFactor, which stays from document to document.</summary>
+        private float m_fShownZoom = 1;
         internal string CurrentStyleName = "";
         /// <summary>Some paragraph is (or was) not left-aligned: Save then writes the alignments.</summary>
         internal bool HasAlignment;
@@ -112,7 +115,7 @@ namespace TXTextControl
         public int ZoomFactor
         {
             get { return m_iZoomFactor; }
-            set { m_iZoomFactor = Math.Max(10, Math.Min(400, value)); try { Box.ZoomFactor = m_iZoomFactor / 100f; } catch (Exception) { } }
+            set { m_iZoomFactor = Math.Max(10, Math.Min(400, value)); ShowZoom(m_iZoomFactor / 100f); }
         }
 
         /// <summary>Number of pages the text fills on the page size (printing layout).</summary>
@@ -136,7 +139,7 @@ namespace TXTextControl
             {
                 if (Box == null) { base.Text = value; return; }
                 m_iSuppress++;
-                try { ClearObjects(); Writable(() => Box.Text = Norm(value)); m_sLastBoxText = Box.Text; }
+                try { ClearObjects(); Writable(() => Box.Text = Norm(value)); m_sLastBoxText = Box.Text; m_fShownZoom = 1; ShowZoom(m_iZoomFactor / 100f); }
                 finally { m_iSuppress--; }
                 OnEdited();
             }
@@ -209,8 +212,9 @@ namespace TXTextControl
             if (rtf == null) Box.Paste();
             else Box.SelectedRtf = System.Text.RegularExpressions.Regex.Replace(rtf, @"\\par\s*\}\s*$", "}");
         }
-        public void Undo() { if (m_EditMode == EditMode.Edit && Box.CanUndo) Box.Undo(); }
-        public void Redo() { if (m_EditMode == EditMode.Edit && Box.CanRedo) Box.Redo(); }
+        // Mono's RichTextBox does not repaint after them.
+        public void Undo() { if (m_EditMode == EditMode.Edit && Box.CanUndo) { Box.Undo(); Box.Invalidate(); } }
+        public void Redo() { if (m_EditMode == EditMode.Edit && Box.CanRedo) { Box.Redo(); Box.Invalidate(); } }
         public void SelectAll() { Box.SelectAll(); }
 #endregion
 
@@ -310,7 +314,8 @@ namespace TXTextControl
             foreach (Image i in Images.Items) i.BoxPos = Shift(i.BoxPos, at, removed, inserted);
             foreach (DocumentTarget t in DocumentTargets.Items) t.BoxPos = Shift(t.BoxPos, at, removed, inserted);
             foreach (TextFrame f in TextFrames.Items) f.BoxPos = Shift(f.BoxPos, at, removed, inserted);
-            foreach (Table t in Tables.Items) t.BoxStart = Shift(t.BoxStart, at, removed, inserted);
+            // Text typed at a table's start is in its first cell.
+            foreach (Table t in Tables.Items) if (t.BoxStart != at) t.BoxStart = Shift(t.BoxStart, at, removed, inserted);
         }
 
         internal void ClearObjects()
@@ -361,19 +366,19 @@ namespace TXTextControl
             OnEdited();
         }
 
-        /// <summary>Changes the font of every run in the selection (keeping what the change does not touch).</summary>
-        /// <summary>Font at the start of the selection (Mono reports no reliable font for a range over line ends).</summary>
+        /// <summary>Font at the start of the selection (Mono reports no reliable font for a range over line ends;
+        /// at a caret it reads the length of an earlier selection, which fails on an empty last line, so that is reset).</summary>
         internal Font SelectionStartFont()
         {
             int start = Box.SelectionStart, length = BoxSelectionLength;
-            if (length == 0) return Box.SelectionFont ?? Box.Font;
+            if (length == 0) { Box.SelectionLength = 0; return Unzoomed(Box.SelectionFont ?? Box.Font); }
             string text = Box.Text;
             int i = start;
             while (i < start + length - 1 && i < text.Length && text[i] == '\n') i++;
             Box.Select(i, 1);
             Font f = Box.SelectionFont ?? Box.Font;
             Box.Select(start, length);
-            return f;
+            return Unzoomed(f);
         }
 
         /// <summary>Changes the font of every run in the selection (keeping what the change does not touch);
@@ -383,7 +388,7 @@ namespace TXTextControl
             int start = Box.SelectionStart, length = BoxSelectionLength;
             if (length == 0 || length > 2000)
             {
-                Box.SelectionFont = change(SelectionStartFont());
+                Box.SelectionFont = Zoomed(change(SelectionStartFont()));
                 OnEdited();
                 return;
             }
@@ -400,11 +405,49 @@ namespace TXTextControl
                     j++;
                 }
                 Box.Select(i, j - i);
-                Box.SelectionFont = change(f);
+                Box.SelectionFont = Zoomed(change(Unzoomed(f)));
                 i = j;
             }
             Box.Select(start, length);
             OnEdited();
+        }
+
+        /// <summary>Shows the text at a zoom (1 = 100 %): Mono's RichTextBox does not draw its ZoomFactor, so the font of
+        /// every run of its document (Mono's line tags) is scaled and the text laid out anew. Fonts are read, set and
+        /// saved without the zoom (Unzoomed, Zoomed, SaveAtFullSize).</summary>
+        private void ShowZoom(float zoom)
+        {
+            if (zoom == m_fShownZoom) return;
+            const System.Reflection.BindingFlags member = System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
+            object document = typeof(TextBoxBase).GetField("document", member).GetValue(Box);
+            Type line = typeof(TextBoxBase).Assembly.GetType("System.Windows.Forms.Line"), tag = typeof(TextBoxBase).Assembly.GetType("System.Windows.Forms.LineTag");
+            System.Reflection.PropertyInfo font = tag.GetProperty("Font", member), next = tag.GetProperty("Next", member);
+            int lines = (int)document.GetType().GetProperty("Lines", member).GetValue(document, null);
+            for (int n = 1; n <= lines; n++)
+            {
+                object first = line.GetField("tags", member).GetValue(document.GetType().GetMethod("GetLine", member).Invoke(document, new object[] { n }));
+                for (object t = first; t != null; t = next.GetValue(t, null))
+                {
+                    Font f = Unzoomed((Font)font.GetValue(t, null));
+                    font.SetValue(t, new Font(f.FontFamily, f.Size * zoom, f.Style), null);
+                }
+            }
+            m_fShownZoom = zoom;
+            typeof(TextBoxBase).GetMethod("CalculateDocument", member).Invoke(Box, null);
+            Box.Invalidate();
+        }
+
+        /// <summary>A font of the box without the zoom, and with it.</summary>
+        private Font Unzoomed(Font f) { return m_fShownZoom == 1 ? f : new Font(f.FontFamily, (float)Math.Round(f.Size / m_fShownZoom, 2), f.Style); }
+        private Font Zoomed(Font f) { return m_fShownZoom == 1 ? f : new Font(f.FontFamily, f.Size * m_fShownZoom, f.Style); }
+
+        /// <summary>Writes the RTF from the fonts at 100 %, then shows the zoom again.</summary>
+        private string SaveAtFullSize(SaveSettings settings, bool toFile)
+        {
+            float zoom = m_fShownZoom;
+            ShowZoom(1);
+            try { return RtfIO.Save(this, settings, toFile); }
+            finally { ShowZoom(zoom); }
         }
 
         internal void RememberFontName(string name)
@@ -611,6 +654,7 @@ namespace TXTextControl
         {
             if (type == StringStreamType.PlainText) { LoadPlain(text); return; }
             RtfIO.Load(this, text ?? "", settings ?? new LoadSettings());
+            ShowZoom(m_iZoomFactor / 100f);
         }
 
         public void Load(string text, StringStreamType type) { Load(text, type, null); }
@@ -638,6 +682,7 @@ namespace TXTextControl
                 default:
                     throw new NotSupportedException("Unknown file format: " + path);
             }
+            ShowZoom(m_iZoomFactor / 100f);
         }
 
         private void LoadPlain(string text)
@@ -651,7 +696,7 @@ namespace TXTextControl
         public void Save(ref string text, StringStreamType type, SaveSettings settings)
         {
             if (type == StringStreamType.PlainText) { text = Text; return; }
-            text = RtfIO.Save(this, settings ?? new SaveSettings(), false);
+            text = SaveAtFullSize(settings ?? new SaveSettings(), false);
         }
 
         /// <summary>Saves the document as a file: RTF, MS Word (as RTF), HTML, plain text or PDF.</summary>
@@ -663,10 +708,10 @@ namespace TXTextControl
             {
                 case StreamType.RichTextFormat:
                 case StreamType.MSWord:
-                    File.WriteAllBytes(path, Encoding.GetEncoding(1252).GetBytes(RtfIO.Save(this, settings, true)));
+                    File.WriteAllBytes(path, Encoding.GetEncoding(1252).GetBytes(SaveAtFullSize(settings, true)));
                     break;
                 case StreamType.HTMLFormat:
-                    File.WriteAllText(path, HtmlIO.FromRtf(RtfIO.Save(this, settings, true), Path.GetFileNameWithoutExtension(path)), new UTF8Encoding(false));
+                    File.WriteAllText(path, HtmlIO.FromRtf(SaveAtFullSize(settings, true), Path.GetFileNameWithoutExtension(path)), new UTF8Encoding(false));
                     break;
                 case StreamType.PlainText:
                     File.WriteAllText(path, Text, new UTF8Encoding(true));
@@ -684,7 +729,7 @@ namespace TXTextControl
         internal void SetBoxText(string rtf)
         {
             m_iSuppress++;
-            try { Writable(() => Box.Rtf = rtf); m_sLastBoxText = Box.Text; }
+            try { Writable(() => Box.Rtf = rtf); m_sLastBoxText = Box.Text; m_fShownZoom = 1; Box.ClearUndo(); }
             finally { m_iSuppress--; }
         }
 
@@ -710,7 +755,7 @@ namespace TXTextControl
 #region Dialogs and printing
         public DialogResult FontDialog()
         {
-            using (var d = new System.Windows.Forms.FontDialog { ShowColor = true, Font = Box.SelectionFont ?? Box.Font, Color = Box.SelectionColor })
+            using (var d = new System.Windows.Forms.FontDialog { ShowColor = true, Font = SelectionStartFont(), Color = Box.SelectionColor })
             {
                 DialogResult r = d.ShowDialog(this);
                 if (r == DialogResult.OK)

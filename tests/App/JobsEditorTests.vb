@@ -138,6 +138,23 @@ Public Class JobsEditorTests
         Assert.True(Editor.Selection.Bold)
     End Sub
 
+    ''' <summary>Job 40 with the caret on the last, empty line (all text selected and cut): the formats apply to the text typed there.</summary>
+    <Fact>
+    Public Sub CharacterFormatting_OnTheLastEmptyLine()
+        OpenEntry()
+        SelectText("alpha beta gamma")
+        Execute(clsMain.MNU_EDIT_CUT_ID)
+        Execute(clsMain.MNU_FORMAT_BOLD_ID)
+        Execute(clsMain.MNU_FORMAT_ITALIC_ID)
+        Execute(clsMain.MNU_FORMAT_UNDERLINED_ID)
+        frmMain.tlb_Format_cboFonts_SelectedIndexChanged("Courier New")
+        frmMain.tlb_Format_cboFontHeight_SelectedIndexChanged(14)
+        Editor.Selection.Text = "typed"
+        Dim sRtf As String = SavedRtf()
+        Assert.Matches("(\\(b|i|ul|fs28)){4}typed", sRtf.Replace(" ", ""))
+        Assert.Contains("Courier New;", sRtf)
+    End Sub
+
     ''' <summary>Job 41: centring and right alignment of paragraphs are saved.</summary>
     <Fact>
     Public Sub ParagraphAlignment_IsSaved()
@@ -162,6 +179,24 @@ Public Class JobsEditorTests
         Dim bChars As Boolean = Editor.ControlChars
         Execute(clsMain.MNU_VIEW_CONTROL_CHARS_ID)
         Assert.NotEqual(bChars, Editor.ControlChars)
+    End Sub
+
+    ''' <summary>Job 43: 200 % in the zoom combo shows the text twice as wide, also the next text opened; the
+    ''' fonts are saved at their size.</summary>
+    <Fact>
+    Public Sub Zoom_ShownAndFontsSavedAtTheirSize()
+        OpenEntry()
+        SelectText("beta")
+        Execute(clsMain.MNU_FORMAT_BOLD_ID)
+        Dim sSize As String = System.Text.RegularExpressions.Regex.Match(SavedRtf(), "\\fs\d+").Value
+        Dim Box As RichTextBox = Editor.Controls.OfType(Of RichTextBox)().Single()
+        Dim iWidth As Integer = Box.GetPositionFromCharIndex(Box.TextLength - 1).X
+        CType(frmMain, KnowHowDB.View.Interface.I_frmMain_MenueClicks).tlb_Standard_cboZoom_SelectedIndexChanged(200)
+        Assert.InRange(Box.GetPositionFromCharIndex(Box.TextLength - 1).X, iWidth * 2 - 10, iWidth * 2 + 10)
+        Execute(clsMain.MNU_FORMAT_UNDERLINED_ID)
+        Assert.Equal(sSize, System.Text.RegularExpressions.Regex.Match(SavedRtf(), "\\fs\d+").Value)
+        ClickNode("Note")
+        Assert.InRange(Box.GetPositionFromCharIndex(Box.TextLength - 1).X, iWidth * 2 - 10, iWidth * 2 + 10)
     End Sub
 
     ''' <summary>Jobs 46, 49: a page break and a header with the page number (page view asked) are saved.</summary>
@@ -219,7 +254,7 @@ Public Class JobsEditorTests
         Assert.StartsWith(New Date(2024, 3, 5).ToShortDateString(), Editor.Text)
     End Sub
 
-    ''' <summary>Job 50: a 2 x 3 table, a row added below, saved as an RTF table.</summary>
+    ''' <summary>Job 50: a 2 x 3 table, text typed into its first cell, a row added below, saved as an RTF table.</summary>
     <Fact>
     Public Sub Table_CreatedAndSaved()
         OpenEntry()
@@ -231,11 +266,13 @@ Public Class JobsEditorTests
                                     End Sub)
         Execute(clsMain.MNU_TABLE_INSERT_TABLE_ID)
         Assert.Equal(1, Editor.Tables.Count)
+        Editor.Selection.Text = "typed"
         Execute(clsMain.MNU_TABLE_INSERT_ROWS_BELOW_ID)
         Execute(clsMain.MNU_TABLE_INSERT_COLUMS_RIGHT_ID)
         Dim sRtf As String = SavedRtf()
         Assert.Equal(3, System.Text.RegularExpressions.Regex.Matches(sRtf, "\\row\b").Count)
         Assert.Equal(12, System.Text.RegularExpressions.Regex.Matches(sRtf, "\\cellx").Count)
+        Assert.Matches("\\intbl\s*typed\\cell", sRtf)
         Editor.Select(Editor.Text.IndexOf("gamma") + 6, 0)
         Execute(clsMain.MNU_TABLE_DELETE_TABLE_ID)
         Assert.DoesNotContain("\trowd", SavedRtf())
