@@ -33,9 +33,10 @@ namespace TXTextControl
                 bitmaps.Add(bmp);
                 panel.Controls.Add(new PictureBox { Image = bmp, Size = bmp.Size, Margin = new Padding(10) });
             }
-            using (var f = new Form { Text = docName, Width = w + 60, Height = 700, StartPosition = FormStartPosition.CenterParent, ShowInTaskbar = false })
+            using (var f = new Form { Text = docName, Width = w + 60, Height = 700, StartPosition = FormStartPosition.CenterParent, ShowInTaskbar = false, KeyPreview = true })
             {
                 f.Controls.Add(panel);
+                f.KeyDown += (s, e) => { if (e.KeyCode == Keys.Escape) f.Close(); };
                 f.ShowDialog(tc.FindForm());
             }
             foreach (Bitmap b in bitmaps) b.Dispose();

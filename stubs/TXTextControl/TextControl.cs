@@ -44,7 +44,12 @@ namespace TXTextControl
             Box.MouseUp += Box_MouseUp;
             Box.VScroll += (s, e) => TextFrames.Place();
             // The control's own events report what happens in the text.
-            Box.KeyDown += (s, e) => OnKeyDown(e);
+            // Ctrl+Z / Ctrl+Y take the way of Undo / Redo: Mono's RichTextBox does not repaint after its own.
+            Box.KeyDown += (s, e) =>
+            {
+                if (e.Control && (e.KeyCode == Keys.Z || e.KeyCode == Keys.Y)) { if (e.KeyCode == Keys.Z) Undo(); else Redo(); e.SuppressKeyPress = e.Handled = true; }
+                OnKeyDown(e);
+            };
             Box.KeyUp += (s, e) => OnKeyUp(e);
             Box.KeyPress += (s, e) => OnKeyPress(e);
             Box.MouseDown += (s, e) => OnMouseDown(e);
@@ -446,8 +451,10 @@ namespace TXTextControl
                     if (text[j] != '\n') { Box.Select(j, 1); Font g = Box.SelectionFont; if (g == null || !g.Equals(f)) break; }
                     j++;
                 }
-                Box.Select(i, j - i);
-                Box.SelectionFont = Zoomed(change(Unzoomed(f)));
+                // Under Mono a run ending at a line end also formats the first character of the next line.
+                int k = j;
+                while (k > i && text[k - 1] == '\n') k--;
+                if (k > i) { Box.Select(i, k - i); Box.SelectionFont = Zoomed(change(Unzoomed(f))); }
                 i = j;
             }
             Box.Select(start, length);

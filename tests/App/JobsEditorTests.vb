@@ -93,18 +93,20 @@ Public Class JobsEditorTests
 
     ''' <summary>
     ''' Job 38: the format painter takes the selection's format; the next text selected with the
-    ''' mouse gets it, once.
+    ''' mouse gets it, once (and a selection up to a line end does not reach into the next line).
     ''' </summary>
     <Fact>
     Public Sub FormatPainter_TakesTheSelectionsFormat()
-        OpenEntry()
+        OpenEntry("alpha beta gamma\par delta")
         SelectText("beta")
         Execute(clsMain.MNU_FORMAT_BOLD_ID)
         Execute(clsMain.MNU_EDIT_GET_FORMAT_ID)
-        For Each sWord As String In {"gamma", "alpha"}
+        For Each sWord As String In {"gamma" & vbCrLf, "alpha"}
             SelectText(sWord)
             Raise(frmMain, "TextControl1_MouseUp", Editor, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
         Next
+        Assert.False(Editor.Selection.Bold)
+        SelectText("delta")
         Assert.False(Editor.Selection.Bold)
         SelectText("gamma")
         Assert.True(Editor.Selection.Bold)
