@@ -110,10 +110,6 @@ Public Class JobsCoreTests
         Return Titles(Items.Select(Function(i) i.Title))
     End Function
 
-    Private Shared Sub Press(ByVal frm As Form, ByVal sButton As String)
-        Find(Of Button)(frm, sButton).PerformClick()
-    End Sub
-
     Private Function ListTitles() As String
         Return Titles(MainList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
     End Function

@@ -46,14 +46,6 @@ Public Class JobsEditorTests
         Editor.Select(Editor.Text.IndexOf(sText), sText.Length)
     End Sub
 
-    Private Shared Function AllControls(ByVal ctl As Control) As IEnumerable(Of Control)
-        Return ctl.Controls.Cast(Of Control)().SelectMany(Function(c) New Control() {c}.Concat(AllControls(c)))
-    End Function
-
-    Private Shared Sub Press(ByVal frm As Form, ByVal sButton As String)
-        Find(Of Button)(frm, sButton).PerformClick()
-    End Sub
-
     ''' <summary>The next editor dialog with a property grid gets this change of its object, then OK.</summary>
     Private Sub AnswerProperties(Of T)(ByVal Change As Action(Of T))
         Answer("InputBox", Sub(frm)

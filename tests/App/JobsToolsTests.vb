@@ -289,10 +289,6 @@ Public Class JobsToolsTests
         End Using
     End Sub
 
-    Private Shared Function AllControls(ByVal ctl As Control) As IEnumerable(Of Control)
-        Return ctl.Controls.Cast(Of Control)().SelectMany(Function(c) (New Control() {c}).Concat(AllControls(c)))
-    End Function
-
     <Fact>
     Public Sub Options_SavedAppliedAtOnceAndShownAfterRestart()
         Start()

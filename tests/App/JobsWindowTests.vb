@@ -86,10 +86,6 @@ Public Class JobsWindowTests
         Return New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0)
     End Function
 
-    Private Shared Function AllControls(ByVal ctl As Control) As IEnumerable(Of Control)
-        Return ctl.Controls.Cast(Of Control)().SelectMany(Function(c) New Control() {c}.Concat(AllControls(c)))
-    End Function
-
     ''' <summary>
     ''' The tool bars as shown from top to bottom (tool tip of each bar's first entry).
     ''' </summary>

@@ -54,6 +54,15 @@ Public MustInherit Class clsMainWindowFixture
         Return CType(ctl.Controls.Find(sName, True)(0), T)
     End Function
 
+    Public Shared Sub Press(ByVal ctl As Control, ByVal sButton As String)
+        Find(Of Button)(ctl, sButton).PerformClick()
+    End Sub
+
+    ''' <summary>A control and all controls below it.</summary>
+    Public Shared Function AllControls(ByVal ctl As Control) As IEnumerable(Of Control)
+        Return ctl.Controls.Cast(Of Control)().SelectMany(Function(c) New Control() {c}.Concat(AllControls(c)))
+    End Function
+
     ''' <summary>
     ''' The next visible form of this name is handed to the action (answers queue up per name).
     ''' Unnamed forms: a message box is "MsgBox", the VB InputBox "InputBox".
