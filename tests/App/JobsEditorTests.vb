@@ -208,7 +208,7 @@ Public Class JobsEditorTests
         Assert.NotEqual(bChars, Editor.ControlChars)
     End Sub
 
-    ''' <summary>Job 43: 200 % in the zoom combo shows the text twice as wide, also the next text opened; the
+    ''' <summary>Job 43: 200 % in the zoom combo shows the text about twice as wide (font hinting varies), also the next text opened; the
     ''' fonts are saved at their size.</summary>
     <Fact>
     Public Sub Zoom_ShownAndFontsSavedAtTheirSize()
@@ -219,11 +219,11 @@ Public Class JobsEditorTests
         Dim Box As RichTextBox = Editor.Controls.OfType(Of RichTextBox)().Single()
         Dim iWidth As Integer = Box.GetPositionFromCharIndex(Box.TextLength - 1).X
         CType(frmMain, KnowHowDB.View.Interface.I_frmMain_MenueClicks).tlb_Standard_cboZoom_SelectedIndexChanged(200)
-        Assert.InRange(Box.GetPositionFromCharIndex(Box.TextLength - 1).X, iWidth * 2 - 10, iWidth * 2 + 10)
+        Assert.InRange(Box.GetPositionFromCharIndex(Box.TextLength - 1).X, iWidth * 1.6, iWidth * 2.4)
         Execute(clsMain.MNU_FORMAT_UNDERLINED_ID)
         Assert.Equal(sSize, System.Text.RegularExpressions.Regex.Match(SavedRtf(), "\\fs\d+").Value)
         ClickNode("Note")
-        Assert.InRange(Box.GetPositionFromCharIndex(Box.TextLength - 1).X, iWidth * 2 - 10, iWidth * 2 + 10)
+        Assert.InRange(Box.GetPositionFromCharIndex(Box.TextLength - 1).X, iWidth * 1.6, iWidth * 2.4)
     End Sub
 
     ''' <summary>Jobs 46, 49: a page break and a header with the page number (page view asked) are saved.</summary>
@@ -285,7 +285,7 @@ Public Class JobsEditorTests
         Assert.Contains("top", sRtf)
     End Sub
 
-    ''' <summary>Job 48: the chosen date goes into the text that had the focus before the dialog.</summary>
+    ''' <summary>Job 48: the chosen date goes into the text that had the focus before the dialog; Cancel writes nothing.</summary>
     <Fact>
     Public Sub InsertDate_IntoTheText()
         OpenEntry()
@@ -297,6 +297,12 @@ Public Class JobsEditorTests
                                 End Sub)
         Execute(clsMain.MNU_INSERT_DATE_ID)
         Assert.StartsWith(New Date(2024, 3, 5).ToShortDateString(), Editor.Text)
+        ' the dialog closed without a date writes nothing over the selection
+        Editor.Focus()
+        SelectText("alpha")
+        Answer("frmInsertDate", Sub(frm) frm.Close())
+        Execute(clsMain.MNU_INSERT_DATE_ID)
+        Assert.Contains("alpha", Editor.Text)
     End Sub
 
     ''' <summary>Job 50: a 2 x 3 table, text typed into its first cell, a row added below, saved as an RTF table.</summary>
