@@ -299,6 +299,15 @@ Public Class JobsPeopleTests
         Find(Of TextBox)(frmSearch, "txtSearchText").Text = "metal"
         Click(frmSearch, "cmdSearchInText")
         Assert.Equal(0, GetField(Of Integer)(frmMain, "m_iFindText_Start"))
+
+        ' a click into a hit opened with marks clears them at the caret; then the typed text is saved
+        LeftClick(Pane(Of Form)("m_IfrmListView"), "lstListView_MouseClick", List)
+        TextControl.Select(4, 0)
+        Raise(frmMain, "TextControl1_MouseDown", TextControl, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        TextControl.Selection.Text = " Yum"
+        Execute(clsMain.MNU_FILE_SAVE_RECORD_ID)
+        Assert.True(DB.GetRecord(Entry.RecordID, False, False, Entry))
+        Assert.Equal("wood Yum and more wood", Entry.DiversJustText.Trim())
     End Sub
 
     <Fact>

@@ -274,17 +274,16 @@ Public Class JobsWindowTests
     ''' <summary>
     ''' Job 107: at a start with nothing set up (the environment has no database) clsMain.main
     ''' starts the install wizard; Finish stores the settings folder and makes the database typed
-    ''' (after choosing to give them) from the model, and the user is logged in to it without
-    ''' further questions.
+    ''' (after choosing to give them; their folders are new) from the model, and the user is logged
+    ''' in to it without further questions.
     ''' </summary>
     <Fact>
     Public Sub InstallWizard_StoresChoicesAndMakesTheDatabase()
         Prepare(clsMain.VERSION_TYPE_FREE, "")
         Dim sConfig As String = Path.Combine(m_sFolder, "config")
         Dim sSettings As String = Path.Combine(m_sFolder, "settings")
-        Dim sDB As String = Path.Combine(sSettings, "knowledge.khd")
+        Dim sDB As String = Path.Combine(m_sFolder, "db1", "knowledge.khd")
         Directory.CreateDirectory(sConfig)
-        Directory.CreateDirectory(sSettings)
         File.Move("EnvironmentsLocal.xml", Path.Combine(sConfig, "EnvironmentsLocal.xml"))
         File.WriteAllText("StartUpConfig.xml", File.ReadAllText("StartUpConfig.xml").Replace("<CONFIGPATHLOCAL>" & m_sFolder & "/", "<CONFIGPATHLOCAL>" & sConfig & "/"))
         Answer("frmInstallWizardFrame", Sub(frm)
@@ -305,8 +304,11 @@ Public Class JobsWindowTests
                                             Find(Of RadioButton)(Access, "optSystemDBPathUserdefined").Checked = True
                                             Find(Of TextBox)(Access, "txtSystemDBPath").Text = sDB
                                             Find(Of Button)(frm, "cmdFinish").PerformClick()
+                                            Assert.Equal(DialogResult.OK, frm.DialogResult)
                                         End Sub)
         Answer("mdiMain", Sub(frm) frm.Close())
+        ' after a failed Finish main retries the environment for ever: a database lets it (and the test) end
+        Answer("frmDBPasswordCheck", Sub(frm) IConfig.EditEnvironmentLocal("e1", "(local)", "0", Path.Combine(m_sFolder, "model.khm"), "", "", "", ""))
         clsMain.main()
         DB = GetField(Of clsDBAccessImpl)(Nothing, "m_IDBSystem", GetType(clsMain))
         Messages.RemoveAll(Function(s) s.Contains("Could not find") And s.Contains("Languages.xml"))

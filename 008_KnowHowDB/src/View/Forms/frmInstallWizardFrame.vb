@@ -722,6 +722,8 @@ Public Class frmInstallWizardFrame
             Dim sConfigPath As String = m_IConfigPath.ConfigPath
             If sConfigPath = "" Then sConfigPath = Application.StartupPath
             If Not sConfigPath.EndsWith("\") Then sConfigPath &= "\"
+            ' A typed folder that does not exist yet is made before anything is copied into it.
+            System.IO.Directory.CreateDirectory(sConfigPath)
             Dim sEnvironmentsFile As String = m_IConfig.GetEnvironmentsFilePathLocal
             If bMultiUser Then
                 m_IConfig.SetConfigPathServer(sConfigPath)
@@ -735,6 +737,7 @@ Public Class frmInstallWizardFrame
                 Dim Environment As ch.daltador.utils.Xml.Config.modEnvironment = m_IConfig.EnvironmentsLocal(0)
                 Dim sDataSource As String = m_IDBConfigurationAccess.SystemDBPath
                 If sDataSource = "" Then sDataSource = sConfigPath & Environment.EnvironmentName & ".khd"
+                System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(sDataSource))
                 If Not System.IO.File.Exists(sDataSource) Then System.IO.File.Copy(m_IConfig.GetStandardModelDatabasePath, sDataSource)
                 m_IConfig.EditEnvironmentLocal(Environment.EnvironmentID, Environment.EnvironmentName, CStr(clsMain.DBTypes.ACCESS), sDataSource, "", "", "", "")
                 If Not m_IConfig.WriteEnvironmentLocalToXml(m_IConfig.GetEnvironmentsFilePathLocal) Then Return False

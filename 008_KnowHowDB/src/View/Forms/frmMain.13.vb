@@ -381,7 +381,9 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub TextControl1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextControl1.KeyDown
         Try
-            ' Working in the text (a key or a click) makes record functions act on the open record.
+            ' Working in the text (a key or a click) makes record functions act on the open record;
+            ' a search highlight is cleared first, so its reload comes before the edit.
+            ClearHighlight(TextControl1.Selection.Start)
             Me.m_iLastSelectdPaneForRecordFunctions = 10
             If e.KeyCode = Keys.ControlKey Then Me.m_bControlKeyPressed = True
             If e.KeyCode = Keys.ShiftKey Then Me.m_bShiftKeyPressed = True
@@ -437,6 +439,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub TextControl1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextControl1.MouseDown
         Try
+            ClearHighlight(TextControl1.Selection.Start)
             Me.m_iLastSelectdPaneForRecordFunctions = 10
             If e.Button = Windows.Forms.MouseButtons.Left Then InsertTextFrame_MouseDown(e)
         Catch ex As Exception

@@ -933,8 +933,8 @@ Partial Public Class frmMain
                     Dim iActiveControlID As Integer = m_iActiveControlID
                     frmUserInputDate.ShowDialog()
                     If dates(0) = Date.MinValue Then
-                        'cancel clicked, so do nothing
-                        timeToInsert = ""
+                        'cancel clicked, so do nothing: no control takes a date
+                        iActiveControlID = 0
                     Else
                         timeToInsert = dates(0).ToShortDateString
                     End If
