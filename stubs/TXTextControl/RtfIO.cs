@@ -903,7 +903,9 @@ namespace TXTextControl
                 i = next;
             }
             for (; p < text.Length; p++) { startOff[p] = last; endOff[p + 1] = last; }
-            startOff[text.Length] = endOff[text.Length];
+            // The end of the text: before the paragraph mark Mono writes after it (which Save strips).
+            Match extra = new Regex(@"\\par(?![a-z])").Match(rtf, endOff[text.Length]);
+            startOff[text.Length] = extra.Success ? extra.Index : endOff[text.Length];
         }
 
         /// <summary>Mono writes a character beyond Latin-1 as \' and its hex code (e.g. \'65E5), which no reader

@@ -388,7 +388,8 @@ Public Class JobsEditorTests
         Assert.True(GetField(Of Object)(MainWindow, "m_cboStyles").ListCount > 0)
     End Sub
 
-    ''' <summary>Job 44: a picture chosen in the file dialog is inserted and saved as a file beside the entry.</summary>
+    ''' <summary>Job 44: a picture chosen in the file dialog is inserted at the end of the text and saved as a file beside
+    ''' the entry; it is there again when the entry is opened again.</summary>
     <Fact>
     Public Sub InsertPicture_SavedAsFile()
         OpenEntry()
@@ -397,6 +398,7 @@ Public Class JobsEditorTests
         End Using
         ' the dialog starts in the test folder (Mono's default, ~/Desktop, does not exist here)
         GetField(Of OpenFileDialog)(frmMain, "_OpenFileDialogGraphic").InitialDirectory = m_sFolder
+        Editor.Select(Editor.Text.Length, 0)
         Answer("InputBox", Sub(frm)
                                DoEvents(500)
                                AllControls(frm).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Path.Combine(m_sFolder, "dot.png")
@@ -406,6 +408,8 @@ Public Class JobsEditorTests
         Assert.Equal(1, Editor.Images.Cast(Of Object)().Count())
         Assert.Contains("INCLUDEPICTURE", SavedRtf())
         Assert.NotEmpty(Directory.GetFiles(m_sFolder, m_guidEntry.ToString() & "_1.png", SearchOption.AllDirectories))
+        ClickNode("Note")
+        Assert.Equal(1, Editor.Images.Cast(Of Object)().Count())
     End Sub
 
     ''' <summary>Job 45: insert text frame, then press, drag and release draws a frame; the text typed into it is
