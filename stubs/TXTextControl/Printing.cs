@@ -72,10 +72,12 @@ namespace TXTextControl
             }
             float usable = Math.Max(50, (float)(tc.PageSize.Width - tc.PageMargins.Left - tc.PageMargins.Right));
             int perPage = Math.Max(1, (int)((tc.PageSize.Height - tc.PageMargins.Top - tc.PageMargins.Bottom) / Math.Max(1, lineHeight)));
+            // A page break (form feed) ends the line and the page: a null line.
             var lines = new List<string>();
-            foreach (string paragraph in tc.Box.Text.Split('\n'))
+            foreach (string paragraph in tc.Box.Text.Replace("\f", "\n\f").Split('\n'))
             {
-                string rest = paragraph.Replace('\t', ' ');
+                if (paragraph.StartsWith("\f")) lines.Add(null);
+                string rest = paragraph.TrimStart('\f').Replace('\t', ' ');
                 do
                 {
                     int n = rest.Length;
@@ -88,9 +90,12 @@ namespace TXTextControl
                     rest = rest.Substring(n).TrimStart(' ');
                 } while (rest.Length > 0);
             }
-            var pages = new List<List<string>>();
-            for (int i = 0; i < lines.Count; i += perPage) pages.Add(lines.GetRange(i, Math.Min(perPage, lines.Count - i)));
-            if (pages.Count == 0) pages.Add(new List<string>());
+            var pages = new List<List<string>> { new List<string>() };
+            foreach (string line in lines)
+            {
+                if (line == null || pages[pages.Count - 1].Count == perPage) pages.Add(new List<string>());
+                if (line != null) pages[pages.Count - 1].Add(line);
+            }
             return pages;
         }
 

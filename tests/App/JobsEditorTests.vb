@@ -226,7 +226,8 @@ Public Class JobsEditorTests
         Assert.InRange(Box.GetPositionFromCharIndex(Box.TextLength - 1).X, iWidth * 2 - 10, iWidth * 2 + 10)
     End Sub
 
-    ''' <summary>Jobs 46, 49: a page break and a header with the page number (page view asked) are saved.</summary>
+    ''' <summary>Jobs 46, 49: a page break (a second page in the header's page count) and a header with the page number
+    ''' (page view asked) are saved.</summary>
     <Fact>
     Public Sub PageBreakAndHeader_AreSaved()
         OpenEntry()
@@ -240,6 +241,7 @@ Public Class JobsEditorTests
         Dim sRtf As String = SavedRtf()
         Assert.Contains("\page", sRtf)
         Assert.Contains("\header", sRtf)
+        Assert.Contains("NUMPAGES}{\fldrslt 2}", sRtf)
         Execute(clsMain.MNU_EDIT_DELETE_ALL_HEADERANDFOOTER_ID)
         Assert.DoesNotContain("\header", SavedRtf())
     End Sub
