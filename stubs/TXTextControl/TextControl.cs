@@ -636,6 +636,8 @@ namespace TXTextControl
             var rows = new List<string>();
             foreach (int[] r in TableRows(t)) rows.Add(Box.Text.Substring(r[0], r[1] - r[0]));
             rows = change(rows);
+            // Mono's Select would start from the length of an earlier selection (and may end up empty), so that is reset.
+            Box.SelectionLength = 0;
             Box.Select(s, e - s);
             Writable(() => Box.SelectedText = rows.Count == 0 ? "" : string.Join("\n", rows) + "\n");
             t.BoxStart = s;

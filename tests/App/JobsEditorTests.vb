@@ -301,7 +301,8 @@ Public Class JobsEditorTests
         Assert.StartsWith(New Date(2024, 3, 5).ToShortDateString(), Editor.Text)
     End Sub
 
-    ''' <summary>Job 50: a 2 x 3 table, text typed into its first cell, a row added below, saved as an RTF table.</summary>
+    ''' <summary>Job 50: a 2 x 3 table, text typed into its first cell, a row added below, saved as an RTF table; then
+    ''' a column deleted, and the middle row clicked and deleted, leave no copy of the rows in front of it.</summary>
     <Fact>
     Public Sub Table_CreatedAndSaved()
         OpenEntry()
@@ -320,6 +321,11 @@ Public Class JobsEditorTests
         Assert.Equal(3, System.Text.RegularExpressions.Regex.Matches(sRtf, "\\row\b").Count)
         Assert.Equal(12, System.Text.RegularExpressions.Regex.Matches(sRtf, "\\cellx").Count)
         Assert.Matches("\\intbl\s*typed\\cell", sRtf)
+        Execute(clsMain.MNU_TABLE_DELETE_COLUMN_ID)
+        Dim Box As RichTextBox = Editor.Controls.OfType(Of RichTextBox)().Single()
+        Raise(Box, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, Box.GetPositionFromCharIndex(Box.Text.IndexOf(vbLf, Box.Text.IndexOf("typed")) + 1).Y + 2, 0))
+        Execute(clsMain.MNU_TABLE_DELETE_ROW_ID)
+        Assert.Single(System.Text.RegularExpressions.Regex.Matches(SavedRtf(), "typed"))
         Editor.Select(Editor.Text.IndexOf("gamma") + 6, 0)
         Execute(clsMain.MNU_TABLE_DELETE_TABLE_ID)
         Assert.DoesNotContain("\trowd", SavedRtf())
