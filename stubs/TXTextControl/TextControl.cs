@@ -520,11 +520,17 @@ namespace TXTextControl
             CurrentStyleName = name ?? "";
             FormattingStyle style = (FormattingStyle)ParagraphStyles.Items.Find(s => s.Name == name) ?? InlineStyles.Items.Find(s => s.Name == name);
             if (style == null) return;
+            // A paragraph style formats the whole paragraphs of the selection (or the caret's); the selection stays.
+            int start = Box.SelectionStart, length = BoxSelectionLength;
+            string text = Box.Text;
+            int a = start > 0 ? text.LastIndexOf('\n', start - 1) + 1 : 0, b = text.IndexOf('\n', Math.Max(start, start + length - 1));
+            if (style is ParagraphStyle) Box.Select(a, (b < 0 ? text.Length : b) - a);
             ApplyFont(f => new Font(style.FontName, style.FontSize > 0 ? style.FontSize / 20f : f.Size,
                 (style.Bold ? FontStyle.Bold : 0) | (style.Italic ? FontStyle.Italic : 0) | (style.Strikeout ? FontStyle.Strikeout : 0) |
                 (style.Underline != FontUnderlineStyle.None ? FontStyle.Underline : 0)));
             RememberFontName(style.FontName);
             Box.SelectionColor = style.ForeColor;
+            Box.Select(start, length);
         }
 
         /// <summary>Finds text from a text position; selects the hit and returns its position, or -1.</summary>

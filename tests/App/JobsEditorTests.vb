@@ -364,12 +364,12 @@ Public Class JobsEditorTests
         Assert.Matches("\\paperw1[5-9]\d\d\d\\paperh1[01]\d\d\d", SavedRtf())
     End Sub
 
-    ''' <summary>Job 42: a style of the document chosen in the styles dialog applies its attributes, so does one made
-    ''' there (New); the style combo lists the styles.</summary>
+    ''' <summary>Job 42: a style of the document chosen in the styles dialog with the caret in a paragraph applies its
+    ''' attributes to the paragraph, so does one made there (New); the style combo lists the styles.</summary>
     <Fact>
     Public Sub FormattingStyle_ChosenAndListed()
-        OpenEntry("{\stylesheet{\s0 Normal;}{\s1\b\i\fs28 Heading;}}alpha beta gamma")
-        SelectText("beta")
+        OpenEntry("{\stylesheet{\s0 Normal;}{\s1\b\i\fs28 Heading;}}alpha beta gamma\par delta")
+        Editor.Select(8, 0)
         Dim sStyle As String = ""
         Answer("InputBox", Sub(frm)
                                Dim List As ListBox = AllControls(frm).OfType(Of ListBox)().First()
@@ -379,10 +379,12 @@ Public Class JobsEditorTests
                            End Sub)
         Execute(clsMain.MNU_FORMAT_STYLE_ID)
         Assert.Equal("Heading", sStyle)
+        Assert.Equal(8, Editor.Selection.Start)
+        SelectText("alpha")
         Assert.Equal(sStyle, Editor.Selection.FormattingStyle)
         Assert.True(Editor.Selection.Bold And Editor.Selection.Italic)
         Assert.Equal(280, Editor.Selection.FontSize)
-        SelectText("gamma")
+        SelectText("delta")
         Answer("InputBox", Sub(frm)
                                AllControls(frm).OfType(Of Button)().First(Function(b) b.Text = "New").PerformClick()
                                CType(AllControls(frm).OfType(Of PropertyGrid)().First().SelectedObject, TXTextControl.ParagraphStyle).Underline = TXTextControl.FontUnderlineStyle.Single
