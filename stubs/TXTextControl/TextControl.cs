@@ -217,8 +217,11 @@ namespace TXTextControl
             if (m_EditMode != EditMode.Edit) return;
             IDataObject data = Clipboard.GetDataObject();
             string rtf = data == null ? null : data.GetData(DataFormats.Rtf) as string;
-            if (rtf == null) Box.Paste();
-            else Box.SelectedRtf = System.Text.RegularExpressions.Regex.Replace(rtf, @"\\par\s*\}\s*$", "}");
+            if (rtf == null) { Box.Paste(); return; }
+            // The caret goes right after the pasted text (Mono leaves it elsewhere).
+            int rest = Box.TextLength - Box.SelectionStart - BoxSelectionLength;
+            Box.SelectedRtf = System.Text.RegularExpressions.Regex.Replace(rtf, @"\\par\s*\}\s*$", "}");
+            Box.Select(Box.TextLength - rest, 0);
         }
         // Mono's RichTextBox does not repaint after them.
         public void Undo() { if (m_EditMode == EditMode.Edit && Box.CanUndo) { Box.Undo(); Box.Invalidate(); } }
