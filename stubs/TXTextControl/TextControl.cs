@@ -217,8 +217,11 @@ namespace TXTextControl
             if (m_EditMode != EditMode.Edit) return;
             IDataObject data = Clipboard.GetDataObject();
             string rtf = data == null ? null : data.GetData(DataFormats.Rtf) as string;
-            if (rtf == null) Box.Paste();
-            else Box.SelectedRtf = System.Text.RegularExpressions.Regex.Replace(rtf, @"\\par\s*\}\s*$", "}");
+            if (rtf == null) { Box.Paste(); return; }
+            // The caret goes right after the pasted text (Mono leaves it elsewhere).
+            int rest = Box.TextLength - Box.SelectionStart - BoxSelectionLength;
+            Box.SelectedRtf = System.Text.RegularExpressions.Regex.Replace(rtf, @"\\par\s*\}\s*$", "}");
+            Box.Select(Box.TextLength - rest, 0);
         }
         // Mono's RichTextBox does not repaint after them.
         public void Undo() { if (m_EditMode == EditMode.Edit && Box.CanUndo) { Box.Undo(); Box.Invalidate(); } }
@@ -520,11 +523,17 @@ namespace TXTextControl
             CurrentStyleName = name ?? "";
             FormattingStyle style = (FormattingStyle)ParagraphStyles.Items.Find(s => s.Name == name) ?? InlineStyles.Items.Find(s => s.Name == name);
             if (style == null) return;
+            // A paragraph style formats the whole paragraphs of the selection (or the caret's); the selection stays.
+            int start = Box.SelectionStart, length = BoxSelectionLength;
+            string text = Box.Text;
+            int a = start > 0 ? text.LastIndexOf('\n', start - 1) + 1 : 0, b = text.IndexOf('\n', Math.Max(start, start + length - 1));
+            if (style is ParagraphStyle) Box.Select(a, (b < 0 ? text.Length : b) - a);
             ApplyFont(f => new Font(style.FontName, style.FontSize > 0 ? style.FontSize / 20f : f.Size,
                 (style.Bold ? FontStyle.Bold : 0) | (style.Italic ? FontStyle.Italic : 0) | (style.Strikeout ? FontStyle.Strikeout : 0) |
                 (style.Underline != FontUnderlineStyle.None ? FontStyle.Underline : 0)));
             RememberFontName(style.FontName);
             Box.SelectionColor = style.ForeColor;
+            Box.Select(start, length);
         }
 
         /// <summary>Finds text from a text position; selects the hit and returns its position, or -1.</summary>
@@ -636,6 +645,8 @@ namespace TXTextControl
             var rows = new List<string>();
             foreach (int[] r in TableRows(t)) rows.Add(Box.Text.Substring(r[0], r[1] - r[0]));
             rows = change(rows);
+            // Mono's Select would start from the length of an earlier selection (and may end up empty), so that is reset.
+            Box.SelectionLength = 0;
             Box.Select(s, e - s);
             Writable(() => Box.SelectedText = rows.Count == 0 ? "" : string.Join("\n", rows) + "\n");
             t.BoxStart = s;

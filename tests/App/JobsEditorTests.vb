@@ -226,7 +226,8 @@ Public Class JobsEditorTests
         Assert.InRange(Box.GetPositionFromCharIndex(Box.TextLength - 1).X, iWidth * 1.6, iWidth * 2.4)
     End Sub
 
-    ''' <summary>Jobs 46, 49: a page break and a header with the page number (page view asked) are saved.</summary>
+    ''' <summary>Jobs 46, 49: a page break (a second page in the header's page count) and a header with the page number
+    ''' (page view asked) are saved.</summary>
     <Fact>
     Public Sub PageBreakAndHeader_AreSaved()
         OpenEntry()
@@ -240,6 +241,7 @@ Public Class JobsEditorTests
         Dim sRtf As String = SavedRtf()
         Assert.Contains("\page", sRtf)
         Assert.Contains("\header", sRtf)
+        Assert.Contains("NUMPAGES}{\fldrslt 2}", sRtf)
         Execute(clsMain.MNU_EDIT_DELETE_ALL_HEADERANDFOOTER_ID)
         Assert.DoesNotContain("\header", SavedRtf())
     End Sub
@@ -305,7 +307,8 @@ Public Class JobsEditorTests
         Assert.Contains("alpha", Editor.Text)
     End Sub
 
-    ''' <summary>Job 50: a 2 x 3 table, text typed into its first cell, a row added below, saved as an RTF table.</summary>
+    ''' <summary>Job 50: a 2 x 3 table, text typed into its first cell, a row added below, saved as an RTF table; then
+    ''' a column deleted, and the middle row clicked and deleted, leave no copy of the rows in front of it.</summary>
     <Fact>
     Public Sub Table_CreatedAndSaved()
         OpenEntry()
@@ -324,6 +327,11 @@ Public Class JobsEditorTests
         Assert.Equal(3, System.Text.RegularExpressions.Regex.Matches(sRtf, "\\row\b").Count)
         Assert.Equal(12, System.Text.RegularExpressions.Regex.Matches(sRtf, "\\cellx").Count)
         Assert.Matches("\\intbl\s*typed\\cell", sRtf)
+        Execute(clsMain.MNU_TABLE_DELETE_COLUMN_ID)
+        Dim Box As RichTextBox = Editor.Controls.OfType(Of RichTextBox)().Single()
+        Raise(Box, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, Box.GetPositionFromCharIndex(Box.Text.IndexOf(vbLf, Box.Text.IndexOf("typed")) + 1).Y + 2, 0))
+        Execute(clsMain.MNU_TABLE_DELETE_ROW_ID)
+        Assert.Single(System.Text.RegularExpressions.Regex.Matches(SavedRtf(), "typed"))
         Editor.Select(Editor.Text.IndexOf("gamma") + 6, 0)
         Execute(clsMain.MNU_TABLE_DELETE_TABLE_ID)
         Assert.DoesNotContain("\trowd", SavedRtf())
@@ -362,12 +370,12 @@ Public Class JobsEditorTests
         Assert.Matches("\\paperw1[5-9]\d\d\d\\paperh1[01]\d\d\d", SavedRtf())
     End Sub
 
-    ''' <summary>Job 42: a style of the document chosen in the styles dialog applies its attributes, so does one made
-    ''' there (New); the style combo lists the styles.</summary>
+    ''' <summary>Job 42: a style of the document chosen in the styles dialog with the caret in a paragraph applies its
+    ''' attributes to the paragraph, so does one made there (New); the style combo lists the styles.</summary>
     <Fact>
     Public Sub FormattingStyle_ChosenAndListed()
-        OpenEntry("{\stylesheet{\s0 Normal;}{\s1\b\i\fs28 Heading;}}alpha beta gamma")
-        SelectText("beta")
+        OpenEntry("{\stylesheet{\s0 Normal;}{\s1\b\i\fs28 Heading;}}alpha beta gamma\par delta")
+        Editor.Select(8, 0)
         Dim sStyle As String = ""
         Answer("InputBox", Sub(frm)
                                Dim List As ListBox = AllControls(frm).OfType(Of ListBox)().First()
@@ -377,10 +385,12 @@ Public Class JobsEditorTests
                            End Sub)
         Execute(clsMain.MNU_FORMAT_STYLE_ID)
         Assert.Equal("Heading", sStyle)
+        Assert.Equal(8, Editor.Selection.Start)
+        SelectText("alpha")
         Assert.Equal(sStyle, Editor.Selection.FormattingStyle)
         Assert.True(Editor.Selection.Bold And Editor.Selection.Italic)
         Assert.Equal(280, Editor.Selection.FontSize)
-        SelectText("gamma")
+        SelectText("delta")
         Answer("InputBox", Sub(frm)
                                AllControls(frm).OfType(Of Button)().First(Function(b) b.Text = "New").PerformClick()
                                CType(AllControls(frm).OfType(Of PropertyGrid)().First().SelectedObject, TXTextControl.ParagraphStyle).Underline = TXTextControl.FontUnderlineStyle.Single
@@ -394,7 +404,8 @@ Public Class JobsEditorTests
         Assert.True(GetField(Of Object)(MainWindow, "m_cboStyles").ListCount > 0)
     End Sub
 
-    ''' <summary>Job 44: a picture chosen in the file dialog is inserted and saved as a file beside the entry.</summary>
+    ''' <summary>Job 44: a picture chosen in the file dialog is inserted at the end of the text and saved as a file beside
+    ''' the entry; it is there again when the entry is opened again.</summary>
     <Fact>
     Public Sub InsertPicture_SavedAsFile()
         OpenEntry()
@@ -403,6 +414,7 @@ Public Class JobsEditorTests
         End Using
         ' the dialog starts in the test folder (Mono's default, ~/Desktop, does not exist here)
         GetField(Of OpenFileDialog)(frmMain, "_OpenFileDialogGraphic").InitialDirectory = m_sFolder
+        Editor.Select(Editor.Text.Length, 0)
         Answer("InputBox", Sub(frm)
                                DoEvents(500)
                                AllControls(frm).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Path.Combine(m_sFolder, "dot.png")
@@ -412,6 +424,8 @@ Public Class JobsEditorTests
         Assert.Equal(1, Editor.Images.Cast(Of Object)().Count())
         Assert.Contains("INCLUDEPICTURE", SavedRtf())
         Assert.NotEmpty(Directory.GetFiles(m_sFolder, m_guidEntry.ToString() & "_1.png", SearchOption.AllDirectories))
+        ClickNode("Note")
+        Assert.Equal(1, Editor.Images.Cast(Of Object)().Count())
     End Sub
 
     ''' <summary>Job 45: insert text frame, then press, drag and release draws a frame; the text typed into it is
