@@ -103,7 +103,7 @@ namespace TXTextControl
             target.Owner = m_Owner;
             target.BoxPos = m_Owner.Box.SelectionStart;
             Items.Add(target);
-            m_Owner.OnEdited();
+            m_Owner.OnChanged();
             return true;
         }
         public IEnumerator GetEnumerator() { return Items.ToArray().GetEnumerator(); }

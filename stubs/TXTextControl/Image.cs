@@ -42,7 +42,7 @@ namespace TXTextControl
             image.Owner = m_Owner;
             image.BoxPos = textPosition < 0 ? m_Owner.Box.SelectionStart : m_Owner.ToBox(textPosition);
             Items.Add(image);
-            m_Owner.OnEdited();
+            m_Owner.OnChanged();
             m_Owner.Invalidate(true);
             return true;
         }

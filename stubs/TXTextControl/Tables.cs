@@ -21,7 +21,7 @@ namespace TXTextControl
         public IEnumerable Cells { get { return Owner.TableCells(this); } }
 
         /// <summary>Selects the whole table.</summary>
-        public void Select() { int s, e; Owner.TableRange(this, out s, out e); Owner.Box.Select(s, e - s); }
+        public void Select() { int s, e; Owner.TableRange(this, out s, out e); Owner.Box.SelectionLength = 0; Owner.Box.Select(s, e - s); }
     }
 
     public class TableCell

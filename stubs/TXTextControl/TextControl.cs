@@ -44,10 +44,12 @@ namespace TXTextControl
             Box.MouseUp += Box_MouseUp;
             Box.VScroll += (s, e) => TextFrames.Place();
             // The control's own events report what happens in the text.
-            // Ctrl+Z / Ctrl+Y take the way of Undo / Redo: Mono's RichTextBox does not repaint after its own.
+            // Ctrl+Z / Ctrl+Y take the way of Undo / Redo: Mono's RichTextBox does not repaint after its own;
+            // Ctrl+V / Shift+Insert that of Paste, which puts the caret after the pasted text.
             Box.KeyDown += (s, e) =>
             {
                 if (e.Control && (e.KeyCode == Keys.Z || e.KeyCode == Keys.Y)) { if (e.KeyCode == Keys.Z) Undo(); else Redo(); e.SuppressKeyPress = e.Handled = true; }
+                if ((e.Control && e.KeyCode == Keys.V) || (e.Shift && e.KeyCode == Keys.Insert)) { Paste(); e.SuppressKeyPress = e.Handled = true; }
                 OnKeyDown(e);
             };
             Box.KeyUp += (s, e) => OnKeyUp(e);
@@ -641,14 +643,17 @@ namespace TXTextControl
 
         private void RewriteRows(Table t, Func<List<string>, List<string>> change)
         {
-            int s, e; TableRange(t, out s, out e);
+            int s, e, caret = Box.SelectionStart; TableRange(t, out s, out e);
             var rows = new List<string>();
             foreach (int[] r in TableRows(t)) rows.Add(Box.Text.Substring(r[0], r[1] - r[0]));
             rows = change(rows);
             // Mono's Select would start from the length of an earlier selection (and may end up empty), so that is reset.
             Box.SelectionLength = 0;
             Box.Select(s, e - s);
-            Writable(() => Box.SelectedText = rows.Count == 0 ? "" : string.Join("\n", rows) + "\n");
+            string text = rows.Count == 0 ? "" : string.Join("\n", rows) + "\n";
+            Writable(() => Box.SelectedText = text);
+            // The caret stays where it was, inside the table.
+            Box.Select(Math.Max(s, Math.Min(caret, s + text.Length - 1)), 0);
             t.BoxStart = s;
             t.RowCount = rows.Count;
             if (rows.Count == 0) Tables.Items.Remove(t);

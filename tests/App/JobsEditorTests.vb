@@ -58,7 +58,7 @@ Public Class JobsEditorTests
 
 #Region "Jobs"
 
-    ''' <summary>Jobs 35, 36, 37: select all, copy, paste, undo, redo, cut, paste as plain text.</summary>
+    ''' <summary>Jobs 35, 36, 37: select all, copy, paste, undo, redo, cut, Ctrl+V, paste as plain text.</summary>
     <Fact>
     Public Sub ClipboardUndoRedoSelectAll()
         OpenEntry()
@@ -76,11 +76,18 @@ Public Class JobsEditorTests
         Assert.Equal("alpha beta gammabeta", Editor.Text)
         Execute(clsMain.MNU_EDIT_REDO_ID)
         Assert.Equal("beta gammabeta", Editor.Text)
+        ' Ctrl+V at the end of a line with a next one: the caret stands after the pasted text
+        Editor.Select(4, 0)
+        Editor.Selection.Text = vbCrLf
+        Editor.Select(4, 0)
+        Raise(Editor.Controls.OfType(Of RichTextBox)().Single(), "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.V))
+        Assert.Equal("betaalpha " & vbCrLf & " gammabeta", Editor.Text)
+        Assert.Equal(10, Editor.Selection.Start)
         Clipboard.SetText("plain")
         Editor.Select(0, 0)
         Execute(clsMain.MNU_EDIT_PASTE_TEXT_ID)
         Assert.True(Changed())
-        Assert.Contains("plainbeta gammabeta", SavedRtf())
+        Assert.Contains("plainbetaalpha", SavedRtf())
     End Sub
 
     ''' <summary>
@@ -263,10 +270,18 @@ Public Class JobsEditorTests
         Assert.Matches("\\footer\\pard\\plain [^{}]*\{\\field\{\\\*\\fldinst PAGE", sRtf)
     End Sub
 
-    ''' <summary>Job 47: a hyperlink and a target are inserted and saved.</summary>
+    ''' <summary>Job 47: a target (on its own a change of the entry) and a hyperlink are inserted and saved.</summary>
     <Fact>
     Public Sub HyperlinkAndTarget_AreSaved()
         OpenEntry()
+        Editor.Select(0, 0)
+        Answer("frmTargetInsert", Sub(frm)
+                                      Find(Of TextBox)(frm, "txtTargetName").Text = "top"
+                                      Press(frm, "cmdOK")
+                                  End Sub)
+        Execute(clsMain.MNU_INSERT_TARGET_ID)
+        Assert.Equal(1, Editor.DocumentTargets.Cast(Of Object)().Count())
+        Assert.True(Changed())
         Editor.Select(Editor.Text.Length, 0)
         Answer("frmHyperlinks", Sub(frm)
                                     Find(Of TextBox)(frm, "txtText").Text = " site"
@@ -275,13 +290,6 @@ Public Class JobsEditorTests
                                 End Sub)
         Execute(clsMain.MNU_INSERT_HYPERLINK_ID)
         Assert.Equal(1, Editor.HypertextLinks.Cast(Of Object)().Count())
-        Editor.Select(0, 0)
-        Answer("frmTargetInsert", Sub(frm)
-                                      Find(Of TextBox)(frm, "txtTargetName").Text = "top"
-                                      Press(frm, "cmdOK")
-                                  End Sub)
-        Execute(clsMain.MNU_INSERT_TARGET_ID)
-        Assert.Equal(1, Editor.DocumentTargets.Cast(Of Object)().Count())
         Dim sRtf As String = SavedRtf()
         Assert.Contains("http://example.org/", sRtf)
         Assert.Contains("top", sRtf)
@@ -307,8 +315,9 @@ Public Class JobsEditorTests
         Assert.Contains("alpha", Editor.Text)
     End Sub
 
-    ''' <summary>Job 50: a 2 x 3 table, text typed into its first cell, a row added below, saved as an RTF table; then
-    ''' a column deleted, and the middle row clicked and deleted, leave no copy of the rows in front of it.</summary>
+    ''' <summary>Job 50: a 2 x 3 table, text typed into its first cell, a row added below and a column to the right with
+    ''' the caret kept in its cell, saved as an RTF table; then the caret's column deleted, the middle row clicked and
+    ''' deleted leave one copy of each row, and a click in it and Delete Table remove the whole table.</summary>
     <Fact>
     Public Sub Table_CreatedAndSaved()
         OpenEntry()
@@ -321,18 +330,23 @@ Public Class JobsEditorTests
         Execute(clsMain.MNU_TABLE_INSERT_TABLE_ID)
         Assert.Equal(1, Editor.Tables.Count)
         Editor.Selection.Text = "typed"
+        Dim iCaret As Integer = Editor.Selection.Start
         Execute(clsMain.MNU_TABLE_INSERT_ROWS_BELOW_ID)
         Execute(clsMain.MNU_TABLE_INSERT_COLUMS_RIGHT_ID)
+        Assert.Equal(iCaret, Editor.Selection.Start)
         Dim sRtf As String = SavedRtf()
         Assert.Equal(3, System.Text.RegularExpressions.Regex.Matches(sRtf, "\\row\b").Count)
         Assert.Equal(12, System.Text.RegularExpressions.Regex.Matches(sRtf, "\\cellx").Count)
         Assert.Matches("\\intbl\s*typed\\cell", sRtf)
         Execute(clsMain.MNU_TABLE_DELETE_COLUMN_ID)
+        Assert.DoesNotContain("typed", Editor.Text)
         Dim Box As RichTextBox = Editor.Controls.OfType(Of RichTextBox)().Single()
-        Raise(Box, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, Box.GetPositionFromCharIndex(Box.Text.IndexOf(vbLf, Box.Text.IndexOf("typed")) + 1).Y + 2, 0))
+        Dim ClickMiddleRow = Sub() Raise(Box, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, Box.GetPositionFromCharIndex(Box.Text.IndexOf(vbLf, Box.Text.IndexOf("gamma") + 6) + 1).Y + 2, 0))
+        ClickMiddleRow()
         Execute(clsMain.MNU_TABLE_DELETE_ROW_ID)
-        Assert.Single(System.Text.RegularExpressions.Regex.Matches(SavedRtf(), "typed"))
-        Editor.Select(Editor.Text.IndexOf("gamma") + 6, 0)
+        Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(SavedRtf(), "\\row\b").Count)
+        SelectText("alpha beta gamma")
+        ClickMiddleRow()
         Execute(clsMain.MNU_TABLE_DELETE_TABLE_ID)
         Assert.DoesNotContain("\trowd", SavedRtf())
     End Sub
@@ -404,8 +418,8 @@ Public Class JobsEditorTests
         Assert.True(GetField(Of Object)(MainWindow, "m_cboStyles").ListCount > 0)
     End Sub
 
-    ''' <summary>Job 44: a picture chosen in the file dialog is inserted at the end of the text and saved as a file beside
-    ''' the entry; it is there again when the entry is opened again.</summary>
+    ''' <summary>Job 44: a picture chosen in the file dialog is inserted at the end of the text (a change of the entry) and
+    ''' saved as a file beside the entry; it is there again when the entry is opened again.</summary>
     <Fact>
     Public Sub InsertPicture_SavedAsFile()
         OpenEntry()
@@ -422,6 +436,7 @@ Public Class JobsEditorTests
                            End Sub)
         Execute(clsMain.MNU_INSERT_GRAPHIC_ID)
         Assert.Equal(1, Editor.Images.Cast(Of Object)().Count())
+        Assert.True(Changed())
         Assert.Contains("INCLUDEPICTURE", SavedRtf())
         Assert.NotEmpty(Directory.GetFiles(m_sFolder, m_guidEntry.ToString() & "_1.png", SearchOption.AllDirectories))
         ClickNode("Note")
