@@ -36,7 +36,7 @@ Public Class clsListViewColumSorter
       listviewY = CType(y, ListViewItem)
 
       sDateColums = Split(m_sDateColums, ";")
-      If sDateColums.GetUpperBound(0) = 0 Then
+      If sDateColums.GetUpperBound(0) = 0 AndAlso sDateColums(0).Trim = "" Then
         iCompareResult = ObjectCompare.Compare(listviewX.SubItems(ColumnToSort).Text, listviewY.SubItems(ColumnToSort).Text)
       Else
 
@@ -47,7 +47,15 @@ Public Class clsListViewColumSorter
             If bSortDates Then
               iCompareResult = ObjectCompare.Compare(listviewX.SubItems(ColumnToSort).Text, listviewY.SubItems(ColumnToSort).Text)
             Else
-              iCompareResult = CompareDates(listviewX.SubItems(ColumnToSort).Text, listviewY.SubItems(ColumnToSort).Text)
+              If IsDate(listviewX.SubItems(ColumnToSort).Text) And IsDate(listviewY.SubItems(ColumnToSort).Text) Then
+                iCompareResult = CompareDates(listviewX.SubItems(ColumnToSort).Text, listviewY.SubItems(ColumnToSort).Text)
+              ElseIf IsDate(listviewX.SubItems(ColumnToSort).Text) Then
+                iCompareResult = 1
+              ElseIf IsDate(listviewY.SubItems(ColumnToSort).Text) Then
+                iCompareResult = -1
+              Else
+                iCompareResult = ObjectCompare.Compare(listviewX.SubItems(ColumnToSort).Text, listviewY.SubItems(ColumnToSort).Text)
+              End If
               ' Calculate correct return value based on object comparison
               If OrderOfSort = SortOrder.Ascending Then
                 Return iCompareResult
