@@ -44,16 +44,16 @@ Public Class clsLogError
     Try
       Call CheckLogFileDestinationPath()
 
-      Dim sw As New StreamWriter(Me.sLogFilePath, True)
+      Using sw As New StreamWriter(Me.sLogFilePath, True)
 
-      sw.WriteLine("Date: " & Format(Now, "yyyyMMdd hhmmss") & ";" & vbNewLine & _
+      sw.WriteLine("Date: " & Format(Now, "yyyyMMdd HHmmss") & ";" & vbNewLine & _
                    "Class: " & sClass & ";" & vbNewLine & _
                    "FunctionProcedure: " & sFunctionProcedure & ";" & vbNewLine & _
                    "UserDefinedText: " & sUserDefinedText & ";" & vbNewLine & _
                    "InternalError: " & ex.Message & ";" & vbNewLine & _
                    "InternalStackTrace: " & ex.StackTrace & vbNewLine)
 
-      sw.Close()
+      End Using
       If bWithMessageBox Then
         MsgBox(ex.Message)
       End If
@@ -66,7 +66,7 @@ Public Class clsLogError
 
   Private Sub CheckLogFileDestinationPath()
     Try
-      If Not (IO.File.Exists(Me.sLogFilePath)) Then
+      If String.IsNullOrEmpty(Me.sLogFilePath) Then
         sLogFilePath = sSTANDARD_LOGFILE_NAME
       End If
     Catch ex As Exception
