@@ -124,7 +124,8 @@ Public Class DataLayerTests
                   "<DB_TYPE>0</DB_TYPE><DB_DATASOURCE>" & Environment.DBDataSource & "</DB_DATASOURCE><DB_PASSWORD /><DB_USERID /><DB_INITIALCATALOG />" & _
                   "<DB_CONNECTIONSTRING /></EnvironmentsLocal></EnvironmentsLocal>")
         Dim IConfig As IConfig = clsConfig.GetInstance()
-        IConfig.ReadEnvironmentsLocal(Path.Combine(m_sFolder, "EnvironmentsLocal.xml"))
+        IConfig.SetConfigPathLocal(m_sFolder)
+        IConfig.ReadEnvironmentsLocal(IConfig.GetEnvironmentsFilePathLocal())
         IConfig.SetEnvironmentActive("e1", True)
         Dim DB As clsDBAccessImpl = Connect(IConfig.EnvironmentActive, SYSADMIN)
         Dim Entry As modKnowHowItem = NewEntry(DB, DB.Desktop.RecordID, "k", "Kept")

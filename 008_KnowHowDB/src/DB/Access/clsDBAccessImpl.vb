@@ -156,8 +156,9 @@ Namespace DB.Access
                 If sOldPassword Is Nothing Then sOldPassword = ""
                 ' Each password is wrapped in brackets by QuoteDatabasePassword. A "]" inside one
                 ' would end the bracketed literal early, so such passwords are refused before
-                ' anything is closed.
-                If sNewPassword.Contains("]") OrElse sOldPassword.Contains("]") Then Return False
+                ' anything is closed. A ";" in the new password would split the connection
+                ' strings built from it, so it is refused as well.
+                If sNewPassword.Contains("]") OrElse sOldPassword.Contains("]") OrElse sNewPassword.Contains(";") Then Return False
 
                 CloseDatabaseConnection()
 
@@ -193,6 +194,7 @@ Namespace DB.Access
 
                 Dim Crypt As ICryptography
                 Dim sEncrypted As String
+                Dim bSaved As Boolean = True
 
                 Crypt = clsCryptographyInit.GetInstance()
                 ' The password is written to the environment file only in encrypted form.
@@ -201,30 +203,33 @@ Namespace DB.Access
                     I_Config.EditEnvironmentLocal(I_Config.EnvironmentActive.EnvironmentID, I_Config.EnvironmentActive.EnvironmentName, _
                                                 I_Config.EnvironmentActive.DBType, I_Config.EnvironmentActive.DBDataSource, sEncrypted, _
                                                 I_Config.EnvironmentActive.DBUserID, I_Config.EnvironmentActive.DBInitialCatalog, I_Config.EnvironmentActive.ConnectionString)
-                    If I_Config.WriteEnvironmentLocalToXml(I_Config.GetEnvironmentsFilePathLocal()) Then
+                    If I_Config.WriteEnvironmentLocalToXml(I_Config.GetEnvironmentsFilePathLocal()) = False Then
+                        bSaved = False
                     End If
                 Else
                     I_Config.EditEnvironmentServer(I_Config.EnvironmentActive.EnvironmentID, I_Config.EnvironmentActive.EnvironmentName, _
                                                 I_Config.EnvironmentActive.DBType, I_Config.EnvironmentActive.DBDataSource, sEncrypted, _
                                                 I_Config.EnvironmentActive.DBUserID, I_Config.EnvironmentActive.DBInitialCatalog, I_Config.EnvironmentActive.ConnectionString)
-                    If I_Config.WriteEnvironmentServerToXml(I_Config.GetEnvironmentsFilePathServer()) Then
+                    If I_Config.WriteEnvironmentServerToXml(I_Config.GetEnvironmentsFilePathServer()) = False Then
+                        bSaved = False
                     End If
                 End If
 
 
                 ' Returns True only if bConnected is True after ConnectDatabase with the new
-                ' password.
+                ' password and the environment file was written.
                 If Me.SetDBConnection(I_Config.EnvironmentActive) Then
                     'Connect
                     Dim bConnected As Boolean = False
                     ConnectDatabase(bConnected, True)
-                    If bConnected = True Then Return True
+                    If bConnected = True Then Return bSaved
                     Return False
                 End If
                 Return False
 
             Catch ex As Exception
 
+                If DBConn IsNot Nothing Then DBConn.Close()
                 ' Reconnects with whatever password the active environment currently holds, so the
                 ' application is not left without a connection.
                 If Me.SetDBConnection(I_Config.EnvironmentActive) Then
@@ -439,7 +444,7 @@ Namespace DB.Access
                 End If
 
             Catch ex As Exception
-                DBTransaction.Rollback()
+                If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
                 clsLogError.ErrorOccured("clsDBDataAccessImpl", "DB_LockRecordsForMoving", "", True, m_ILogError, ex)
                 Return False
             End Try
@@ -655,7 +660,7 @@ Namespace DB.Access
 
 
             Catch ex As Exception
-                DBTransaction.Rollback()
+                If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
                 clsLogError.ErrorOccured("clsDBAccessImpl", "DB_InsertRecoveredRecordIntoHistoryAsNewHistoryRecord", "", True, m_ILogError, ex)
                 Return False
             End Try
