@@ -302,7 +302,7 @@ Namespace DB.Common
 
                 Return True
             Catch ex As Exception
-                DBTransaction.Rollback()
+                If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DB_CreateWorkspaceInDB", "", True, m_ILogError, ex)
                 Return False
             End Try
@@ -397,7 +397,7 @@ Namespace DB.Common
 
                 Return True
             Catch ex As Exception
-                DBTransaction.Rollback()
+                If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DB_CreateRecyledBinInDB", "", True, m_ILogError, ex)
                 Return False
             End Try
@@ -611,7 +611,7 @@ Namespace DB.Common
 
                 Return True
             Catch ex As Exception
-                DBTransaction.Rollback()
+                If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DB_RecoverHistoryRecord", "", True, m_ILogError, ex)
                 Return False
             End Try
@@ -642,7 +642,7 @@ Namespace DB.Common
                     ' The DELETE text differs per database type. Any other type returns False.
                     Select Case DBInformation.DBType
                         Case clsSystem.enuDBType.SQL
-                            DBCommand.CommandText = "Delete * From T_KnowHowHistory " & _
+                            DBCommand.CommandText = "Delete From T_KnowHowHistory " & _
                                                     "Where T_KnowHowHistory_KnowHowHistoryID = @" & Parameters(intCounter).ParameterName & " "
                         Case clsSystem.enuDBType.Access
                             DBCommand.CommandText = "Delete From T_KnowHowHistory " & _
@@ -658,7 +658,7 @@ Namespace DB.Common
 
                 Return True
             Catch ex As Exception
-                DBTransaction.Rollback()
+                If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DB_DeleteHistorySelectedItems", "", True, m_ILogError, ex)
                 Return False
             End Try
