@@ -185,6 +185,9 @@ Namespace DB.Common
 
                 Return True
             Catch ex As Exception
+                If DBReader IsNot Nothing AndAlso Not DBReader.IsClosed Then
+                    DBReader.Close()
+                End If
                 clsLogError.ErrorOccured(GetType(clsDBBaseImpl).Name, "GetUser", "", True, m_ILogError, ex)
                 Return False
             End Try
@@ -323,9 +326,9 @@ Namespace DB.Common
         End Function
 
         Public Function DeleteUser(ByVal guidUserID As Guid) As Boolean Implements IDBSystem.DeleteUser
+            Dim DBReader As System.Data.Common.DbDataReader = Nothing
             Try
 
-                Dim DBReader As System.Data.Common.DbDataReader = Nothing
                 Dim NewSysAdmin As New List(Of modUser)
                 ' Deleting a user requires at least one system administrator to take over that
                 ' user's records; with none found the method returns False and deletes nothing.
@@ -346,6 +349,9 @@ Namespace DB.Common
 
                 Return True
             Catch ex As Exception
+                If DBReader IsNot Nothing AndAlso Not DBReader.IsClosed Then
+                    DBReader.Close()
+                End If
                 clsLogError.ErrorOccured(GetType(clsDBBaseImpl).Name, "DeleteUser", "", True, m_ILogError, ex)
                 Return False
             End Try
