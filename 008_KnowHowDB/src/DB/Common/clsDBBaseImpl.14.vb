@@ -305,7 +305,7 @@ Namespace DB.Common
                 trans.Commit()
                 Return True
             Catch ex As Exception
-                trans.Rollback()
+                If trans IsNot Nothing Then trans.Rollback()
                 Log.Error.clsLogError.ErrorOccured("clsDBBaseImpl", "DB_ChangeUserPassword", "", True, m_ILogError, ex)
                 Return False
             End Try
@@ -380,7 +380,7 @@ Namespace DB.Common
                 trans.Commit()
                 Return True
             Catch ex As Exception
-                trans.Rollback()
+                If trans IsNot Nothing Then trans.Rollback()
                 Log.Error.clsLogError.ErrorOccured("clsDBBaseImpl", "DB_GetDBInfo", "", True, m_ILogError, ex)
                 Return False
             End Try
@@ -450,7 +450,7 @@ Namespace DB.Common
                 trans.Commit()
                 Return True
             Catch ex As Exception
-                trans.Rollback()
+                If trans IsNot Nothing Then trans.Rollback()
                 Log.Error.clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SaveOptions", "", True, m_ILogError, ex)
                 Return False
             End Try
@@ -491,7 +491,7 @@ Namespace DB.Common
 
                 trans.Commit()
             Catch ex As Exception
-                trans.Rollback()
+                If trans IsNot Nothing Then trans.Rollback()
                 Log.Error.clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SaveDockingLayout", "", True, m_ILogError, ex)
             End Try
         End Sub
@@ -531,7 +531,7 @@ Namespace DB.Common
 
                 trans.Commit()
             Catch ex As Exception
-                trans.Rollback()
+                If trans IsNot Nothing Then trans.Rollback()
                 Log.Error.clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SaveCommandBarsLayout", "", True, m_ILogError, ex)
             End Try
         End Sub
@@ -562,7 +562,7 @@ Namespace DB.Common
                 cmd.ExecuteNonQuery()
                 trans.Commit()
             Catch ex As Exception
-                trans.Rollback()
+                If trans IsNot Nothing Then trans.Rollback()
                 Log.Error.clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SaveDockingOptions", "", True, m_ILogError, ex)
             End Try
         End Sub
