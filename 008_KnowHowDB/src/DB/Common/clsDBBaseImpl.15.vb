@@ -118,7 +118,7 @@ Partial Public MustInherit Class clsDBBaseImpl
             cmd.ExecuteNonQuery()
             trans.Commit()
         Catch ex As Exception
-            trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SaveDiversMenueOptions", "", True, Me.m_ILogError, ex)
         End Try
 
@@ -157,7 +157,7 @@ Partial Public MustInherit Class clsDBBaseImpl
             cmd.ExecuteNonQuery()
             trans.Commit()
         Catch ex As Exception
-            trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SetUserOnOffline", "", True, Me.m_ILogError, ex)
         End Try
 
@@ -201,7 +201,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             Return True
         Catch ex As Exception
-            trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_CreateUser", "", True, Me.m_ILogError, ex)
             Return False
         End Try
@@ -243,7 +243,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             Return True
         Catch ex As Exception
-            trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_CreateUserGroup", "", True, Me.m_ILogError, ex)
             Return False
         End Try
@@ -401,7 +401,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             Return True
         Catch ex As Exception
-            trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SaveUser", "", True, Me.m_ILogError, ex)
             Return False
         End Try
@@ -439,7 +439,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             Return True
         Catch ex As Exception
-            trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SaveUserGroup", "", True, Me.m_ILogError, ex)
             Return False
         End Try
@@ -488,7 +488,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             Return True
         Catch ex As Exception
-            trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_DeleteUser", "", True, Me.m_ILogError, ex)
             Return False
         End Try
@@ -533,7 +533,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             Return True
         Catch ex As Exception
-            trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_DeleteUserGroup", "", True, Me.m_ILogError, ex)
             Return False
         End Try
