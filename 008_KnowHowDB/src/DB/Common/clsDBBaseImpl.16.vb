@@ -63,7 +63,7 @@ Namespace DB.Common
                 Return True
 
             Catch ex As Exception
-                dbTrans.Rollback()
+                If dbTrans IsNot Nothing Then dbTrans.Rollback()
                 ' Errors are logged and turned into False. No exception leaves these methods.
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DB_AddUserGroupToThisUser", "", True, m_ILogError, ex)
             End Try
@@ -106,7 +106,7 @@ Namespace DB.Common
                 Return True
 
             Catch ex As Exception
-                dbTrans.Rollback()
+                If dbTrans IsNot Nothing Then dbTrans.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DB_AddUserToThisUserGroup", "", True, m_ILogError, ex)
             End Try
             Return False
@@ -166,7 +166,7 @@ Namespace DB.Common
                 ' returns False with no transaction opened.
                 Select Case DBInformation.DBType
                     Case KnowHowDB.DB.DBType.SQL
-                        DBCommand.CommandText = "Delete * From TS_UserAndGroup Where TS_UserAndGroup_UserID = @" & DBParam(0).ParameterName & _
+                        DBCommand.CommandText = "Delete From TS_UserAndGroup Where TS_UserAndGroup_UserID = @" & DBParam(0).ParameterName & _
                                                 " and TS_UserAndGroup_UserGroupID = @" & DBParam(1).ParameterName & ""
                     Case KnowHowDB.DB.DBType.Access
                         DBCommand.CommandText = "Delete From TS_UserAndGroup Where TS_UserAndGroup_UserID = @" & DBParam(0).ParameterName & _
@@ -185,7 +185,7 @@ Namespace DB.Common
                 dbTrans.Commit()
                 Return True
             Catch ex As Exception
-                dbTrans.Rollback()
+                If dbTrans IsNot Nothing Then dbTrans.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DB_RemoveUserGroupOfThisUser", "", True, m_ILogError, ex)
             End Try
             Return False
@@ -213,7 +213,7 @@ Namespace DB.Common
                 ' False before any transaction exists.
                 Select Case DBInformation.DBType
                     Case KnowHowDB.DB.DBType.SQL
-                        DBCommand.CommandText = "Delete * From TS_UserAndGroup Where TS_UserAndGroup_UserGroupID = @" & DBParam(0).ParameterName & _
+                        DBCommand.CommandText = "Delete From TS_UserAndGroup Where TS_UserAndGroup_UserGroupID = @" & DBParam(0).ParameterName & _
                                                 " and TS_UserAndGroup_UserID = @" & DBParam(1).ParameterName & ""
                     Case KnowHowDB.DB.DBType.Access
                         DBCommand.CommandText = "Delete From TS_UserAndGroup Where TS_UserAndGroup_UserGroupID = @" & DBParam(0).ParameterName & _
@@ -232,7 +232,7 @@ Namespace DB.Common
                 dbTrans.Commit()
                 Return True
             Catch ex As Exception
-                dbTrans.Rollback()
+                If dbTrans IsNot Nothing Then dbTrans.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DB_RemoveUserGroupOfThisUser", "", True, m_ILogError, ex)
             End Try
             Return False
@@ -316,9 +316,9 @@ Namespace DB.Common
                 Select Case DBInformation.DBType
                     Case KnowHowDB.DB.DBType.SQL
                         If bIsUserGroup Then
-                            DBCommand.CommandText = "Delete * From TS_MenueAuthorization WHERE TS_MenueAuthorization_UserGroupID = @" & DBParam(0).ParameterName & ""
+                            DBCommand.CommandText = "Delete From TS_MenueAuthorization WHERE TS_MenueAuthorization_UserGroupID = @" & DBParam(0).ParameterName & ""
                         Else
-                            DBCommand.CommandText = "Delete * From TS_MenueAuthorization WHERE TS_MenueAuthorization_UserID = @" & DBParam(0).ParameterName & ""
+                            DBCommand.CommandText = "Delete From TS_MenueAuthorization WHERE TS_MenueAuthorization_UserID = @" & DBParam(0).ParameterName & ""
                         End If
                     Case KnowHowDB.DB.DBType.Access
                         If bIsUserGroup Then
@@ -342,7 +342,7 @@ Namespace DB.Common
                 dbTrans.Commit()
                 Return True
             Catch ex As Exception
-                dbTrans.Rollback()
+                If dbTrans IsNot Nothing Then dbTrans.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DeleteAppAuthOfUserOrGroup", "", True, m_ILogError, ex)
             End Try
             Return False
@@ -395,7 +395,7 @@ Namespace DB.Common
                 Return True
 
             Catch ex As Exception
-                dbTrans.Rollback()
+                If dbTrans IsNot Nothing Then dbTrans.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "AddAuthorisationForThisUserOrGroup", "", True, m_ILogError, ex)
             End Try
             Return False
@@ -449,7 +449,7 @@ Namespace DB.Common
                 dbTrans.Commit()
                 Return True
             Catch ex As Exception
-                dbTrans.Rollback()
+                If dbTrans IsNot Nothing Then dbTrans.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DB_SaveOptions", "", True, m_ILogError, ex)
             End Try
             Return False
@@ -510,16 +510,16 @@ Namespace DB.Common
                     For iParam = 0 To DBParam.GetUpperBound(0)
                         DBCommand.Parameters.Add(DBParam(iParam))
                     Next
-                    ' Each pass opens and commits its own transaction, so the T_KnowHow update is
-                    ' already committed before the T_KnowHowHistory update starts.
-                    dbTrans = GetNewDBTransaction(DBConn)
+                    ' Both passes run in one transaction, which is committed only after the
+                    ' T_KnowHowHistory update has run.
+                    If dbTrans Is Nothing Then dbTrans = GetNewDBTransaction(DBConn)
                     DBCommand.Transaction = dbTrans
                     DBCommand.ExecuteNonQuery()
-                    dbTrans.Commit()
                 Next
+                dbTrans.Commit()
                 Return True
             Catch ex As Exception
-                dbTrans.Rollback()
+                If dbTrans IsNot Nothing Then dbTrans.Rollback()
                 clsLogError.ErrorOccured("clsDBBaseImpl", "DB_UpdateAllRecordsOfThisUserToSysAdmin", "", True, m_ILogError, ex)
             End Try
             Return False
