@@ -115,6 +115,17 @@ Public Class LinkSearchAndSqlServerTests
         Assert.Empty(Search(DB, "zebra giraffe", 0))
         Assert.Equal({"Report"}, Titles(Search(DB, "giraffe grazes", 1)))
 
+        ' a user without the read right on the entry does not find it through its link
+        Dim Anna As New modUser With {.TS_User_UserName = "Anna", .TS_User_UserPassword = "pw", .TS_User_UserLanguage = "English", .TS_User_UserRemarks = ""}
+        Assert.True(DB.CreateUser(Anna))
+        Dim DBAnna As clsDBAccessImpl = clsDBAccessImpl.GetInstance()
+        Assert.True(DBAnna.SetDBConnection(New modEnvironment With {.DBType = clsMain.DBTypes.ACCESS, .DBDataSource = Path.Combine(m_sFolder, "test.khd"), .DBPassword = "", .ConnectionString = ""}))
+        Login(DBAnna, "Anna", "pw")
+        DBAnna.LogedInUser.TS_User_IndexServiceLocal = sCatalog
+        DBAnna.LogedInUser.TS_User_Search_In_Links = True
+        Assert.Empty(Search(DBAnna, "zebra"))
+
+
         ' the server's catalog by name, in the folder of KNOWHOWDB_INDEXSERVICE_DIR
         DB.LogedInUser.TS_User_IndexServiceLocal = ""
         Environment.SetEnvironmentVariable("KNOWHOWDB_INDEXSERVICE_DIR", Path.Combine(m_sFolder, "Catalogs"))

@@ -85,7 +85,7 @@ Namespace DB.Common
                         "From (" & _
                             "Select T_KnowHow_RecordID as LID, T_KnowHow_RecordID, T_KnowHow_Title, T_KnowHow_DiversJustText, T_KnowHow_FullPath, T_KnowHow_UserName, T_KnowHow_InsertDate, T_KnowHow_ModByUserName, T_KnowHow_ModDate, T_KnowHow_RecordType, T_KnowHow_CategoryID, T_KnowHow_Order, T_KnowHow_RecordIsDeleted " & _
                             "From T_KnowHow " & _
-                            "left join ( " & _
+                            "inner join ( " & _
                             "  SELECT T_KnowHow.T_KnowHow_RecordID as RID " & _
                             "  FROM T_KnowHow LEFT JOIN T_Authorization ON " & _
                             "  T_KnowHow.T_KnowHow_RecordID = T_Authorization.T_Authorization_RecordID " & _
@@ -101,7 +101,7 @@ Namespace DB.Common
                         "From (" & _
                             "Select T_KnowHow_RecordID as LID, T_KnowHow_RecordID, T_KnowHow_Title, T_KnowHow_DiversJustText, T_KnowHow_FullPath, T_KnowHow_UserName, T_KnowHow_InsertDate, T_KnowHow_ModByUserName, T_KnowHow_ModDate, T_KnowHow_RecordType, T_KnowHow_CategoryID, T_KnowHow_Order, T_KnowHow_RecordIsDeleted " & _
                             "From T_KnowHow " & _
-                            "left join ( " & _
+                            "inner join ( " & _
                             "  SELECT T_KnowHow.T_KnowHow_RecordID as RID " & _
                             "  FROM T_KnowHow LEFT JOIN T_Authorization ON " & _
                             "  T_KnowHow.T_KnowHow_RecordID = T_Authorization.T_Authorization_RecordID " & _
@@ -433,15 +433,15 @@ Namespace DB.Common
 
             Catch ex As System.Exception
 
-                If Not DBComContainerForCategories.DataReader.IsClosed Then
+                If DBComContainerForCategories.DataReader IsNot Nothing AndAlso Not DBComContainerForCategories.DataReader.IsClosed Then
                     DBComContainerForCategories.DataReader.Close()
                 End If
 
-                If Not DBComContainerForKnowHowRecords.DataReader.IsClosed Then
+                If DBComContainerForKnowHowRecords.DataReader IsNot Nothing AndAlso Not DBComContainerForKnowHowRecords.DataReader.IsClosed Then
                     DBComContainerForKnowHowRecords.DataReader.Close()
                 End If
 
-                If Not DBComContainerForRecyclerBin.DataReader.IsClosed Then
+                If DBComContainerForRecyclerBin.DataReader IsNot Nothing AndAlso Not DBComContainerForRecyclerBin.DataReader.IsClosed Then
                     DBComContainerForRecyclerBin.DataReader.Close()
                 End If
 
