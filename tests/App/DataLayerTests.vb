@@ -253,6 +253,10 @@ Public Class DataLayerTests
         Dim Link As modLinks = Links.Single(Function(l) l.LinkID = LinkID)
         Assert.Equal({"Homepage", "http://www.example.com", "site 2"}, {Link.LinkName, Link.Location, Link.Description})
         Assert.Equal(3, DB.GetMaxLinkNumber())
+        ' a changed link that copies its file keeps it in the entry's own folder, as a new one does
+        DB.DBInformation.TS_System_LinkPath = Path.Combine(m_sFolder, "links")
+        Assert.True(DB.UpdateLink(LinkID, Entry.RecordID, "Homepage", WriteFile("a.txt", "a"), Guid.Empty, "site 2", 3, clsMain.LINKTYPE_FILE_ID, "k", True))
+        Assert.True(File.Exists(Path.Combine(m_sFolder, "links", Entry.RecordID.ToString, "a.txt")))
         Dim Media As New List(Of String)
         Assert.True(DB.GetMediaNameList(Media))
         Assert.Equal({"Pic"}, Media.ToArray())

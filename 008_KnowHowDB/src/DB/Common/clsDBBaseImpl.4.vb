@@ -219,6 +219,7 @@ Namespace DB.Common
 
                 'clear all entries for next entry
                 ActiveRecord.ClearAllValues()
+                Return True
             Catch ex As Exception
                 clsLogError.ErrorOccured("clsDBBaseImpl", "CloseRecord", "", True, m_ILogError, ex)
                 Return False
@@ -295,7 +296,7 @@ Namespace DB.Common
                 Else : Return False
                 End If
             Catch ex As Exception
-                If Not dr.IsClosed Then
+                If dr IsNot Nothing AndAlso Not dr.IsClosed Then
                     dr.Close()
                 End If
                 clsLogError.ErrorOccured("clsDBBaseImpl", "GetHistoryItems", "", True, m_ILogError, ex)
@@ -328,7 +329,7 @@ Namespace DB.Common
                 Else : Return Nothing
                 End If
             Catch ex As Exception
-                If Not dr.IsClosed Then
+                If dr IsNot Nothing AndAlso Not dr.IsClosed Then
                     dr.Close()
                 End If
                 clsLogError.ErrorOccured("clsDBBaseImpl", "GetHistoryRecord", "", True, m_ILogError, ex)
@@ -364,7 +365,10 @@ Namespace DB.Common
                         Dim KnowHowItem As New modKnowHowItem
                         ' Returning here leaves KnowHowItems partly filled and ActiveRecord
                         ' unchanged. ActiveRecord is reset only after every reader has succeeded.
-                        If Not ReadKnowHowItem2(dr, KnowHowItem) Then Return False
+                        If Not ReadKnowHowItem2(dr, KnowHowItem) Then
+                            dr.Close()
+                            Return False
+                        End If
 
                         Dim objMaxAuth As modAuthorization = New modAuthorization
                         ' A failed authorization lookup counts as no read right, so the entry is
@@ -433,13 +437,13 @@ Namespace DB.Common
                 Else : Return False
                 End If
             Catch ex As Exception
-                If Not dr.IsClosed Then
+                If dr IsNot Nothing AndAlso Not dr.IsClosed Then
                     dr.Close()
                 End If
-                If Not kdocWholeCategories.DataReader.IsClosed Then
+                If Not kdocWholeCategories.DataReader Is Nothing AndAlso Not kdocWholeCategories.DataReader.IsClosed Then
                     kdocWholeCategories.DataReader.Close()
                 End If
-                If Not RecycledBinKdocWholeCategories.DataReader.IsClosed Then
+                If Not RecycledBinKdocWholeCategories.DataReader Is Nothing AndAlso Not RecycledBinKdocWholeCategories.DataReader.IsClosed Then
                     RecycledBinKdocWholeCategories.DataReader.Close()
                 End If
                 clsLogError.ErrorOccured("clsDBBaseImpl", "GetEntriesUnderThisCategory", "", True, m_ILogError, ex)
@@ -453,7 +457,10 @@ Namespace DB.Common
                 If DB_GetRecycledItems(dr) Then
                     Do While dr.Read
                         Dim KnowHowItem As New modKnowHowItem
-                        If Not ReadKnowHowItem2(dr, KnowHowItem) Then Return False
+                        If Not ReadKnowHowItem2(dr, KnowHowItem) Then
+                            dr.Close()
+                            Return False
+                        End If
 
                         Dim objMaxAuth As modAuthorization = New modAuthorization
                         If Not GetMaxAuthorization(KnowHowItem.RecordID, objMaxAuth) Then objMaxAuth.AuthorizationRead = False
@@ -473,7 +480,7 @@ Namespace DB.Common
                 Else : Return False
                 End If
             Catch ex As Exception
-                If Not dr.IsClosed Then
+                If dr IsNot Nothing AndAlso Not dr.IsClosed Then
                     dr.Close()
                 End If
                 clsLogError.ErrorOccured("clsDBBaseImpl", "GetRecycledItems", "", True, m_ILogError, ex)
@@ -561,8 +568,12 @@ Namespace DB.Common
                         sPath += "\"
                     End If
 
+                    sPath += guidRecordID.ToString & "\"
+                    If Not System.IO.Directory.Exists(sPath) Then
+                        System.IO.Directory.CreateDirectory(sPath)
+                    End If
                     System.IO.File.Copy(sLocation, sPath & System.IO.Path.GetFileName(sLocation), True)
-                    sLocation = "..\" & System.IO.Path.GetFileName(sLocation)
+                    sLocation = "..\" & guidRecordID.ToString & "\" & System.IO.Path.GetFileName(sLocation)
                 End If
 
                 Return DB_UpdateLink(guidLinkID, guidRecordID, sName, sLocation, guidLinkToRecordID, sDescription, iNumber, iTypeID, sRecordType)
