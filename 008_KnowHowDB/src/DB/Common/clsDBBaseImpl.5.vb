@@ -89,6 +89,7 @@ Partial Public MustInherit Class clsDBBaseImpl
                 Dim WorkspaceItem As New KnowHowDB.Model.DB.modKnowHowItem
 
                 If Not ReadKnowHowItem_SearchResults(dbDataReader, WorkspaceItem) Then
+                    dbDataReader.Close()
                     Return False
                 End If
 
@@ -116,7 +117,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             Return True
         Catch ex As Exception
-            If Not dbDataReader.IsClosed Then dbDataReader.Close()
+            If dbDataReader IsNot Nothing AndAlso Not dbDataReader.IsClosed Then dbDataReader.Close()
             clsLogError.ErrorOccured("clsDBBaseImpl", "GetWorkspace", _
                                      "", True, m_ILogError, ex)
             Return False
@@ -275,7 +276,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             Return True
         Catch ex As Exception
-            If Not dbDataReader.IsClosed Then dbDataReader.Close()
+            If dbDataReader IsNot Nothing AndAlso Not dbDataReader.IsClosed Then dbDataReader.Close()
             clsLogError.ErrorOccured("clsDBBaseImpl", "GetAllCategories", _
                                      "", True, m_ILogError, ex)
             Return False
@@ -303,18 +304,22 @@ Partial Public MustInherit Class clsDBBaseImpl
                 ' Every returned row overwrites KnowHowItem, so with several rows the last one
                 ' wins. Links and the maximum authorization are loaded per row.
                 If Not ReadKnowHowItem_AllValues(dbDataReader, KnowHowItem) Then
+                    dbDataReader.Close()
                     Return False
                 End If
 
                 If bWithLinks Then ' When we have to get the links
                     dbDataReaderLink = Nothing
                     If Not DB_GetLinksOfThisRecord(KnowHowItem.RecordID, dbDataReaderLink) Then
+                        dbDataReader.Close()
                         Return False
                     End If
 
                     While dbDataReaderLink.Read
                         Dim KnowHowItemLink As New KnowHowDB.Model.DB.modLinks
                         If Not ReadKnowHowItemLink(dbDataReaderLink, KnowHowItemLink) Then
+                            dbDataReaderLink.Close()
+                            dbDataReader.Close()
                             Return False
                         Else
                             ' Links are appended to the existing KnowHowItem.Links without
@@ -330,6 +335,7 @@ Partial Public MustInherit Class clsDBBaseImpl
                     ' Unlike GetWorkspace, a failed authorization lookup here fails the whole
                     ' call.
                     If Not GetMaxAuthorization(KnowHowItem.RecordID, MaxAuth) Then
+                        dbDataReader.Close()
                         Return False
                     Else
                         KnowHowItem.MaxAuthorization = MaxAuth
@@ -340,8 +346,8 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             Return True
         Catch ex As Exception
-            If Not dbDataReader.IsClosed Then dbDataReader.Close()
-            If Not dbDataReaderLink.IsClosed Then dbDataReaderLink.Close()
+            If dbDataReader IsNot Nothing AndAlso Not dbDataReader.IsClosed Then dbDataReader.Close()
+            If dbDataReaderLink IsNot Nothing AndAlso Not dbDataReaderLink.IsClosed Then dbDataReaderLink.Close()
             clsLogError.ErrorOccured("clsDBBaseImpl", "GetRecord", _
                                      "", True, m_ILogError, ex)
             Return False
@@ -448,7 +454,7 @@ Partial Public MustInherit Class clsDBBaseImpl
                 Return False
             End If
         Catch ex As Exception
-            If Not dbDataReader.IsClosed Then dbDataReader.Close()
+            If dbDataReader IsNot Nothing AndAlso Not dbDataReader.IsClosed Then dbDataReader.Close()
             clsLogError.ErrorOccured("clsDBBaseImpl", "GetFavorites", _
                                      "", True, m_ILogError, ex)
             Return False
@@ -508,6 +514,7 @@ Partial Public MustInherit Class clsDBBaseImpl
             While dbDataReader.Read
                 Dim KnowHowItemLink As New KnowHowDB.Model.DB.modLinks
                 If Not ReadKnowHowItemLink(dbDataReader, KnowHowItemLink) Then
+                    dbDataReader.Close()
                     Return False
                 Else
                     Links.Add(KnowHowItemLink)
