@@ -53,6 +53,9 @@ Namespace DB.Common
                 ' Maps an old integer KnowHowID to its new RecordID. It is used only for V33, so
                 ' that records and the links pointing at them end up with the same guid.
                 Dim ChangeTableKnowHowID As New Dictionary(Of Integer, Guid)
+                ' Maps an old guid KnowHowID to its new RecordID. It is used only for V36, so
+                ' that records and the links pointing at them end up with the same guid.
+                Dim ChangeTableKnowHowIDGuid As New Dictionary(Of Guid, Guid)
 
                 Dim bLinksExists As Boolean = False
                 Dim strParentCategory As New List(Of TXTextControl.ParagraphStyle)
@@ -242,7 +245,7 @@ Namespace DB.Common
                                 Else
                                 End If
 
-                                ' V2 and V36 always get a fresh RecordID. SpecialText is read only
+                                ' V2 always gets a fresh RecordID. SpecialText is read only
                                 ' for V33 and V36.
                                 Select Case sImportVersion
                                     Case "V2"
@@ -267,8 +270,14 @@ Namespace DB.Common
                                             End If
                                         End If
                                     Case "V36"
-                                        newGuid = Guid.NewGuid
-                                        newKnowHowItem.RecordID = newGuid
+                                        Dim oldKnowHowID As Guid = reader("KnowHowID")
+                                        If ChangeTableKnowHowIDGuid.ContainsKey(oldKnowHowID) Then
+                                            newKnowHowItem.RecordID = ChangeTableKnowHowIDGuid.Item(oldKnowHowID)
+                                        Else
+                                            newGuid = Guid.NewGuid
+                                            ChangeTableKnowHowIDGuid.Add(oldKnowHowID, newGuid)
+                                            newKnowHowItem.RecordID = newGuid
+                                        End If
                                         If Not reader("SpecialText") Is DBNull.Value Then
                                             newKnowHowItem.SpecialText = reader("SpecialText")
                                         End If
@@ -369,8 +378,8 @@ Namespace DB.Common
                                     If bLinksExists Then
                                         Do While readerLinks.Read
                                             Dim LinkStyleID As Integer
-                                            Dim LinkToKnowHowID As Guid
-                                            Dim LinkSequenz As Integer
+                                            Dim LinkToKnowHowID As Guid = Guid.Empty
+                                            Dim LinkSequenz As Integer = 0
                                             'Die LinkID probieren wir nicht zu merken sondern lassen sie einfach frisch durchnumerieren !!!!
                                             If Not readerLinks.Item("LinkID") Is DBNull.Value Then
                                                 Dim newGuidLink As New Guid
@@ -416,9 +425,15 @@ Namespace DB.Common
                                                         If readerLinks.Item("LinkToKnowHowID") Is DBNull.Value Then
                                                             'nothing
                                                         Else
-                                                            ' V36 targets are taken unchanged from the source,
-                                                            ' without going through ChangeTableKnowHowID.
-                                                            LinkToKnowHowID = readerLinks.Item("LinkToKnowHowID")
+                                                            ' V36 targets are mapped through ChangeTableKnowHowIDGuid,
+                                                            ' reserving a guid for a target not imported yet.
+                                                            Dim oldTargetID As Guid = readerLinks.Item("LinkToKnowHowID")
+                                                            If ChangeTableKnowHowIDGuid.ContainsKey(oldTargetID) Then
+                                                                LinkToKnowHowID = ChangeTableKnowHowIDGuid.Item(oldTargetID)
+                                                            Else
+                                                                LinkToKnowHowID = System.Guid.NewGuid
+                                                                ChangeTableKnowHowIDGuid.Add(oldTargetID, LinkToKnowHowID)
+                                                            End If
                                                         End If
                                                         If readerLinks.Item("LinkDescription") Is DBNull.Value Then
                                                             strLinkDescription = ""
@@ -433,7 +448,7 @@ Namespace DB.Common
                                                         If readerLinks.Item("LinkTypeID") Is DBNull.Value Then
                                                             If LCase(strLinkPath).StartsWith("mailto:") Then
                                                                 LinkStyleID = 5
-                                                            ElseIf LCase(strLinkPath).StartsWith("http:") Then
+                                                            ElseIf LCase(strLinkPath).StartsWith("http:") OrElse LCase(strLinkPath).StartsWith("https:") Then
                                                                 LinkStyleID = 4
                                                             Else
                                                                 LinkStyleID = 1
