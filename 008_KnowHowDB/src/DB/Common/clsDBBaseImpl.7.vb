@@ -84,8 +84,8 @@ Partial Public MustInherit Class clsDBBaseImpl
                         Case 0 'None
                             Return False
                         Case 2 ' Copy
-                            If CopyRecords(DragKnowHowItemList, guidDestinationRecordID) Then
-
+                            If CopyRecords(DragKnowHowItemList, guidDestinationRecordID) = False Then
+                                Return False
                             End If
                         Case 1 ' Move
                             'firstly check, if any drop item is same as destination record, to avoid infinite loops!!!
@@ -98,10 +98,10 @@ Partial Public MustInherit Class clsDBBaseImpl
                                 End If
                             Next
                             ' get the recursive list
+                            ' The recursive list is reset once, so it collects the subtrees of all
+                            ' dragged items and each is checked against the destination.
+                            objIDBData.SetNewRecursiveList()
                             For Each modDragKnowHowItem As modDragKnowHowItem In DragKnowHowItemList
-                                ' The recursive list is reset for each dragged item, so each
-                                ' item's own subtree is checked against the destination.
-                                objIDBData.SetNewRecursiveList()
                                 If objIDBData.PutRecordsToRecursiveList(modDragKnowHowItem.RecordID) Then
                                     For Each modKnowHowItemShort As modKnowHowItemShort In objIDBData.GetRecursiveList
                                         ' The destination is inside the dragged subtree, so moving
@@ -121,23 +121,26 @@ Partial Public MustInherit Class clsDBBaseImpl
                                 Return False
                             End If
                             ' move all records to destination
-                            For Each modDragKnowHowItem As modDragKnowHowItem In DragKnowHowItemList
-                                If guidDestinationRecordID = System.Guid.Empty Then
-                                    ' Each top-level dragged item is moved on its own; the records
-                                    ' below it keep their category and follow it.
-                                    If objIDBData.MoveEntryToCategory(modDragKnowHowItem.RecordID, System.Guid.Empty) = False Then
-                                        MsgBox(m_ILanguages.GetLanguageText("clsDBBaseImpl", 3), MsgBoxStyle.Information, "KnowHowDB")
-                                        Return False
+                            Try
+                                For Each modDragKnowHowItem As modDragKnowHowItem In DragKnowHowItemList
+                                    If guidDestinationRecordID = System.Guid.Empty Then
+                                        ' Each top-level dragged item is moved on its own; the records
+                                        ' below it keep their category and follow it.
+                                        If objIDBData.MoveEntryToCategory(modDragKnowHowItem.RecordID, System.Guid.Empty) = False Then
+                                            MsgBox(m_ILanguages.GetLanguageText("clsDBBaseImpl", 3), MsgBoxStyle.Information, "KnowHowDB")
+                                            Return False
+                                        End If
+                                    Else
+                                        If objIDBData.MoveEntryToCategory(modDragKnowHowItem.RecordID, guidDestinationRecordID) = False Then
+                                            MsgBox(m_ILanguages.GetLanguageText("clsDBBaseImpl", 3), MsgBoxStyle.Information, "KnowHowDB")
+                                            Return False
+                                        End If
                                     End If
-                                Else
-                                    If objIDBData.MoveEntryToCategory(modDragKnowHowItem.RecordID, guidDestinationRecordID) = False Then
-                                        MsgBox(m_ILanguages.GetLanguageText("clsDBBaseImpl", 3), MsgBoxStyle.Information, "KnowHowDB")
-                                        Return False
-                                    End If
-                                End If
-                            Next
-                            'unlock all records which belong to the curerent user
-                            DB_DislockAllRecordsForMovingWithCurrentUser(guidUserID)
+                                Next
+                            Finally
+                                'unlock all records which belong to the curerent user
+                                DB_DislockAllRecordsForMovingWithCurrentUser(guidUserID)
+                            End Try
                     End Select
                 Else
 
@@ -272,7 +275,7 @@ Partial Public MustInherit Class clsDBBaseImpl
                 Return False
             End If
         Catch ex As Exception
-            If Not DbDataReader.IsClosed Then
+            If DbDataReader IsNot Nothing AndAlso Not DbDataReader.IsClosed Then
                 DbDataReader.Close()
             End If
 
