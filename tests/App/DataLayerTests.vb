@@ -443,6 +443,7 @@ Public Class DataLayerTests
         Assert.Empty(Search(DB, "wood", True))
         Assert.Equal({"Hammer"}, Search(DB, "nail wood", False, 0).ToArray())
         Assert.Equal({"Hammer", "Saw"}, Search(DB, "nail saw", False, 1).ToArray())
+        Assert.Equal({"Hammer"}, Search(DB, """nail").ToArray())
         Assert.Equal({"Hammer", "Saw", "Tools"}, Search(DB, "tools").ToArray())
 
         Assert.Equal(3, DB.GetAmountRecordsForLicense())

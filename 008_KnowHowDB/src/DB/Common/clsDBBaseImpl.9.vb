@@ -461,10 +461,10 @@ Partial Public MustInherit Class clsDBBaseImpl
 
         PosSp = InStr(sText, " ")
         PosAn = InStr(sText, """")
-        ' And binds tighter than Or. Outside quote mode the space is used when PosSp < PosAn with
-        ' a quote present, or when there is a space and no quote. Otherwise the quote position is
+        ' And binds tighter than Or. Outside quote mode the space is used when a space comes
+        ' before a quote, or when there is a space and no quote. Otherwise the quote position is
         ' returned.
-        If Not QuoteMode And (PosSp < PosAn And PosAn > 0 Or PosSp > 0 And PosAn = 0) Then
+        If Not QuoteMode And (PosSp > 0 And PosSp < PosAn And PosAn > 0 Or PosSp > 0 And PosAn = 0) Then
             'Close in the Spaceblock then along the blank space
             UsedChar = " "
             Return PosSp
@@ -541,7 +541,7 @@ Partial Public MustInherit Class clsDBBaseImpl
             Return True
 
         Catch ex As Exception
-            DBTransaction.Rollback()
+            If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_MoveRecordToRecycledBin", "", True, m_ILogError, ex)
             Return False
         End Try
@@ -615,7 +615,7 @@ Partial Public MustInherit Class clsDBBaseImpl
             Return True
 
         Catch ex As Exception
-            DBTransaction.Rollback()
+            If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_MoveRecordsToRecycledBin", "", True, m_ILogError, ex)
             Return False
         End Try
@@ -643,6 +643,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
             sDestMain = ""
             sDest = ""
+            Dim lstFolders As New List(Of String)
 
             ' An empty list gives a zero-length array, so the loop does not run and an empty
             ' transaction is committed.
@@ -664,7 +665,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
                         Case CStr(enumSource.eMsSqlServer)
 
-                            .CommandText = "Delete * From T_KnowHow " & _
+                            .CommandText = "Delete From T_KnowHow " & _
                                            "Where T_KnowHow_RecordID = @" & DBParameters(ctr).ParameterName & " "
 
                         Case CStr(enumSource.eMsAccess)
@@ -681,8 +682,8 @@ Partial Public MustInherit Class clsDBBaseImpl
                     .Parameters.Add(DBParameters(ctr))
                     .ExecuteNonQuery()
 
-                    ' Folders are removed inside the loop, before the commit. If a later row
-                    ' fails, the rollback restores the rows but not the folders already deleted.
+                    ' Folders are collected inside the loop and removed only after the commit,
+                    ' so a rollback leaves them in place together with the restored rows.
                     If DBInformation.TS_System_DeleteLinksWithRecord = 1 Then
                         'remove links
                         sDest = DBInformation.TS_System_LinkPath
@@ -693,9 +694,9 @@ Partial Public MustInherit Class clsDBBaseImpl
                         End If
                         sDest = sDest & EmptyList(ctr).RecordID.ToString
                         If System.IO.Directory.Exists(sDest) Then
-                            ' The recursive delete also removes every file inside. If the folder
-                            ' cannot be deleted, the exception rolls back the whole transaction.
-                            System.IO.Directory.Delete(sDest, True)
+                            ' The folder is recorded here and removed with every file inside
+                            ' after the commit.
+                            lstFolders.Add(sDest)
                         End If
                         'remove images
                         sDestMain = DBInformation.TS_System_ImagePath
@@ -704,7 +705,7 @@ Partial Public MustInherit Class clsDBBaseImpl
                         End If
                         sDestMain = sDestMain & EmptyList(ctr).RecordID.ToString
                         If System.IO.Directory.Exists(sDestMain) Then
-                            System.IO.Directory.Delete(sDestMain, True)
+                            lstFolders.Add(sDestMain)
                         End If
                     End If
 
@@ -716,10 +717,17 @@ Partial Public MustInherit Class clsDBBaseImpl
             '==========================================================================
             'Update is finished
             DBTransaction.Commit()
+            DBTransaction = Nothing
+
+            For Each sFolder As String In lstFolders
+                If System.IO.Directory.Exists(sFolder) Then
+                    System.IO.Directory.Delete(sFolder, True)
+                End If
+            Next
 
             Return True
         Catch ex As Exception
-            DBTransaction.Rollback()
+            If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_EmptyRecycledBin", "", True, m_ILogError, ex)
             Return False
         End Try
