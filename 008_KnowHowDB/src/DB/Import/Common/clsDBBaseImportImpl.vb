@@ -560,7 +560,7 @@ Namespace DB.Import.Common
                                 Else
                                     'This case only exist in V2 not in V3 and higher
                                     DBCmd.CommandText = "SELECT T_KnowHow.Category, T_KnowHow.SubCategory, T_KnowHow.Title, T_KnowHow.KnowHowID FROM T_KnowHow " & _
-                                                            "WHERE T_KnowHow.Category Is Null Or T_KnowHow.Category = '' AND T_KnowHow.SubCategory Is Null Or T_KnowHow.SubCategory = '' " & _
+                                                            "WHERE (T_KnowHow.Category Is Null Or T_KnowHow.Category = '') AND (T_KnowHow.SubCategory Is Null Or T_KnowHow.SubCategory = '') " & _
                                                             "ORDER BY T_KnowHow.Title"
                                 End If
                             Case 1
