@@ -271,7 +271,7 @@ Public Class clsDBSqlImpl
             DBTransaction.Rollback()
             Return False
         Catch ex As Exception
-            DBTransaction.Rollback()
+            If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured("clsDBSystemSqlImpl", "DB_LockRecordsForMoving", "", True, Me.m_ILogError, ex)
             Return False
         End Try
@@ -474,7 +474,7 @@ Public Class clsDBSqlImpl
             '
             Return True
         Catch ex As Exception
-            DBTransaction.Rollback()
+            If DBTransaction IsNot Nothing Then DBTransaction.Rollback()
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured("clsDBSystemSqlImpl", "DB_InsertRecoveredRecordIntoHistoryAsNewHistoryRecord", "", True, Me.m_ILogError, ex)
             Return False
         End Try
