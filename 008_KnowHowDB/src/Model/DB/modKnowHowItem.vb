@@ -243,7 +243,7 @@ Public Class modKnowHowItem
             m_b_Inherited = Value
         End Set
     End Property
-    Dim m_b_Order As Boolean
+    Dim m_b_Order As Integer
     Public Property Order() As Integer
         Get
             Return m_b_Order
