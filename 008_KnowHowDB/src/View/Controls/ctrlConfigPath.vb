@@ -116,6 +116,10 @@ Public Class ctrlConfigPath
         End Get
         Set(Value As String)
             m_sConfigPath = Value
+            If Not String.IsNullOrEmpty(Value) Then
+                txtConfigPath.Text = Value
+                optSelectPath.Checked = True
+            End If
         End Set
     End Property
 
