@@ -81,8 +81,8 @@ Public Class ctrlLanguagePath
             End If
 
             If Me.optSelectPath.Checked = True Then
-                ' The text box is read only here, on an option change or a repaint; typing alone
-                ' does not update LanguagePath.
+                ' The text box is read here, on an option change or a repaint, and by the
+                ' LanguagePath getter while this option is checked.
                 Me.LanguagePath = Me.txtLanguagePath.Text
                 Me.txtLanguagePath.Enabled = True
                 Me.cmdBrowseLanguagePath.Enabled = True
@@ -123,6 +123,9 @@ Public Class ctrlLanguagePath
 #Region "Properties"
     Public Property LanguagePath() As String Implements ILanguagePath.LanguagePath
         Get
+            If Me.optSelectPath.Checked = True Then
+                m_sLanguagePath = Me.txtLanguagePath.Text
+            End If
             Return m_sLanguagePath
         End Get
         Set(ByVal value As String)
