@@ -448,9 +448,9 @@ Public Class frmExport
                 IImportExport = ImportExport
                 Dim ExportFile As String = ExportOptions.DestinationPath
                 If Not ExportFile.EndsWith("\") Then ExportFile = ExportFile & "\"
-                ' The result is the destination folder plus KnowHowDB_Export_, a yyyyMMdd_hhmmss
+                ' The result is the destination folder plus KnowHowDB_Export_, a yyyyMMdd_HHmmss
                 ' stamp, and .xml.
-                ExportFile = ExportFile & "KnowHowDB_Export_" & Now.ToString("yyyyMMdd_hhmmss") & ".xml"
+                ExportFile = ExportFile & "KnowHowDB_Export_" & Now.ToString("yyyyMMdd_HHmmss") & ".xml"
                 ImportExport.ExportBegin(ExportIDList.Count, ExportFile, _
                                        m_IDBSystem.DBInformation.TS_System_ImagePath, _
                                        m_IDBSystem.DBInformation.TS_System_ImagePath)
@@ -473,6 +473,7 @@ Public Class frmExport
                 ImportExport.ExportEnd()
             Else
                 'Create DummyTextControl for Export
+                If Not m_DummyTextControl Is Nothing Then m_DummyTextControl.Dispose()
                 m_DummyTextControl = New TXTextControl.TextControl
                 ' This forces handle creation, because the control is never placed on a form.
                 m_DummyTextControl.CreateControl()
@@ -491,7 +492,7 @@ Public Class frmExport
                         ' The running index keeps names unique when two records with the same
                         ' cleaned title are saved in the same second. For example, two records
                         ' titled Notes get the endings _0 and _1.
-                        strFileName = clsMain.PrepareFileNameWithoutSpectalCharacters(ModItem.Title) & "_" & Now.ToString("yyyyMMdd_hhmmss") & "_" & intProgress
+                        strFileName = clsMain.PrepareFileNameWithoutSpectalCharacters(ModItem.Title) & "_" & Now.ToString("yyyyMMdd_HHmmss") & "_" & intProgress
                         strFilePath = ExportOptions.DestinationPath
                         ' An empty destination leaves a bare file name with no separator added in
                         ' front.
@@ -557,6 +558,7 @@ Public Class frmExport
             MsgBox(m_ILanguages.GetLanguageText(Me.Name, i_msg_EXPORT_SUCCESSFULL), MsgBoxStyle.OkOnly, "KnowHowDB")    'Der Export wurde erfolgreich durchgeführt.
         Catch ex As Exception
             ' An exception stops the remaining records. Files already written stay on disk.
+            If Not objFrmProgress Is Nothing Then objFrmProgress.Close()
             ch.daltador.utils.Log.Error.clsLogError.ErrorOccured(Me.Name, "Export", "", True, m_ILogError, ex)
             MsgBox(m_ILanguages.GetLanguageText(Me.Name, i_msg_EXPORT_FAILD), MsgBoxStyle.OkOnly, "KnowHowDB")   'Der Export wurde nicht erfolgreich durchgeführt. Es konnten höchstens einzelne Einträge exportiert werden."
         End Try
