@@ -179,6 +179,7 @@ Public Class frmFind
             ' Replace only overwrites text that is currently selected, normally the last match. It
             ' then moves on to the next match.
             If m_txTextControl.Selection.Length > 0 Then
+                m_iFindStart = m_txTextControl.Selection.Start + txtReplaceOnReplace.Text.Length
                 m_txTextControl.Selection.Text = txtReplaceOnReplace.Text
             End If
             FindNext()
@@ -268,6 +269,7 @@ Public Class frmFind
 
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "FindNext", , True, m_ILogError, ex)
+            Return -1
         End Try
     End Function
 
