@@ -295,11 +295,11 @@ Public Class frmHistory
                     ' The HistoryID is the first column's text. Every action on the list reads it
                     ' back from there.
                     With Me.lstListView.Items.Add(m_KnowHowItem.HistoryID.ToString)
-                        If Not m_KnowHowItem.Title Is Nothing Then .SubItems.Add(m_KnowHowItem.Title)
-                        If Not m_KnowHowItem.UserName Is Nothing Then .SubItems.Add(m_KnowHowItem.UserName)
-                        If Not m_KnowHowItem.InsertDate = Nothing Then .SubItems.Add(m_KnowHowItem.InsertDate)
-                        If Not m_KnowHowItem.ModByUserName Is Nothing Then .SubItems.Add(m_KnowHowItem.ModByUserName)
-                        If Not m_KnowHowItem.ModDate = Nothing Then .SubItems.Add(m_KnowHowItem.ModDate)
+                        If Not m_KnowHowItem.Title Is Nothing Then .SubItems.Add(m_KnowHowItem.Title) Else .SubItems.Add("")
+                        If Not m_KnowHowItem.UserName Is Nothing Then .SubItems.Add(m_KnowHowItem.UserName) Else .SubItems.Add("")
+                        If Not m_KnowHowItem.InsertDate = Nothing Then .SubItems.Add(m_KnowHowItem.InsertDate) Else .SubItems.Add("")
+                        If Not m_KnowHowItem.ModByUserName Is Nothing Then .SubItems.Add(m_KnowHowItem.ModByUserName) Else .SubItems.Add("")
+                        If Not m_KnowHowItem.ModDate = Nothing Then .SubItems.Add(m_KnowHowItem.ModDate) Else .SubItems.Add("")
                     End With
 
                 Next
