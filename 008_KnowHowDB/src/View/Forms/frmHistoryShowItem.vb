@@ -162,7 +162,7 @@ Public Class frmHistoryShowItem
             Me.Panel1.Top = Me.Panel2.Top + Panel2.Height
             Me.Panel1.Left = Me.Panel2.Left
             Me.Panel1.Width = Me.Panel2.Width
-            Me.Panel1.Height = Me.Height - Panel1.Top
+            Me.Panel1.Height = Me.ClientSize.Height - Panel1.Top
 
             ' All value labels share lblTitle's left edge, so one offset serves for every width.
             Me.lblTitle.Width = Me.Panel2.Width - Me.lblTitle.Left
