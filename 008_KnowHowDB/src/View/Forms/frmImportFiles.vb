@@ -590,10 +590,12 @@ Public Class frmImportFiles
                                                     Next
                                                 End If
                                             End If
+                                        Else
+                                            l_modImportFile.ImportFaild = True
                                         End If
                                     End If
                                 Case Else
-
+                                    l_modImportFile.ImportFaild = True
                             End Select
                         End If
                         ' Link entries get the standard style as body and a link to the full file
@@ -626,6 +628,8 @@ Public Class frmImportFiles
                                         Next
                                     End If
                                 End If
+                            Else
+                                l_modImportFile.ImportFaild = True
                             End If
                         End If
                         If optImportKnownFormatAndLinkOther.Checked Then
@@ -655,6 +659,8 @@ Public Class frmImportFiles
                                                     Next
                                                 End If
                                             End If
+                                        Else
+                                            l_modImportFile.ImportFaild = True
                                         End If
                                     End If
                                 Case Else
@@ -685,6 +691,8 @@ Public Class frmImportFiles
                                                 Next
                                             End If
                                         End If
+                                    Else
+                                        l_modImportFile.ImportFaild = True
                                     End If
                             End Select
                         End If
