@@ -272,7 +272,7 @@ Public Class frmInstallWizardFrame
     ''' </summary>
     Private Sub ValuesUpdated(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles m_ILanguageSelection.ev_ValuesUpdated, m_IVersionType.ev_ValuesUpdated, _
-        m_IConfigPath.ev_ValuesUpdated, m_IConfigPath.ev_ValuesUpdated, _
+        m_IInstallationType.ev_ValuesUpdated, m_IConfigPath.ev_ValuesUpdated, _
         m_ILanguagePath.ev_ValuesUpdated, _
         m_IDBConfigurationAccess.ev_ValuesUpdated
 
@@ -360,8 +360,8 @@ Public Class frmInstallWizardFrame
                             ' Eine Rückwärts-Navigation
                         Case NavigateButton.PREVIOUSBUTTON
 
-                            ' nächstes Control ist Anfangs-Control
-                            m_iNextControl = InstallControls.NO_CONTROL
+                            ' kein vorheriges Control: Sprach-Auswahl bleibt angezeigt
+                            m_iNextControl = InstallControls.LANGUAGE_SELECTION
 
                         Case NavigateButton.FINISHBUTTON
 
