@@ -222,6 +222,7 @@ Public Class frmListView : Implements I_frmListView
             ' hidden.
             TableLayoutPanel1.Visible = False
             lstListView.Visible = True
+            If m_ListViewItemSorter IsNot Nothing Then lstListView.ListViewItemSorter = m_ListViewItemSorter
             m_bIsSearchingRightNow = False
             clsLogError.ErrorOccured(Me.Name, "FillListView", , True, m_ILogError, ex)
         End Try
