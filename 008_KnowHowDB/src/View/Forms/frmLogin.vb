@@ -52,7 +52,7 @@ Public Class frmLogin
             Me.txtUserPassword.Text = m_LoginInfo.Password
             Me.SelectEnvironment(m_LoginInfo.EnvironmentID)
             ' Focus goes to the password because the user name is prefilled from m_LoginInfo.
-            Me.txtUserPassword.Focus()
+            Me.ActiveControl = Me.txtUserPassword
         Catch ex As Exception
             clsLogError.ErrorOccured(Name, "frmLogin_Load", "", True, m_ILogError, ex)
         End Try
@@ -115,8 +115,9 @@ Public Class frmLogin
             ' is matched by EnvironmentID afterwards because the rebuilt list holds new item
             ' objects.
             Dim oSelectedEnvironment As modCboEnvironment = cboEnvironment.SelectedItem
-            Dim frmPathServerFiles As frmPathServerFiles = New frmPathServerFiles(m_IConfig, VType, True)
-            frmPathServerFiles.ShowDialog()
+            Using frmPathServerFiles As frmPathServerFiles = New frmPathServerFiles(m_IConfig, VType, True)
+                frmPathServerFiles.ShowDialog()
+            End Using
             FillEnvironments()
             Dim bSelected As Boolean = False
             For Each oEnvironment As modCboEnvironment In cboEnvironment.Items
