@@ -367,6 +367,7 @@ Partial Public Class frmMain
     Private Sub lstList_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstList.LostFocus
         Try
             m_iActiveControlID = 0
+            m_bControlKeyPressed = False
 
         Catch ex As Exception
             clsLogError.ErrorOccured(Name, "lstList_LostFocus",, True, m_ILogError, ex)
