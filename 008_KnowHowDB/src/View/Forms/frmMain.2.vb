@@ -109,7 +109,8 @@ Partial Public Class frmMain
             Me.SetLogo()
 
             If Not m_IDBData.CheckOrCreateDesktopAndRecyledBinInDB Then
-                m_ILanguages.GetLanguageText(Me.Name, 34)
+                MsgBox(m_ILanguages.GetLanguageText(Me.Name, 34), MsgBoxStyle.Critical, "KnowHowDB")
+                Exit Sub
             End If
 
             ' setzen der Sprache
