@@ -263,11 +263,14 @@ Partial Public Class frmMain
 
 
             frmA.Close()
+            Return True
 
         Catch ex As Exception
             Log.Error.clsLogError.ErrorOccured(Me.Name, "NewRecordFromTemplate", "", True, m_ILogError, ex)
             m_IfrmTreeView.SelectAfterExpand = True
             Return False
+        Finally
+            If tx IsNot Nothing Then tx.Dispose()
         End Try
 
     End Function
