@@ -614,6 +614,7 @@ Partial Public Class frmMain
                 End If
             End If
 
+            Return True
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "GetActiveRecordForEnableAndExecute", "", True, m_ILogError, ex)
             Return False
