@@ -120,7 +120,7 @@ Partial Public Class frmMain
                                                         m_IDBData.Desktop.RecordID, _
                                                         "t", "", "", "", False)
                                     Case 1114
-                                        NewRecordFromTemplate(modNewRecord.RecordID)
+                                        NewRecordFromTemplate(m_IDBData.Desktop.RecordID)
                                 End Select
                             Else
                                 If modNewRecord.Title = "" Then
@@ -234,11 +234,11 @@ Partial Public Class frmMain
                         If item.RecordID = m_IDBData.ActiveRecord.RecordID Then bDeleteActiveRecord = True
                     Next
 
-                    If failedDeleteItems > 0 Then
-                        MsgBox(m_ILanguages.GetLanguageText(Me.Name, 52) & failedDeleteItemsTitles, MsgBoxStyle.Information, "KnowHowDB")
-                        Exit Sub
-                    ElseIf failedDeleteItems > 20 Then
+                    If failedDeleteItems > 20 Then
                         MsgBox(Replace(m_ILanguages.GetLanguageText(Me.Name, 53), "%1", CStr(20)), MsgBoxStyle.Information, "KnowHowDB")
+                        Exit Sub
+                    ElseIf failedDeleteItems > 0 Then
+                        MsgBox(m_ILanguages.GetLanguageText(Me.Name, 52) & failedDeleteItemsTitles, MsgBoxStyle.Information, "KnowHowDB")
                         Exit Sub
                     End If
 
@@ -329,7 +329,7 @@ Partial Public Class frmMain
                                                           m_IDBData, _
                                                           Me, _
                                                           importItem.RecordID, _
-                                                          m_IDBData.Desktop.RecordID, _
+                                                          If(m_IDBData.Desktop Is Nothing, emptyGuid, m_IDBData.Desktop.RecordID), _
                                                           bwriterPermission, _
                                                           bdesktopPermission)
                             Case Else
@@ -337,11 +337,12 @@ Partial Public Class frmMain
                                                           m_IDBData, _
                                                           Me, _
                                                           importItem.RecordID, _
-                                                          m_IDBData.Desktop.RecordID, _
+                                                          If(m_IDBData.Desktop Is Nothing, emptyGuid, m_IDBData.Desktop.RecordID), _
                                                           False, _
                                                           bdesktopPermission)
                         End Select
                         importfrm.ShowDialog()
+                        importfrm.Dispose()
                         m_IfrmTreeView.FillTreeView()
                     End If
 
@@ -387,6 +388,7 @@ Partial Public Class frmMain
                     'Open Exportform
                     Dim exportfrm As New frmExport(m_IDBSystem, m_IDBData, actualRecordID, SelectedItems, SearchResults)
                     exportfrm.ShowDialog()
+                    exportfrm.Dispose()
 
                 Case 1110
                 Case 1111
