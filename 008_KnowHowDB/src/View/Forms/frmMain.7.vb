@@ -118,12 +118,14 @@ Partial Public Class frmMain
                 Dim sStyle As String = ""
                 ' A fresh text control is built for each drop and never shown. CreateControl gives
                 ' it a window handle so text and selections can be set on it anyway.
+                If m_DummyTextControl IsNot Nothing Then m_DummyTextControl.Dispose()
                 m_DummyTextControl = New TXTextControl.TextControl
                 m_DummyTextControl.CreateControl()
                 ' Row 0 of the drop string is the header row, so the data rows start at 1. Outlook
                 ' collections are 1-based, so row i lines up with item i of the explorer
                 ' selection, which assumes the selection still matches what was dragged.
                 For i As Integer = 1 To DropStringFromOutlookSplit.GetUpperBound(0)
+                    If DropStringFromOutlookSplit(i).Trim() = "" Then Continue For
                     stringTab = DropStringFromOutlookSplit(i).Split(ControlChars.Tab)
                     Dim hTable As New Hashtable 'key1: stringTabHelp     value1: stringTab
                     'Hashtable beinhaltet den Namen des Textes aus Outlook mit dem neuen Wert, damit es auch funktionertt, wenn in Outlook das Drop-Format geändert wird 
@@ -189,6 +191,9 @@ Partial Public Class frmMain
                         Else
                             For Each oAttachment As Outlook.Attachment In oMail.Attachments
                                 Dim FullPath As String = m_IDBSystem.DBInformation.TS_System_LinkPath & GetAttachmentFileName(oAttachment.FileName)
+                                If System.IO.File.Exists(FullPath) Then
+                                    FullPath = m_IDBSystem.DBInformation.TS_System_LinkPath & Guid.NewGuid.ToString() & "_" & GetAttachmentFileName(oAttachment.FileName)
+                                End If
                                 ' The file is written before AddLink, so the link that is stored
                                 ' points at a file that already exists.
                                 oAttachment.SaveAsFile(FullPath)
@@ -448,6 +453,7 @@ Partial Public Class frmMain
                             Case "c" : li.SubItems.Add(m_ILanguages.GetLanguageText("clsMain", 16))
                             Case "k" : li.SubItems.Add(m_ILanguages.GetLanguageText("clsMain", 17))
                             Case "t" : li.SubItems.Add(m_ILanguages.GetLanguageText("clsMain", 18))
+                            Case Else : li.SubItems.Add("")
                         End Select
                     End If
                     If onemodKnowHowItem.FullPath Is Nothing Then
@@ -534,6 +540,7 @@ Partial Public Class frmMain
                             Case "c" : li.SubItems.Add(m_ILanguages.GetLanguageText("clsMain", 16))
                             Case "k" : li.SubItems.Add(m_ILanguages.GetLanguageText("clsMain", 17))
                             Case "t" : li.SubItems.Add(m_ILanguages.GetLanguageText("clsMain", 18))
+                            Case Else : li.SubItems.Add("")
                         End Select
                     End If
                     If onemodKnowHowItem.FullPath Is Nothing Then
