@@ -106,6 +106,7 @@ Partial Public Class frmMain
             Dim fAuthorization As New frmAuthorization(m_IDBSystem, m_IDBData, guidRecordID, sRecordType, sTitle)
             ' Modal, so the main window waits until the authorization dialog is closed.
             fAuthorization.ShowDialog()
+            fAuthorization.Dispose()
         Catch ex As Exception
             Log.Error.clsLogError.ErrorOccured(Me.Name, "ShowAuthorization", "", True, m_ILogError, ex)
         End Try
@@ -473,6 +474,7 @@ Partial Public Class frmMain
                     ' saved or mailed and no message is shown.
                     If Me.GetTextControlText(sRecordText, TextControl1) Then
 
+                        If Me.m_DummyTextControl IsNot Nothing Then Me.m_DummyTextControl.Dispose()
                         Me.m_DummyTextControl = New TXTextControl.TextControl
                         Me.m_DummyTextControl.CreateControl()
                         If clsMain.SetTextControlText(sRecordText, m_IDBSystem.DBInformation.TS_System_ImagePath, m_IDBSystem.DBInformation.TS_System_ImagePath, m_DummyTextControl) Then
