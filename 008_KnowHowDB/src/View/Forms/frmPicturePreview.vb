@@ -84,10 +84,13 @@ Public Class frmPicturePreview
 
                         Me.PictureBox1.Visible = True
 
-                        Dim objStream As IO.FileStream = New IO.FileStream(sFilePath, IO.FileMode.Open, IO.FileAccess.Read)
-
-                        Dim objBitmap As Bitmap = New Bitmap(objStream)
-                        objStream.Close()
+                        Dim objBitmap As Bitmap
+                        Using objStream As IO.FileStream = New IO.FileStream(sFilePath, IO.FileMode.Open, IO.FileAccess.Read)
+                            Using objSource As Bitmap = New Bitmap(objStream)
+                                ' Copied so the shown bitmap does not depend on the closed stream.
+                                objBitmap = New Bitmap(objSource)
+                            End Using
+                        End Using
 
                         ' The panel fills the form, so its client size is the space the picture
                         ' must fit into.
@@ -167,7 +170,11 @@ Public Class frmPicturePreview
 
             ' Any error here is swallowed without logging, and the box keeps its previous size and
             ' image.
+            Dim imgOld As System.Drawing.Image = picPictureBox.Image
             picPictureBox.Image = imgImage
+            If imgOld IsNot Nothing AndAlso imgOld IsNot imgImage Then
+                imgOld.Dispose()
+            End If
 
         Catch ex As Exception
 
