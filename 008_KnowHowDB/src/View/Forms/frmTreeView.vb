@@ -1523,8 +1523,10 @@ Public Class frmTreeView
 
             Dim nodeSelectedNode As modTreeNode = CType(trvTreeView.SelectedNode, modTreeNode)
 
-            ' All KeyUp handling, including clearing the Shift and Ctrl flags, runs only while a
-            ' node is selected.
+            If e.KeyCode = Keys.ControlKey Then m_bControlKeyPressed = False
+
+            ' Apart from clearing the Ctrl flag above, all KeyUp handling, including clearing the
+            ' Shift flag, runs only while a node is selected.
             If nodeSelectedNode Is Nothing = False Then
 
                 Select Case e.KeyCode
@@ -1585,6 +1587,12 @@ Public Class frmTreeView
                 True, m_ILogError, exp)
 
         End Try
+
+    End Sub
+
+    Private Sub trvTreeView_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles trvTreeView.Leave
+
+        m_bControlKeyPressed = False
 
     End Sub
 
@@ -1808,7 +1816,7 @@ Public Class frmTreeView
 
                     Dim nCount As Int32 = lstOutlookOrders.Count
 
-                    If nCount > 0 Then
+                    If nCount > 0 And nCount < 10 Then
 
                         sMsg = m_ILanguages.GetLanguageText(Me.Name, i_msg_FOLLOWING_DROPS_FAILD)
 
