@@ -114,7 +114,7 @@ Partial Public Class frmUserManage
     Private Sub cmdUserGroup_UserGroupNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUserGroup_UserGroupNew.Click
         Try
             Dim UserGroup As New modUserGroup
-            Dim frmtmp As New frmUserGroupNewEdit(UserGroup)
+            Using frmtmp As New frmUserGroupNewEdit(UserGroup)
             If frmtmp.ShowDialog = Windows.Forms.DialogResult.OK Then
                 ' An empty group object is filled in by the dialog and stored only when the dialog
                 ' returns OK.
@@ -124,6 +124,7 @@ Partial Public Class frmUserManage
                     FillUserAndGroupsForMenueAuthorization()
                 End If
             End If
+            End Using
 
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "cmdUserGroup_UserGroupNew_Click", , True, m_ILogError, ex)
@@ -138,7 +139,7 @@ Partial Public Class frmUserManage
                 ' text, so the edit dialog gets the stored values. Message 3 is shown when the
                 ' group cannot be loaded.
                 If (Me.m_IDBSystem.GetUserGroups(clsMain.StringToGuid(Me.lstUserGroup_UserGroup.SelectedItems.Item(0).Text), UserGroup)) Then
-                    Dim frmtmp As New frmUserGroupNewEdit(UserGroup)
+                    Using frmtmp As New frmUserGroupNewEdit(UserGroup)
                     If frmtmp.ShowDialog = Windows.Forms.DialogResult.OK Then
                         ' Lists are only refreshed when the save succeeds. A cancelled dialog or a
                         ' failed save leaves them as they are.
@@ -148,6 +149,7 @@ Partial Public Class frmUserManage
                             FillUserAndGroupsForMenueAuthorization()
                         End If
                     End If
+                    End Using
                 Else
                     MsgBox(Me.m_ILanguages.GetLanguageText(Me.Name, 3), MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "KnowHowDB")
                 End If
@@ -399,7 +401,7 @@ Partial Public Class frmUserManage
                             ' users earlier in the selection have already been removed.
                             If (CBool(Me.lstUserGroup_UserGroup.SelectedItems.Item(0).SubItems(3).Text) And CBool(lvtiUsrActive.SubItems(1).Text)) = True Then
                                 MsgBox(Me.m_ILanguages.GetLanguageText(Me.Name, 11), MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "KnowHowDB")
-                                Exit Sub
+                                Exit For
                             End If
                             If CanRemove = True Then
                                 m_IDBSystem.RemoveUserOfThisUserGroup(clsMain.StringToGuid(Me.lstUserGroup_UserGroup.SelectedItems.Item(0).Text), clsMain.StringToGuid(lvtiUsrActive.SubItems(0).Text))
