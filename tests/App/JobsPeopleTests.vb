@@ -402,6 +402,9 @@ Public Class JobsPeopleTests
                                    Dim Menus As ListView = Find(Of ListView)(frm, "lstAuthorization")
                                    Menus.Items.Cast(Of ListViewItem)().Single(Function(i) i.SubItems(3).Text = CStr(clsMain.MNU_EDIT_FAVORITES_ADD_ID)).Checked = False
                                    Raise(frm, "lstAuthorization_Validated", Menus, EventArgs.Empty)
+                                   ' with no row selected, Select All acts on nothing and keeps what Editors got
+                                   Find(Of ListView)(frm, "lstUserAndGroupsSelected").SelectedItems.Clear()
+                                   Click(frm, "cmdSelectAll")
                                    Click(frm, "cmdOK")
                                End Sub)
         Execute(clsMain.MNU_TOOLS_USER_MANAGE_ID)

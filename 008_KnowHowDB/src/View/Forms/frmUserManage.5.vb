@@ -161,7 +161,7 @@ Partial Public Class frmUserManage
 
         Try
             ' Only a single selection is shown. With none or several, the list is cleared and the
-            ' last user or group ID stays unchanged.
+            ' last user or group ID is reset.
             If lstUserAndGroupsSelected.SelectedItems.Count = 1 Then
 
                 oAppAuth_Menu = New Dictionary(Of Integer, modAppAuth)
@@ -246,6 +246,7 @@ Partial Public Class frmUserManage
             Else
                 'User a nothing selected, clear screen
                 lstAuthorization.Items.Clear()
+                m_guidLastUserOrGroupID = Guid.Empty
 
             End If
 
