@@ -821,9 +821,16 @@ Public Class clsMain
 
             ' Each failed attempt returns False and the whole connect-and-login sequence runs
             ' again, dialogs included. The loop ends only on success or through the End statements
-            ' inside ConnectingAndLogin.
+            ' inside ConnectingAndLogin, or, for other editions, when the user cancels the login
+            ' dialog shown after a failed attempt.
             While ConnectingAndLogin(LoginInfo) = False
                 'Loop
+                If VType <> VERSION_TYPE_PROFESSIONAL And VType <> VERSION_TYPE_ENTERPRISE Then
+                    Dim frmRetry As New View.Forms.frmLogin(LoginInfo, m_IConfig)
+                    If frmRetry.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+                        End
+                    End If
+                End If
             End While
 
             ' An empty image path falls back to a "pics" folder below the program folder, created
@@ -1518,7 +1525,7 @@ Public Class clsMain
     Private Shared Function CheckConnectionToDB() As Boolean
         Try
             'check db existence
-            If Not System.IO.File.Exists(clsMain.m_sDBMODELPATH) Then
+            If Not System.IO.File.Exists(System.IO.Path.Combine(Application.StartupPath, clsMain.m_sDBMODELPATH)) Then
                 'FILE_NOT_FOUND
                 ' 5, "Datenbank konnte nicht gefunden werden"
                 MsgBox("model.khm is not in Applicationfolder!")
@@ -1546,7 +1553,7 @@ Public Class clsMain
         Try
             'Establish db connection
             clsMain.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Password=;" & _
-                                 "User ID=Admin;Data Source=" & m_sDBMODELPATH & ";Mode=Share Deny None;" & _
+                                 "User ID=Admin;Data Source=" & System.IO.Path.Combine(Application.StartupPath, m_sDBMODELPATH) & ";Mode=Share Deny None;" & _
                                  "Extended Properties=;" & _
                                  "Jet OLEDB:System database=;" & _
                                  "OLE DB Services = -4;" & _

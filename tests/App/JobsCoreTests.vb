@@ -219,6 +219,8 @@ Public Class JobsCoreTests
     Public Sub FreeEdition_SystemCheckAdvertAndSettingsFolder()
         Dim sConfig As String = Path.Combine(m_sFolder, "config")
         Directory.CreateDirectory(Path.Combine(m_sFolder, "empty"))
+        ' The system check looks for model.khm in the program folder, which for these tests is the runner's.
+        File.Copy(ModelDatabase(), Path.Combine(Application.StartupPath, "model.khm"), True)
         Answer("frmSystemRequirements", Sub(frm)
             Assert.Contains("Internet Explorer", Find(Of TextBox)(frm, "txtMessage").Text)
             Find(Of CheckBox)(frm, "chkDoNotCheckNextTime").Checked = True
