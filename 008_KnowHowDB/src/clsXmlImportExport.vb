@@ -80,6 +80,9 @@ Public Class clsXmlImportExport
             'Load File == DataSet
             If System.IO.File.Exists(sPath) Then
                 m_dsImport = FromXml(sPath, ITEM_NAME)
+                If m_dsImport Is Nothing Then
+                    Return False
+                End If
 
                 Dim iProgressbarPosition As Integer = 0
                 Progress.Show()
@@ -144,8 +147,8 @@ Public Class clsXmlImportExport
                                     sSpecials = Row(COLUMN_KNOWHOW_RECORD_SPECIALTEXT_NAME)
 
                                     ' With bImportWithCategories False, category rows ("c") are
-                                    ' skipped entirely; other rows keep the CategoryID given in
-                                    ' the file.
+                                    ' skipped entirely; other rows are created under the target
+                                    ' category.
                                     If bImportWithCategories = False And sRecordType = "c" Then
 
                                     Else
@@ -154,7 +157,7 @@ Public Class clsXmlImportExport
                                         If guidNewID = Guid.Empty Then
                                             guidNewID = System.Guid.NewGuid()
                                         End If
-                                        If guidNewParentID = Guid.Empty Then 'Under which category are the new records to be created?
+                                        If guidNewParentID = Guid.Empty Or bImportWithCategories = False Then 'Under which category are the new records to be created?
                                             guidNewParentID = guidUnderCategory
                                         End If
                                         If sDivers = "" = False Then
@@ -239,12 +242,11 @@ Public Class clsXmlImportExport
                                                             Return False
                                                         End If
                                                     Else
-                                                        ' Once Ignore ("No to all") was chosen, the next
-                                                        ' existing record returns True and ends the import
-                                                        ' there; rows after it are not processed, new
-                                                        ' records included.
+                                                        ' Once Ignore ("No to all") was chosen, every later
+                                                        ' existing record is skipped and the import goes on
+                                                        ' with the next row.
                                                         If Me.m_bOverWritesNoAll = True Then
-                                                            Return True
+                                                            Continue For
                                                         Else
                                                             ' An existing record that is marked deleted is
                                                             ' neither overwritten nor recreated; the row is

@@ -223,6 +223,7 @@ Public Class JobsOutputTests
         Start()
         Seed()
         Dim Target As modKnowHowItem = NewEntry(DB.Desktop.RecordID, "c", "Target")
+        Dim Zeta As modKnowHowItem = NewEntry(Items("Docs").RecordID, "k", "Zeta", "zeta body")
         Execute(clsMain.MNU_VIEW_REFRESH_ID)
         Dim sOut As String = Path.Combine(m_sFolder, "export")
         Directory.CreateDirectory(sOut)
@@ -267,6 +268,22 @@ Public Class JobsOutputTests
         Dim Imported As modKnowHowItem = Children(Items("Docs").RecordID).Single(Function(i) i.Title = "Plan")
         Assert.Contains("plan body", Read(Imported.RecordID).DiversJustText)
         Assert.Equal("notes", Links(Imported.RecordID).Single().LinkName)
+
+        ' "No to all" skips every entry that exists and still brings back the missing one.
+        Plan = New List(Of modKnowHowItemShort) From {New modKnowHowItemShort With {.RecordID = Zeta.RecordID, .RecordType = "k"}}
+        Assert.True(DB.MoveRecordsToRecycledBin(Plan))
+        Assert.True(DB.EmptyRecycledBin(Plan))
+        AnswerLater("frmImport", Sub(frm)
+            Check(frm, "optXmlFile")
+            SetText(frm, "txtPath", sXml)
+            Check(frm, "optAddUnderActiveCategory")
+            Press(frm, "cmdNext")
+        End Sub)
+        Answer("frmMessageBox", Sub(frm) Press(frm, "cmdNoAll"))
+        Execute(clsMain.MNU_FILE_IMPORT_RECORD_ID)
+        Assert.Equal(New String() {"MsgBox: The import was successful."}, Messages.ToArray())
+        Messages.Clear()
+        Assert.Contains("zeta body", Read(Zeta.RecordID).DiversJustText)
     End Sub
 
     ''' <summary>
