@@ -119,6 +119,9 @@ Public Class frmConfig
 
             '==> Adjust buttons on SelectedIndexChanged of lstEnvironemts
             AddHandler lstEnvironments.SelectedIndexChanged, AddressOf EnvironmentChanged
+
+            '==> Apply the administrator rule to the buttons before any selection is made
+            Call EnvironmentChanged(Me, EventArgs.Empty)
         Catch ex As Exception
             clsLogError.ErrorOccured(Me.Name, "frmConfig_Load", "", True, m_ILogError, ex)
         End Try
@@ -248,9 +251,9 @@ Public Class frmConfig
             Call m_IConfig.WriteStartUpConfigToXml("-", strPathLocal, strPathServer, "-", "-", "-", "-", "-", "-")
 
             If m_IConfig.EnvironmentActive.IsLocalEnvironment = True Then
-                Call m_IConfig.WriteEnvironmentLocalToXml(strPathLocal)
+                Call m_IConfig.WriteEnvironmentLocalToXml(m_IConfig.GetEnvironmentsFilePathLocal)
             Else
-                Call m_IConfig.WriteEnvironmentServerToXml(strPathServer)
+                Call m_IConfig.WriteEnvironmentServerToXml(m_IConfig.GetEnvironmentsFilePathServer)
             End If
 
             'DialogResult
