@@ -105,7 +105,7 @@ Partial Public MustInherit Class clsDBBaseImpl
             Return True
         Catch ex As Exception
             'Transaktion rückgängig machen
-            DBTrans.Rollback()
+            If DBTrans IsNot Nothing Then DBTrans.Rollback()
             'Fehler ist aufgetreten:
             clsLogError.ErrorOccured("clsDBBaseImpl", "DB_DeleteHistoryItems", "", True, Me.m_ILogError, ex)
             Return False
