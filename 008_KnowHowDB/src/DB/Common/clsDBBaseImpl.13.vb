@@ -418,7 +418,7 @@ Partial Public MustInherit Class clsDBBaseImpl
 
         Catch ex As Exception
             ErrorOccured("clsDBBaseImpl", "ReadUsers", "", True, m_ILogError, ex)
-            If Not DbDataReader.IsClosed Then DbDataReader.Close()
+            If DbDataReader IsNot Nothing AndAlso Not DbDataReader.IsClosed Then DbDataReader.Close()
             Return False
         End Try
 
