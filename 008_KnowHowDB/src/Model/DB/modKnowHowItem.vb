@@ -243,13 +243,13 @@ Public Class modKnowHowItem
             m_b_Inherited = Value
         End Set
     End Property
-    Dim m_b_Order As Integer
+    Dim m_i_Order As Integer
     Public Property Order() As Integer
         Get
-            Return m_b_Order
+            Return m_i_Order
         End Get
         Set(ByVal value As Integer)
-            m_b_Order = value
+            m_i_Order = value
         End Set
     End Property
     Dim m_i_ViewPercentage As Integer
