@@ -144,7 +144,7 @@ Public Class JobsCoreTests
 #Region "Start-up and session"
 
     ''' <summary>
-    ''' Jobs 1, 4, 10, 12: started with /e /u /p, the Free edition logs that user into the first local
+    ''' Started with /e /u /p, the Free edition logs that user into the first local
     ''' environment and runs.
     ''' </summary>
     <Fact>
@@ -175,7 +175,7 @@ Public Class JobsCoreTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 2, 5, 6, 8, 10, 12, 13, proposed first start (Enterprise, edition choice shown): splash
+    ''' Proposed first start (Enterprise, edition choice shown): splash
     ''' says DEMO (no key), register left with Try, login, main window with menus and every pane.
     ''' </summary>
     <Fact>
@@ -212,7 +212,7 @@ Public Class JobsCoreTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 3, 7, 9: Free, flags on, no environments file: system check, advert, settings folder asked;
+    ''' Free, flags on, no environments file: system check, advert, settings folder asked;
     ''' each stored; no register.
     ''' </summary>
     <Fact>
@@ -244,7 +244,7 @@ Public Class JobsCoreTests
     End Sub
 
     ''' <summary>
-    ''' Job 14: closing the main window saves the changed entry (asked), the layout, and logs off.
+    ''' Closing the main window saves the changed entry (asked), the layout, and logs off.
     ''' </summary>
     <Fact>
     Public Sub Exit_SavesEntryLayoutAndLogsOff()
@@ -263,7 +263,7 @@ Public Class JobsCoreTests
         Assert.NotEqual("", Users(0).TS_User_Design_DockingLayout)
     End Sub
 
-    ''' <summary>Job 34: the status bar names date, user and his role.</summary>
+    ''' <summary>The status bar names date, user and his role.</summary>
     <Fact>
     Public Sub StatusBar_ShowsDateUserAndAdministrator()
         Start()
@@ -278,7 +278,7 @@ Public Class JobsCoreTests
 #Region "Navigation and entries"
 
     ''' <summary>
-    ''' Jobs 15, 16, 18: the tree shows categories; a click lists a category's contents in the main
+    ''' The tree shows categories; a click lists a category's contents in the main
     ''' list; a double-click there opens the entry.
     ''' </summary>
     <Fact>
@@ -296,7 +296,7 @@ Public Class JobsCoreTests
         Assert.Equal(MainList.Items(1).Text, Title.Text)
     End Sub
 
-    ''' <summary>Jobs 17, 19, 25: open entries, go back and forward, close.</summary>
+    ''' <summary>Open entries, go back and forward, close.</summary>
     <Fact>
     Public Sub OpenEntry_BackForwardAndClose()
         Start()
@@ -316,7 +316,7 @@ Public Class JobsCoreTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 20, 23, 24: a new entry (and template) in the selected category takes the typed title and
+    ''' A new entry (and template) in the selected category takes the typed title and
     ''' text and is saved.
     ''' </summary>
     <Fact>
@@ -344,7 +344,7 @@ Public Class JobsCoreTests
         Assert.Equal("t", Read(DB.ActiveRecord.RecordID).RecordType)
     End Sub
 
-    ''' <summary>Job 21: a new category asks for its name; an empty name makes none.</summary>
+    ''' <summary>A new category asks for its name; an empty name makes none.</summary>
     <Fact>
     Public Sub NewCategory_AsksNameAndEmptyMakesNone()
         Start()
@@ -361,7 +361,7 @@ Public Class JobsCoreTests
     End Sub
 
     ''' <summary>
-    ''' Job 22: an entry from the selected template goes into the category picked in the dialog and
+    ''' An entry from the selected template goes into the category picked in the dialog and
     ''' carries the template's text.
     ''' </summary>
     <Fact>
@@ -385,7 +385,7 @@ Public Class JobsCoreTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 23, 24: leaving a changed entry asks to save; Yes saves, No drops the change.
+    ''' Leaving a changed entry asks to save; Yes saves, No drops the change.
     ''' </summary>
     <Fact>
     Public Sub LeavingChangedEntry_AsksToSave()
@@ -403,7 +403,7 @@ Public Class JobsCoreTests
         Assert.Equal("Two", Read(Items("Two").RecordID).Title)
     End Sub
 
-    ''' <summary>Job 26: rename through the tree's label edit; an empty title is refused.</summary>
+    ''' <summary>Rename through the tree's label edit; an empty title is refused.</summary>
     <Fact>
     Public Sub Rename_EditsTreeLabelAndStoresTitle()
         Start()
@@ -418,7 +418,7 @@ Public Class JobsCoreTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 27-30: delete (asked; the tree's entry, or the open entry when its title or text was
+    ''' Delete (asked; the tree's entry, or the open entry when its title or text was
     ''' used last) moves to the recycle bin, which lists it; restore brings it back; emptying
     ''' (asked) removes it for good.
     ''' </summary>
@@ -452,7 +452,7 @@ Public Class JobsCoreTests
         Assert.True(DB.CheckIfRecordExist(Items("One").RecordID))
     End Sub
 
-    ''' <summary>Job 31: cut and paste moves an entry; copy and paste makes a copy.</summary>
+    ''' <summary>Cut and paste moves an entry; copy and paste makes a copy.</summary>
     <Fact>
     Public Sub CutCopyPaste_MovesAndCopies()
         Start()
@@ -473,7 +473,7 @@ Public Class JobsCoreTests
         Assert.Equal("Copy of Two,One", Children(Items("Beta")))
     End Sub
 
-    ''' <summary>Job 32: a drop on a category moves the entry, with Ctrl it copies.</summary>
+    ''' <summary>A drop on a category moves the entry, with Ctrl it copies.</summary>
     <Fact>
     Public Sub DragDrop_MovesAndWithCtrlCopies()
         Start()
@@ -484,7 +484,7 @@ Public Class JobsCoreTests
         Assert.Equal("Copy of Two,One", Children(Items("Beta")))
     End Sub
 
-    ''' <summary>Job 33: mails dropped from Outlook on a category become entries with their text.</summary>
+    ''' <summary>Mails dropped from Outlook on a category become entries with their text.</summary>
     <Fact>
     Public Sub OutlookDrop_MailsBecomeEntries()
         Start()

@@ -3,7 +3,7 @@ Imports KnowHowDB.Model.DB
 Imports KnowHowDB.View.Forms
 
 ''' <summary>
-''' Jobs 35-53: editing the open entry's text through the menu commands as the menu bar gives them,
+''' Editing the open entry's text through the menu commands as the menu bar gives them,
 ''' each checked in the editor and in the RTF saved to the database; then rules and error paths.
 ''' </summary>
 Public Class JobsEditorTests
@@ -58,7 +58,7 @@ Public Class JobsEditorTests
 
 #Region "Jobs"
 
-    ''' <summary>Jobs 35, 36, 37: select all, copy, paste, undo, redo, cut, Ctrl+V, paste as plain text.</summary>
+    ''' <summary>Select all, copy, paste, undo, redo, cut, Ctrl+V, paste as plain text.</summary>
     <Fact>
     Public Sub ClipboardUndoRedoSelectAll()
         OpenEntry()
@@ -91,7 +91,7 @@ Public Class JobsEditorTests
     End Sub
 
     ''' <summary>
-    ''' Job 38: the format painter takes the selection's format; the next text selected with the
+    ''' The format painter takes the selection's format; the next text selected with the
     ''' mouse gets it, once (and a selection up to a line end does not reach into the next line).
     ''' </summary>
     <Fact>
@@ -112,7 +112,7 @@ Public Class JobsEditorTests
         Assert.Contains("\b gamma", SavedRtf())
     End Sub
 
-    ''' <summary>Job 39: find selects the hit; replace all replaces every word.</summary>
+    ''' <summary>Find selects the hit; replace all replaces every word.</summary>
     <Fact>
     Public Sub FindAndReplace()
         OpenEntry("one two one")
@@ -137,7 +137,7 @@ Public Class JobsEditorTests
         Assert.Contains("six two six", SavedRtf())
     End Sub
 
-    ''' <summary>Job 40: bold, italic, underline and a bigger font are saved in the RTF.</summary>
+    ''' <summary>Bold, italic, underline and a bigger font are saved in the RTF.</summary>
     <Fact>
     Public Sub CharacterFormatting_IsSaved()
         OpenEntry()
@@ -156,7 +156,7 @@ Public Class JobsEditorTests
         Assert.True(Editor.Selection.Bold)
     End Sub
 
-    ''' <summary>Job 40 with the caret on the last, empty line (all text selected and cut): the formats apply to the text typed there.</summary>
+    ''' <summary>With the caret on the last, empty line (all text selected and cut): the formats apply to the text typed there.</summary>
     <Fact>
     Public Sub CharacterFormatting_OnTheLastEmptyLine()
         OpenEntry()
@@ -173,7 +173,7 @@ Public Class JobsEditorTests
         Assert.Contains("Courier New;", sRtf)
     End Sub
 
-    ''' <summary>Job 41: the alignments (justified too), the paragraph dialog's indent and spacing and the list
+    ''' <summary>The alignments (justified too), the paragraph dialog's indent and spacing and the list
     ''' dialog's bullets are saved and read again.</summary>
     <Fact>
     Public Sub ParagraphAlignment_IsSaved()
@@ -202,7 +202,7 @@ Public Class JobsEditorTests
         Assert.Equal(1, Editor.Selection.ListFormat.Type)
     End Sub
 
-    ''' <summary>Job 43: the view modes and control characters switch the editor.</summary>
+    ''' <summary>The view modes and control characters switch the editor.</summary>
     <Fact>
     Public Sub ViewModeAndControlChars()
         OpenEntry()
@@ -215,7 +215,7 @@ Public Class JobsEditorTests
         Assert.NotEqual(bChars, Editor.ControlChars)
     End Sub
 
-    ''' <summary>Job 43: 200 % in the zoom combo shows the text about twice as wide (font hinting varies), also the next text opened; the
+    ''' <summary>200 % in the zoom combo shows the text about twice as wide (font hinting varies), also the next text opened; the
     ''' fonts are saved at their size.</summary>
     <Fact>
     Public Sub Zoom_ShownAndFontsSavedAtTheirSize()
@@ -233,7 +233,7 @@ Public Class JobsEditorTests
         Assert.InRange(Box.GetPositionFromCharIndex(Box.TextLength - 1).X, iWidth * 1.6, iWidth * 2.4)
     End Sub
 
-    ''' <summary>Jobs 46, 49: a page break (a second page in the header's page count) and a header with the page number
+    ''' <summary>A page break (a second page in the header's page count) and a header with the page number
     ''' (page view asked) are saved.</summary>
     <Fact>
     Public Sub PageBreakAndHeader_AreSaved()
@@ -253,7 +253,7 @@ Public Class JobsEditorTests
         Assert.DoesNotContain("\header", SavedRtf())
     End Sub
 
-    ''' <summary>Job 46: page view shows the header above the text and the footer below it; text typed
+    ''' <summary>Page view shows the header above the text and the footer below it; text typed
     ''' into the header and a page number put into the footer the user entered are saved.</summary>
     <Fact>
     Public Sub HeaderAndFooter_EditedInPageView_AreSaved()
@@ -270,7 +270,7 @@ Public Class JobsEditorTests
         Assert.Matches("\\footer\\pard\\plain [^{}]*\{\\field\{\\\*\\fldinst PAGE", sRtf)
     End Sub
 
-    ''' <summary>Job 47: a target (on its own a change of the entry) and a hyperlink are inserted and saved.</summary>
+    ''' <summary>A target (on its own a change of the entry) and a hyperlink are inserted and saved.</summary>
     <Fact>
     Public Sub HyperlinkAndTarget_AreSaved()
         OpenEntry()
@@ -295,7 +295,7 @@ Public Class JobsEditorTests
         Assert.Contains("top", sRtf)
     End Sub
 
-    ''' <summary>Job 48: the chosen date goes into the text that had the focus before the dialog; Cancel writes nothing.</summary>
+    ''' <summary>The chosen date goes into the text that had the focus before the dialog; Cancel writes nothing.</summary>
     <Fact>
     Public Sub InsertDate_IntoTheText()
         OpenEntry()
@@ -315,7 +315,7 @@ Public Class JobsEditorTests
         Assert.Contains("alpha", Editor.Text)
     End Sub
 
-    ''' <summary>Job 50: a 2 x 3 table, text typed into its first cell, a row added below and a column to the right with
+    ''' <summary>A 2 x 3 table, text typed into its first cell, a row added below and a column to the right with
     ''' the caret kept in its cell, saved as an RTF table; then the caret's column deleted, the middle row clicked and
     ''' deleted leave one copy of each row, and a click in it and Delete Table remove the whole table.</summary>
     <Fact>
@@ -351,7 +351,7 @@ Public Class JobsEditorTests
         Assert.DoesNotContain("\trowd", SavedRtf())
     End Sub
 
-    ''' <summary>Job 51: a right click in the text opens the editor's menu; its entries do the commands.</summary>
+    ''' <summary>A right click in the text opens the editor's menu; its entries do the commands.</summary>
     <Fact>
     Public Sub ContextMenu_DoesItsCommands()
         OpenEntry()
@@ -364,7 +364,7 @@ Public Class JobsEditorTests
         Assert.True(Changed())
     End Sub
 
-    ''' <summary>Jobs 52, 53: preview and print without a printer change nothing; landscape page setup is saved.</summary>
+    ''' <summary>Preview and print without a printer change nothing; landscape page setup is saved.</summary>
     <Fact>
     Public Sub PageSetupPreviewPrint()
         OpenEntry()
@@ -384,7 +384,7 @@ Public Class JobsEditorTests
         Assert.Matches("\\paperw1[5-9]\d\d\d\\paperh1[01]\d\d\d", SavedRtf())
     End Sub
 
-    ''' <summary>Job 42: a style of the document chosen in the styles dialog with the caret in a paragraph applies its
+    ''' <summary>A style of the document chosen in the styles dialog with the caret in a paragraph applies its
     ''' attributes to the paragraph, so does one made there (New); the style combo lists the styles.</summary>
     <Fact>
     Public Sub FormattingStyle_ChosenAndListed()
@@ -418,7 +418,7 @@ Public Class JobsEditorTests
         Assert.True(GetField(Of Object)(MainWindow, "m_cboStyles").ListCount > 0)
     End Sub
 
-    ''' <summary>Job 44: a picture chosen in the file dialog is inserted at the end of the text (a change of the entry) and
+    ''' <summary>A picture chosen in the file dialog is inserted at the end of the text (a change of the entry) and
     ''' saved as a file beside the entry; it is there again when the entry is opened again.</summary>
     <Fact>
     Public Sub InsertPicture_SavedAsFile()
@@ -443,7 +443,7 @@ Public Class JobsEditorTests
         Assert.Equal(1, Editor.Images.Cast(Of Object)().Count())
     End Sub
 
-    ''' <summary>Job 45: insert text frame, then press, drag and release draws a frame; the text typed into it is
+    ''' <summary>Insert text frame, then press, drag and release draws a frame; the text typed into it is
     ''' saved and read again with it.</summary>
     <Fact>
     Public Sub TextFrame_DrawnWithTheMouse()

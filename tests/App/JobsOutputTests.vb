@@ -131,7 +131,7 @@ Public Class JobsOutputTests
 #Region "E-mail and files"
 
     ''' <summary>
-    ''' Jobs 54, 55: the open entry is mailed as text (its link file attached after Yes) and as an
+    ''' The open entry is mailed as text (its link file attached after Yes) and as an
     ''' attached RTF file chosen in frmSendTo (links declined).
     ''' </summary>
     <Fact>
@@ -162,7 +162,7 @@ Public Class JobsOutputTests
     End Sub
 
     ''' <summary>
-    ''' Job 56: the open entry is saved as the file named in the save dialog, its format taken from
+    ''' The open entry is saved as the file named in the save dialog, its format taken from
     ''' the extension; its link files are copied beside it after Yes.
     ''' </summary>
     <Fact>
@@ -188,7 +188,7 @@ Public Class JobsOutputTests
 #Region "Export and import"
 
     ''' <summary>
-    ''' Job 57: the open entry exported as RTF into the folder given (none at first), then kept.
+    ''' The open entry exported as RTF into the folder given (none at first), then kept.
     ''' </summary>
     <Fact>
     Public Sub Export_CurrentEntryAsRtf()
@@ -215,7 +215,7 @@ Public Class JobsOutputTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 58, 59: an exported XML file imported (a missing one refused): an existing entry is
+    ''' An exported XML file imported (a missing one refused): an existing entry is
     ''' overwritten after "Yes to all", a purged one comes back in its category with its link.
     ''' </summary>
     <Fact>
@@ -287,7 +287,7 @@ Public Class JobsOutputTests
     End Sub
 
     ''' <summary>
-    ''' Job 60: files ticked in the folder tree of frmImportFiles become entries under the active
+    ''' Files ticked in the folder tree of frmImportFiles become entries under the active
     ''' category: known formats with their text, other files as an entry with a link.
     ''' </summary>
     <Fact>
@@ -326,7 +326,7 @@ Public Class JobsOutputTests
     End Sub
 
     ''' <summary>
-    ''' Job 61: entries of an older KnowHowDB database (3.6: T_Divers version, T_KnowHow with four
+    ''' Entries of an older KnowHowDB database (3.6: T_Divers version, T_KnowHow with four
     ''' category levels, T_Links) are imported with their categories and links.
     ''' </summary>
     <Fact>
@@ -387,7 +387,7 @@ Public Class JobsOutputTests
 #Region "Links"
 
     ''' <summary>
-    ''' Jobs 62-65: file, homepage, e-mail and media links added through frmLinksAdd are listed in
+    ''' File, homepage, e-mail and media links added through frmLinksAdd are listed in
     ''' the links pane; one is edited, one deleted.
     ''' </summary>
     <Fact>
@@ -426,7 +426,7 @@ Public Class JobsOutputTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 62, 66: a chosen image link is shown in the picture pane, a missing file clears it and
+    ''' A chosen image link is shown in the picture pane, a missing file clears it and
     ''' opening it reports it; a link to another entry opens that entry.
     ''' </summary>
     <Fact>
@@ -461,7 +461,7 @@ Public Class JobsOutputTests
     End Sub
 
     ''' <summary>
-    ''' Job 67: link paths found by a search are replaced in every found link.
+    ''' Link paths found by a search are replaced in every found link.
     ''' </summary>
     <Fact>
     Public Sub ReplaceLinkPaths_ReplacesInFoundLinks()

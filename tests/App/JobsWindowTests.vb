@@ -99,7 +99,7 @@ Public Class JobsWindowTests
 #Region "Layout jobs"
 
     ''' <summary>
-    ''' Job 96: View > Panes shows a closed pane again and brings a tab of a group to the front.
+    ''' View > Panes shows a closed pane again and brings a tab of a group to the front.
     ''' </summary>
     <Fact>
     Public Sub Panes_ShowClosedPaneAndActivateTab()
@@ -117,7 +117,7 @@ Public Class JobsWindowTests
     End Sub
 
     ''' <summary>
-    ''' Job 97: locked panes refuse to be attached, floated or docked elsewhere; unlocked they
+    ''' Locked panes refuse to be attached, floated or docked elsewhere; unlocked they
     ''' may; the choice is stored with the user.
     ''' </summary>
     <Fact>
@@ -136,7 +136,7 @@ Public Class JobsWindowTests
     End Sub
 
     ''' <summary>
-    ''' Job 98: the status bar hides and shows; the choice is stored with the user.
+    ''' The status bar hides and shows; the choice is stored with the user.
     ''' </summary>
     <Fact>
     Public Sub StatusBar_HidesAndIsStored()
@@ -149,7 +149,7 @@ Public Class JobsWindowTests
     End Sub
 
     ''' <summary>
-    ''' Job 99: after closing a pane and attaching another elsewhere, Reset Layout brings back the
+    ''' After closing a pane and attaching another elsewhere, Reset Layout brings back the
     ''' standard panes.
     ''' </summary>
     <Fact>
@@ -165,7 +165,7 @@ Public Class JobsWindowTests
     End Sub
 
     ''' <summary>
-    ''' Job 100: tool bars hide and show, captions go with "text below icons"; at the next start the
+    ''' Tool bars hide and show, captions go with "text below icons"; at the next start the
     ''' bars come back in their order and without captions.
     ''' </summary>
     <Fact>
@@ -190,7 +190,7 @@ Public Class JobsWindowTests
     End Sub
 
     ''' <summary>
-    ''' Job 101: Window > Tab Position puts the tabs of the panes there; the position is stored with
+    ''' Window > Tab Position puts the tabs of the panes there; the position is stored with
     ''' the user and used at the next start.
     ''' </summary>
     <Fact>
@@ -210,7 +210,7 @@ Public Class JobsWindowTests
 #Region "Context menus"
 
     ''' <summary>
-    ''' Job 106: right click and Shift+F10 in the tree, the contents list (normal and recycle bin),
+    ''' Right click and Shift+F10 in the tree, the contents list (normal and recycle bin),
     ''' the favourites and the links open their menus; their entries do the menu's commands.
     ''' </summary>
     <Fact>
@@ -272,7 +272,7 @@ Public Class JobsWindowTests
 #Region "Install wizard"
 
     ''' <summary>
-    ''' Job 107: at a start with nothing set up (the environment has no database) clsMain.main
+    ''' At a start with nothing set up (the environment has no database) clsMain.main
     ''' starts the install wizard; Finish stores the settings folder and makes the database typed
     ''' (after choosing to give them; their folders are new) from the model, and the user is logged
     ''' in to it without further questions.

@@ -6,7 +6,7 @@ Imports KnowHowDB.DB.Sql
 Imports KnowHowDB.Model.DB
 
 ''' <summary>
-''' Issue 10: the search in linked files through the index service stand-in (Provider=MSIDXS,
+''' The search in linked files through the index service stand-in (Provider=MSIDXS,
 ''' answered from the files of a catalog folder), and a SQL Server environment (DB_TYPE 1) through
 ''' clsDBSqlImpl on a catalog of the SqlClient stand-in. A message box of the data layer is closed
 ''' by a timer and fails the test.
