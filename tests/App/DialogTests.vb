@@ -139,7 +139,7 @@ Public Class DialogTests
     Public Sub TreeviewCategories_ChoosesOnlyCategoriesOrTheWorkspace()
         ' A database made from model.khm with one category holding one entry.
         Dim sModel As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "model.khm")
-        If Not File.Exists(sModel) Then sModel = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../008_KnowHowDB/src/bin/Debug/model.khm")
+        If Not File.Exists(sModel) Then sModel = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../KnowHowDB/src/bin/Debug/model.khm")
         Dim Environment As New modEnvironment With {.EnvironmentID = "e1", .EnvironmentName = "test", .IsLocalEnvironment = True, _
                                                     .DBType = clsMain.DBTypes.ACCESS, .DBDataSource = Path.Combine(m_sFolder, "test.khd"), .DBPassword = "", .ConnectionString = ""}
         File.Copy(sModel, Environment.DBDataSource)

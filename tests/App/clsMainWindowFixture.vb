@@ -32,7 +32,7 @@ Public MustInherit Class clsMainWindowFixture
 
     Public Shared Function ModelDatabase() As String
         Dim sBase As String = AppDomain.CurrentDomain.BaseDirectory
-        For Each sPath As String In New String() {Path.Combine(sBase, "model.khm"), Path.Combine(sBase, "../../../008_KnowHowDB/src/bin/Debug/model.khm")}
+        For Each sPath As String In New String() {Path.Combine(sBase, "model.khm"), Path.Combine(sBase, "../../../KnowHowDB/src/bin/Debug/model.khm")}
             If File.Exists(sPath) Then Return Path.GetFullPath(sPath)
         Next
         Throw New FileNotFoundException("model.khm")
