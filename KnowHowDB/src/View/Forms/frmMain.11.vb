@@ -581,13 +581,13 @@ Partial Public Class frmMain
                     Else
                         e.Effect = DragDropEffects.Move
                     End If
-                    ' Each dragged item records 2 for copy and 1 for move. These are its own codes
-                    ' and differ from the DragDropEffects values (Copy = 1, Move = 2).
+                    ' Each dragged item records the program's own codes (clsMain.DragDropEffects),
+                    ' which differ from the Windows Forms values (Copy = 1, Move = 2).
                     For Each oDragDropItem As modDragKnowHowItem In lstDragedItems
                         If (e.KeyState And 8) = 8 Then
-                            oDragDropItem.DragDropEffects = 2
+                            oDragDropItem.DragDropEffects = clsMain.DragDropEffects.Copy
                         Else
-                            oDragDropItem.DragDropEffects = 1
+                            oDragDropItem.DragDropEffects = clsMain.DragDropEffects.Move
                         End If
                     Next
                 Else

@@ -457,7 +457,7 @@ Partial Public Class frmMain
                             End If
 
                             ' The effect of the first item decides the branch for the whole list.
-                            If DragKnowHowItemList.Item(0).DragDropEffects = DragDropEffects.Copy Then
+                            If DragKnowHowItemList.Item(0).DragDropEffects = clsMain.DragDropEffects.Move Then
                                 'replace
                                 If m_IDBData.MoveRecords(DragKnowHowItemList, guidDestinationRecordID, m_IDBSystem.LogedInUser.TS_User_UserName, m_IDBSystem.LogedInUser.TS_User_UserID) = True Then
                                     If DragKnowHowItemList.Count > 0 Then

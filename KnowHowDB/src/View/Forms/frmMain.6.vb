@@ -414,19 +414,19 @@ Partial Public Class frmMain
                             If modPasteactiveRecord.RecordType = "r" Or modPasteactiveRecord.RecordType = "d" Then Exit Sub
 
                             'Get max authorization
-                            Dim copyRecordAuth As New modAuthorization
-                            If m_IDBData.GetMaxAuthorization(modPasteactiveRecord.RecordID, copyRecordAuth) = True Then
-                                If copyRecordAuth.AuthorizationFull Or copyRecordAuth.AuthorizationEdit Then
-                                    Dim DragItemsForCopy As New List(Of modDragKnowHowItem)
-                                    Dim DragItemForCopy As New modDragKnowHowItem
-                                    DragItemForCopy.DragedFromControl = 1
-                                    DragItemForCopy.DragDropEffects = DragDropEffects.Copy
-                                    DragItemForCopy.RecordID = modPasteactiveRecord.RecordID
-                                    DragItemForCopy.RecordType = modPasteactiveRecord.RecordType
-                                    DragItemForCopy.SourceIDBData = m_IDBData
-                                    DragItemForCopy.Title = modPasteactiveRecord.Title
-                                    DragItemsForCopy.Add(DragItemForCopy)
-                                    DragItemsForCopyAndCut = DragItemsForCopy
+                            Dim cutRecordAuth As New modAuthorization
+                            If m_IDBData.GetMaxAuthorization(modPasteactiveRecord.RecordID, cutRecordAuth) = True Then
+                                If cutRecordAuth.AuthorizationFull Or cutRecordAuth.AuthorizationEdit Then
+                                    Dim DragItemsForCut As New List(Of modDragKnowHowItem)
+                                    Dim DragItemForCut As New modDragKnowHowItem
+                                    DragItemForCut.DragedFromControl = 1
+                                    DragItemForCut.DragDropEffects = clsMain.DragDropEffects.Move
+                                    DragItemForCut.RecordID = modPasteactiveRecord.RecordID
+                                    DragItemForCut.RecordType = modPasteactiveRecord.RecordType
+                                    DragItemForCut.SourceIDBData = m_IDBData
+                                    DragItemForCut.Title = modPasteactiveRecord.Title
+                                    DragItemsForCut.Add(DragItemForCut)
+                                    DragItemsForCopyAndCut = DragItemsForCut
                                 Else
                                     MsgBox(Replace(m_ILanguages.GetLanguageText(Me.Name, 76), "%1", modPasteactiveRecord.Title), MsgBoxStyle.Information, "KnowHowDB")
                                     Exit Sub
@@ -436,29 +436,29 @@ Partial Public Class frmMain
                         Case 9
                             If m_iActiveControlID = 4 Then
 
-                                Dim CopyPermission As Boolean = True
-                                Dim DragItemsForCopy As New List(Of modDragKnowHowItem)
+                                Dim CutPermission As Boolean = True
+                                Dim DragItemsForCut As New List(Of modDragKnowHowItem)
                                 For Each li As ListViewItem In lstList.SelectedItems
-                                    Dim DragItemForCopy As New modDragKnowHowItem
-                                    DragItemForCopy.DragedFromControl = 3
-                                    DragItemForCopy.DragDropEffects = DragDropEffects.Copy
-                                    DragItemForCopy.RecordID = clsMain.StringToGuid(li.SubItems(7).Text)
-                                    DragItemForCopy.RecordType = li.SubItems(8).Text
-                                    DragItemForCopy.SourceIDBData = m_IDBData
-                                    DragItemForCopy.Title = li.SubItems(0).Text
+                                    Dim DragItemForCut As New modDragKnowHowItem
+                                    DragItemForCut.DragedFromControl = 3
+                                    DragItemForCut.DragDropEffects = clsMain.DragDropEffects.Move
+                                    DragItemForCut.RecordID = clsMain.StringToGuid(li.SubItems(7).Text)
+                                    DragItemForCut.RecordType = li.SubItems(8).Text
+                                    DragItemForCut.SourceIDBData = m_IDBData
+                                    DragItemForCut.Title = li.SubItems(0).Text
                                     'Check if user enough  permission is
-                                    Dim copyRecordAuth As New modAuthorization
-                                    If m_IDBData.GetMaxAuthorization(DragItemForCopy.RecordID, copyRecordAuth) = True Then
-                                        If copyRecordAuth.AuthorizationFull Or copyRecordAuth.AuthorizationEdit Then
-                                            DragItemsForCopy.Add(DragItemForCopy)
+                                    Dim cutRecordAuth As New modAuthorization
+                                    If m_IDBData.GetMaxAuthorization(DragItemForCut.RecordID, cutRecordAuth) = True Then
+                                        If cutRecordAuth.AuthorizationFull Or cutRecordAuth.AuthorizationEdit Then
+                                            DragItemsForCut.Add(DragItemForCut)
                                         Else
-                                            CopyPermission = False
+                                            CutPermission = False
                                         End If
                                     End If
                                 Next
 
-                                If CopyPermission = True Then
-                                    DragItemsForCopyAndCut = DragItemsForCopy
+                                If CutPermission = True Then
+                                    DragItemsForCopyAndCut = DragItemsForCut
                                 Else
                                     MsgBox(Replace(m_ILanguages.GetLanguageText(Me.Name, 55), "%1", modPasteactiveRecord.Title), MsgBoxStyle.Information, "KnowHowDB")
                                     Exit Sub
@@ -481,35 +481,35 @@ Partial Public Class frmMain
 
                         Case 2
                             'Copy items from treeview to textcontrol
-                            Dim DragItemsForCut As New List(Of modDragKnowHowItem)
-                            Dim DragItemForCut As New modDragKnowHowItem
-                            DragItemForCut.DragedFromControl = 1
-                            DragItemForCut.DragDropEffects = DragDropEffects.Move
-                            DragItemForCut.RecordID = modPasteInsertactiveRecord.RecordID
-                            DragItemForCut.RecordType = modPasteInsertactiveRecord.RecordType
-                            DragItemForCut.SourceIDBData = m_IDBData
-                            DragItemForCut.Title = modPasteInsertactiveRecord.Title
-                            DragItemsForCut.Add(DragItemForCut)
-                            DragItemsForCopyAndCut = DragItemsForCut
+                            Dim DragItemsForCopy As New List(Of modDragKnowHowItem)
+                            Dim DragItemForCopy As New modDragKnowHowItem
+                            DragItemForCopy.DragedFromControl = 1
+                            DragItemForCopy.DragDropEffects = clsMain.DragDropEffects.Copy
+                            DragItemForCopy.RecordID = modPasteInsertactiveRecord.RecordID
+                            DragItemForCopy.RecordType = modPasteInsertactiveRecord.RecordType
+                            DragItemForCopy.SourceIDBData = m_IDBData
+                            DragItemForCopy.Title = modPasteInsertactiveRecord.Title
+                            DragItemsForCopy.Add(DragItemForCopy)
+                            DragItemsForCopyAndCut = DragItemsForCopy
 
                         Case 9
 
                             If m_iActiveControlID = 4 Then
 
                                 'Get all selected items and Set DragItems
-                                Dim DragItemsForCut As New List(Of modDragKnowHowItem)
+                                Dim DragItemsForCopy As New List(Of modDragKnowHowItem)
                                 For Each li As ListViewItem In lstList.SelectedItems
-                                    Dim DragItemForCut As New modDragKnowHowItem
-                                    DragItemForCut.DragedFromControl = 3
-                                    DragItemForCut.DragDropEffects = DragDropEffects.Move
-                                    DragItemForCut.RecordID = clsMain.StringToGuid(li.SubItems(7).Text)
-                                    DragItemForCut.RecordType = li.SubItems(8).Text
-                                    DragItemForCut.SourceIDBData = m_IDBData
-                                    DragItemForCut.Title = li.SubItems(0).Text
-                                    DragItemsForCut.Add(DragItemForCut)
+                                    Dim DragItemForCopy As New modDragKnowHowItem
+                                    DragItemForCopy.DragedFromControl = 3
+                                    DragItemForCopy.DragDropEffects = clsMain.DragDropEffects.Copy
+                                    DragItemForCopy.RecordID = clsMain.StringToGuid(li.SubItems(7).Text)
+                                    DragItemForCopy.RecordType = li.SubItems(8).Text
+                                    DragItemForCopy.SourceIDBData = m_IDBData
+                                    DragItemForCopy.Title = li.SubItems(0).Text
+                                    DragItemsForCopy.Add(DragItemForCopy)
                                 Next
 
-                                DragItemsForCopyAndCut = DragItemsForCut
+                                DragItemsForCopyAndCut = DragItemsForCopy
 
                             Else
                                 Me.ShortCutFunction(1)
