@@ -501,18 +501,13 @@ Public Class clsMain
         SQLSERVER = 1
     End Enum
 
-    ' Other names of the licence, edition and database type; their values are the ones above.
+    ' Other names of the licence and edition; their values are the ones above.
     Enum LicenseType
         Free = LI_TYPE_DEM
     End Enum
 
     Enum VersionType
         Premium = VERSION_TYPE_FREE
-    End Enum
-
-    Enum enumDBType
-        mssql = DBTypes.ACCESS
-        mysql = DBTypes.SQLSERVER
     End Enum
 
     Enum enum_vbyesno

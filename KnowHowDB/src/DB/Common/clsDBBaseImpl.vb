@@ -45,7 +45,7 @@ Partial Public MustInherit Class clsDBBaseImpl
                     ' Both texts differ only in how the current time is written. Insert date and
                     ' modification date come from the database clock, not from a parameter.
                     Select Case DBInformation.DBType
-                        Case clsMain.enumDBType.mssql
+                        Case clsMain.DBTypes.ACCESS
                             cmdCommand.CommandText = "INSERT INTO T_KnowHow (T_KnowHow_RecordID, T_KnowHow_CategoryID, T_KnowHow_RecordType, T_KnowHow_FullPath, T_KnowHow_Title, " & _
                                                         "T_KnowHow_Divers, T_KnowHow_DiversJustText, " & _
                                                         "T_KnowHow_UserID, T_KnowHow_UserName, " & _
@@ -53,7 +53,7 @@ Partial Public MustInherit Class clsDBBaseImpl
                                                         "T_KnowHow_InsertDate, T_KnowHow_ModByUserID, " & _
                                                         "T_KnowHow_ModByUserName, T_KnowHow_ModDate, " & _
                                                         "T_KnowHow_RecordIsDeleted, T_KnowHow_Inherited, T_KnowHow_Order, T_KnowHow_ViewPercentage) VALUES (@0, @1, @2, @3, @4, @5, @6, @7, @8, @9, @10, NOW(), @11, @12, NOW(), @13, @14, @15, @16)"
-                        Case clsMain.enumDBType.mysql
+                        Case clsMain.DBTypes.SQLSERVER
                             cmdCommand.CommandText = "INSERT INTO T_KnowHow (T_KnowHow_RecordID, T_KnowHow_CategoryID, T_KnowHow_RecordType, T_KnowHow_FullPath, T_KnowHow_Title, " & _
                                                         "T_KnowHow_Divers, T_KnowHow_DiversJustText, " & _
                                                         "T_KnowHow_UserID, T_KnowHow_UserName, " & _
