@@ -55,7 +55,7 @@ Namespace DB.Common
                                    ByVal bUser_Search_Increment As Boolean, ByVal bUser_Search_OnlyInTitle As Boolean, ByVal bUser_Search_OnlyRecords As Boolean, _
                                    ByVal bUser_Search_ShowCategoryPath As Boolean, ByVal sUser_Search_Combine As String, ByVal iViewMode As Integer, _
                                    ByVal bUser_Search_MarkFoundWords As Boolean, ByVal bUser_Search_SearchInLinks As Boolean, _
-                                   ByVal bUser_Export_Path As String, ByVal sUser_IndexServiceLocal As String)
+                                   ByVal sUser_Export_Path As String, ByVal sUser_IndexServiceLocal As String)
 #End Region
 
 #Region "Method Login and Logout"

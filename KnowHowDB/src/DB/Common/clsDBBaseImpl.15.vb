@@ -27,7 +27,7 @@ Partial Public MustInherit Class clsDBBaseImpl
     ''' Saves the user's layout, column and search preferences in one UPDATE of that user's row. Any
     ''' error is logged and swallowed, so the caller cannot tell whether the save worked.
     ''' </summary>
-    Private Sub DB_SaveDiversMenueOptions(ByVal bShowStatusBar As Boolean, ByVal bShowTextBelowIcons As Boolean, ByVal iShowTaskPanelOnSearch As Integer, ByVal guidUserID As System.Guid, ByVal sSearchColumnOrder As String, ByVal sSearchColumnWidth As String, ByVal sLinkListColumnOrder As String, ByVal sLinkListColumnWidth As String, ByVal sMainListColumnOrder As String, ByVal sMainListColumnWidth As String, ByVal sHistListColumnOrder As String, ByVal sHistListColumnWidth As String, ByVal bUser_Search_Increment As Boolean, ByVal bUser_Search_OnlyInTitle As Boolean, ByVal bUser_Search_OnlyRecords As Boolean, ByVal bUser_Search_ShowCategoryPath As Boolean, ByVal sUser_Search_Combine As String, ByVal iViewMode As Integer, ByVal bUser_Search_MarkFoundWords As Boolean, ByVal bUser_Search_SearchInLinks As Boolean, ByVal bUser_Export_Path As String, ByVal sUser_IndexServiceLocal As String)
+    Private Sub DB_SaveDiversMenueOptions(ByVal bShowStatusBar As Boolean, ByVal bShowTextBelowIcons As Boolean, ByVal iShowTaskPanelOnSearch As Integer, ByVal guidUserID As System.Guid, ByVal sSearchColumnOrder As String, ByVal sSearchColumnWidth As String, ByVal sLinkListColumnOrder As String, ByVal sLinkListColumnWidth As String, ByVal sMainListColumnOrder As String, ByVal sMainListColumnWidth As String, ByVal sHistListColumnOrder As String, ByVal sHistListColumnWidth As String, ByVal bUser_Search_Increment As Boolean, ByVal bUser_Search_OnlyInTitle As Boolean, ByVal bUser_Search_OnlyRecords As Boolean, ByVal bUser_Search_ShowCategoryPath As Boolean, ByVal sUser_Search_Combine As String, ByVal iViewMode As Integer, ByVal bUser_Search_MarkFoundWords As Boolean, ByVal bUser_Search_SearchInLinks As Boolean, ByVal sUser_Export_Path As String, ByVal sUser_IndexServiceLocal As String)
         Dim trans As DbTransaction = Nothing
         Try
             Dim cmd As DbCommand = Me.GetNewDBCommand
@@ -70,7 +70,7 @@ Partial Public MustInherit Class clsDBBaseImpl
                 sDivers = sDivers & "1" + ";sprt;"
             Else : sDivers = sDivers & "0" + ";sprt;"
             End If
-            sDivers = sDivers & bUser_Export_Path + ";sprt;"
+            sDivers = sDivers & sUser_Export_Path + ";sprt;"
             If bUser_Search_SearchInLinks = True Then
                 sDivers = sDivers & "1" + ";sprt;"
             Else : sDivers = sDivers & "0" + ";sprt;"
