@@ -23,7 +23,7 @@ Public Class ctrlVersionType
     Private Const i_opt_MULTIUSER_VERSION_ID As Integer = 2
     Private Const i_opt_SINGLEUSER_VERSION_ID As Integer = 3
 
-    Private m_iVersionType As String
+    Private m_iVersionType As Integer
 
     Public Event ev_ValuesUpdated(ByVal sender As Object, ByVal e As System.EventArgs) Implements IVersionType.ev_ValuesUpdated
 
