@@ -124,7 +124,7 @@ namespace Microsoft.Office.Interop.Outlook
             return s;
         }
 
-        private static string B64(byte[] data)
+        private static string Base64Lines(byte[] data)
         {
             string s = Convert.ToBase64String(data);
             var sb = new StringBuilder();
@@ -141,7 +141,7 @@ namespace Microsoft.Office.Interop.Outlook
             if (m.CC.Length > 0) sb.Append("Cc: ").Append(Word(m.CC)).Append("\r\n");
             sb.Append("Subject: ").Append(Word(m.Subject)).Append("\r\n");
             sb.Append("MIME-Version: 1.0\r\nX-Unsent: 1\r\n");
-            string text = "Content-Type: text/plain; charset=utf-8\r\nContent-Transfer-Encoding: base64\r\n\r\n" + B64(Encoding.UTF8.GetBytes(m.Body ?? ""));
+            string text = "Content-Type: text/plain; charset=utf-8\r\nContent-Transfer-Encoding: base64\r\n\r\n" + Base64Lines(Encoding.UTF8.GetBytes(m.Body ?? ""));
             if (m.Attachments.Count == 0) { sb.Append(text); return Encoding.ASCII.GetBytes(sb.ToString()); }
             string boundary = "----=_Part_" + Guid.NewGuid().ToString("N");
             sb.Append("Content-Type: multipart/mixed; boundary=\"").Append(boundary).Append("\"\r\n\r\n");
@@ -152,7 +152,7 @@ namespace Microsoft.Office.Interop.Outlook
                 sb.Append("--").Append(boundary).Append("\r\n");
                 sb.Append("Content-Type: application/octet-stream; name=\"").Append(n).Append("\"\r\n");
                 sb.Append("Content-Disposition: attachment; filename=\"").Append(n).Append("\"\r\n");
-                sb.Append("Content-Transfer-Encoding: base64\r\n\r\n").Append(B64(a.Data));
+                sb.Append("Content-Transfer-Encoding: base64\r\n\r\n").Append(Base64Lines(a.Data));
             }
             sb.Append("--").Append(boundary).Append("--\r\n");
             return Encoding.ASCII.GetBytes(sb.ToString());
@@ -214,14 +214,14 @@ namespace Microsoft.Office.Interop.Outlook
                 Encoding enc;
                 try { enc = Encoding.GetEncoding(s.Substring(a + 2, q1 - a - 2)); } catch { enc = Encoding.UTF8; }
                 string data = s.Substring(q2 + 1, b - q2 - 1);
-                byte[] bytes = char.ToUpperInvariant(s[q1 + 1]) == 'B' ? Convert.FromBase64String(data) : QP(data.Replace('_', ' '));
+                byte[] bytes = char.ToUpperInvariant(s[q1 + 1]) == 'B' ? Convert.FromBase64String(data) : QuotedPrintableDecode(data.Replace('_', ' '));
                 sb.Append(enc.GetString(bytes));
                 i = b + 2;
             }
             return sb.ToString();
         }
 
-        private static byte[] QP(string s)
+        private static byte[] QuotedPrintableDecode(string s)
         {
             var o = new List<byte>();
             for (int i = 0; i < s.Length; i++)
@@ -238,7 +238,7 @@ namespace Microsoft.Office.Interop.Outlook
             string cte; h.TryGetValue("Content-Transfer-Encoding", out cte);
             cte = (cte ?? "").Trim().ToLowerInvariant();
             if (cte == "base64") return Convert.FromBase64String(body.Replace("\n", "").Replace("\r", "").Trim());
-            if (cte == "quoted-printable") return QP(body);
+            if (cte == "quoted-printable") return QuotedPrintableDecode(body);
             return Encoding.GetEncoding(28591).GetBytes(body);
         }
 

@@ -88,7 +88,7 @@ namespace TXTextControl
 
         private class State { public bool B, I, U, S; public int Color; public int Size = 24; public bool InTable; public State Copy() { return (State)MemberwiseClone(); } }
 
-        private static string Enc(string s) { return WebUtility.HtmlEncode(s); }
+        private static string HtmlEncode(string s) { return WebUtility.HtmlEncode(s); }
 
         internal static string FromRtf(string rtf, string title)
         {
@@ -100,7 +100,7 @@ namespace TXTextControl
                     Match m = Regex.Match(c, @"\\red(\d+)\\green(\d+)\\blue(\d+)");
                     colors.Add(m.Success ? string.Format("#{0:x2}{1:x2}{2:x2}", int.Parse(m.Groups[1].Value), int.Parse(m.Groups[2].Value), int.Parse(m.Groups[3].Value)) : null);
                 }
-            var html = new StringBuilder("<!DOCTYPE html>\n<html><head><meta charset=\"utf-8\"><title>" + Enc(title) + "</title></head>\n<body style=\"font-family:Arial,sans-serif\">\n<p>");
+            var html = new StringBuilder("<!DOCTYPE html>\n<html><head><meta charset=\"utf-8\"><title>" + HtmlEncode(title) + "</title></head>\n<body style=\"font-family:Arial,sans-serif\">\n<p>");
             var stack = new Stack<State>();
             var st = new State();
             bool inTable = false, inRow = false, inCell = false;
@@ -120,7 +120,7 @@ namespace TXTextControl
                 if (st.U || st.S) style.Append("text-decoration:" + (st.U ? "underline " : "") + (st.S ? "line-through" : "") + ";");
                 if (st.Color > 0 && st.Color < colors.Count && colors[st.Color] != null) style.Append("color:" + colors[st.Color] + ";");
                 if (st.Size != 24) style.Append("font-size:" + (st.Size / 2.0).ToString(CultureInfo.InvariantCulture) + "pt;");
-                string e = Enc(t).Replace("\t", "&emsp;");
+                string e = HtmlEncode(t).Replace("\t", "&emsp;");
                 html.Append(style.Length > 0 ? "<span style=\"" + style + "\">" + e + "</span>" : e);
             };
             var buffer = new StringBuilder();
@@ -143,11 +143,11 @@ namespace TXTextControl
                         bool local = plainInst.Contains("\\l");
                         Match q = Regex.Match(plainInst, "\"([^\"]*)\"");
                         string arg = q.Success ? q.Groups[1].Value.Replace("\\\\", "\\") : "";
-                        if (plainInst.StartsWith("INCLUDEPICTURE")) { text(""); html.Append("<img src=\"" + Enc(arg.Replace('\\', '/')) + "\">"); i = end + 1; continue; }
+                        if (plainInst.StartsWith("INCLUDEPICTURE")) { text(""); html.Append("<img src=\"" + HtmlEncode(arg.Replace('\\', '/')) + "\">"); i = end + 1; continue; }
                         if (plainInst.StartsWith("HYPERLINK"))
                         {
-                            html.Append("<a href=\"" + Enc(local ? "#" + arg : arg) + "\">");
-                            html.Append(Enc(rs >= 0 ? RtfIO.Plain(rtf, rtf[rs + 8] == ' ' ? rs + 9 : rs + 8, RtfIO.GroupEnd(rtf, rtf.LastIndexOf('{', rs)), null) : arg));
+                            html.Append("<a href=\"" + HtmlEncode(local ? "#" + arg : arg) + "\">");
+                            html.Append(HtmlEncode(rs >= 0 ? RtfIO.Plain(rtf, rtf[rs + 8] == ' ' ? rs + 9 : rs + 8, RtfIO.GroupEnd(rtf, rtf.LastIndexOf('{', rs)), null) : arg));
                             html.Append("</a>");
                             i = end + 1; continue;
                         }
@@ -164,7 +164,7 @@ namespace TXTextControl
                         html.Append("<img src=\"data:image/" + (body.Contains("\\jpegblip") ? "jpeg" : "png") + ";base64," + Convert.ToBase64String(bytes) + "\">");
                         i = end + 1; continue;
                     }
-                    if (d == "bkmkstart") { html.Append("<a name=\"" + Enc(RtfIO.Plain(rtf, rtf.IndexOf("bkmkstart", i) + 9, end, null).Trim()) + "\"></a>"); i = end + 1; continue; }
+                    if (d == "bkmkstart") { html.Append("<a name=\"" + HtmlEncode(RtfIO.Plain(rtf, rtf.IndexOf("bkmkstart", i) + 9, end, null).Trim()) + "\"></a>"); i = end + 1; continue; }
                     if (d.Length > 0 && (rtf.Substring(i, Math.Min(5, rtf.Length - i)).Replace(" ", "").StartsWith("{\\*") || d == "fonttbl" || d == "colortbl" || d == "stylesheet" || d == "info" ||
                         d.StartsWith("header") || d.StartsWith("footer") || d == "nonshppict"))
                     { i = end + 1; continue; }
