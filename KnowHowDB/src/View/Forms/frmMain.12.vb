@@ -132,10 +132,10 @@ Partial Public Class frmMain
             If e.KeyCode = Keys.ControlKey Then Me.m_bControlKeyPressed = True
             ' Ctrl+period replaces the selection, or inserts at the caret, with today's date in
             ' the current culture's short date format.
-            If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.OemPeriod Then Me.txtTitle.SelectedText = CDate(Now).ToShortDateString()
+            If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.OemPeriod Then Me.txtTitle.SelectedText = Now.ToShortDateString()
             ' Ctrl+comma inserts a fixed, culture-independent format: a four-digit year, then
             ' two-digit month and day, separated by dots.
-            If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.Oemcomma Then Me.txtTitle.SelectedText = CDate(Now).ToString("yyyy.MM.dd")
+            If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.Oemcomma Then Me.txtTitle.SelectedText = Now.ToString("yyyy.MM.dd")
         Catch objExc As Exception
             Log.Error.clsLogError.ErrorOccured(Me.Name, "txtTitle_KeyDown", "", True, m_ILogError, objExc)
         End Try
@@ -197,8 +197,8 @@ Partial Public Class frmMain
     Private Sub txtSpecialText_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSpecialText.KeyDown
         Try
             If e.KeyCode = Keys.ControlKey Then Me.m_bControlKeyPressed = True
-            If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.OemPeriod Then Me.txtSpecialText.SelectedText = CDate(Now).ToShortDateString()
-            If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.Oemcomma Then Me.txtSpecialText.SelectedText = CDate(Now).ToString("yyyy.MM.dd")
+            If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.OemPeriod Then Me.txtSpecialText.SelectedText = Now.ToShortDateString()
+            If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.Oemcomma Then Me.txtSpecialText.SelectedText = Now.ToString("yyyy.MM.dd")
         Catch objExc As Exception
             Log.Error.clsLogError.ErrorOccured(Me.Name, "txtSpecialText_KeyDown", "", True, m_ILogError, objExc)
         End Try

@@ -389,11 +389,11 @@ Partial Public Class frmMain
             If e.KeyCode = Keys.ShiftKey Then Me.m_bShiftKeyPressed = True
             If Me.TextControl1.EditMode <> TXTextControl.EditMode.Edit Then Exit Sub
             If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.OemPeriod Then
-                Me.TextControl1.Selection.Text = CDate(Now).ToShortDateString()
+                Me.TextControl1.Selection.Text = Now.ToShortDateString()
                 e.SuppressKeyPress = True
             End If
             If Me.m_bControlKeyPressed = True And e.KeyCode = Keys.Oemcomma Then
-                Me.TextControl1.Selection.Text = CDate(Now).ToString("yyyy.MM.dd")
+                Me.TextControl1.Selection.Text = Now.ToString("yyyy.MM.dd")
                 e.SuppressKeyPress = True
             End If
         Catch ex As Exception
