@@ -58,7 +58,6 @@ Namespace DB.Common
                 Dim ChangeTableKnowHowIDGuid As New Dictionary(Of Guid, Guid)
 
                 Dim bLinksExists As Boolean = False
-                Dim strParentCategory As New List(Of TXTextControl.ParagraphStyle)
                 ' V2 sources have two category levels, while V33 and V36 have four.
                 Select Case sImportVersion
                     Case "V2"
@@ -89,7 +88,6 @@ Namespace DB.Common
                         Dim newGuid As New Guid
                         Dim newCategoryGuid As New Guid
                         Dim strCategory As String = ""
-                        Dim KnoHowItem As modKnowHowItem = Nothing
                         ' This is checked before every row, selected or not. Past 30 the import
                         ' stops with a message and returns False, and categories, records and
                         ' links written so far stay.
