@@ -173,14 +173,6 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub HeaderAndFooterInsertFirstPage()
         Try
-            ' On an empty collection both items are added here. The checks below then find them,
-            ' so texts 67 and 68 are inserted here as well.
-            If TextControl1.HeadersAndFooters.Count = 0 Then
-                TextControl1.HeadersAndFooters.Add(TXTextControl.HeaderFooterType.FirstHeader)
-                TextControl1.HeadersAndFooters.GetItem(TXTextControl.HeaderFooterType.FirstHeader).Selection.Text = m_ILanguages.GetLanguageText(Me.Name, 68)
-                TextControl1.HeadersAndFooters.Add(TXTextControl.HeaderFooterType.FirstFooter)
-                TextControl1.HeadersAndFooters.GetItem(TXTextControl.HeaderFooterType.FirstFooter).Selection.Text = m_ILanguages.GetLanguageText(Me.Name, 67)
-            End If
             TextControl1.HeadersAndFooters.Styles = TXTextControl.HeaderFooterStyles.AllPages
 
             m_ActiveHeaderFooter = TextControl1.HeadersAndFooters.GetItem(TXTextControl.HeaderFooterType.FirstFooter)
