@@ -1573,9 +1573,6 @@ Public Class frmTreeView
                     Case Keys.Tab
                         Call m_IfrmMain.SetFocusToFrmMain()
 
-                    Case Keys.ControlKey
-                        m_bControlKeyPressed = False
-
                 End Select
 
             End If
