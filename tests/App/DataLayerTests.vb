@@ -108,6 +108,8 @@ Public Class DataLayerTests
         Assert.Equal(SYSADMIN, DB.LogedInUser.TS_User_UserName)
         Assert.True(DB.LogedInUser.IsSystemAdministrator)
         Assert.Equal("4.0", DB.DBInformation.TS_System_DBVersion)
+        Assert.True(DB.CheckDBVersion("4.1"))
+        Assert.False(DB.CheckDBVersion("5.0"))
         Assert.Equal(CStr(clsMain.DBTypes.ACCESS), DB.DBInformation.DBType)
         NewUser(DB, "Anna")
 

@@ -434,6 +434,7 @@ Partial Public MustInherit Class clsDBBaseImpl
             If sVersions(0) > sDBAppVersion(0) Then
                 Return False
             End If
+            Return True
         Catch ex As Exception
             'Fehler ist aufgetreten:
             clsLogError.ErrorOccured("clsDBBaseImpl", "CheckDBVersion", "", True, Me.m_ILogError, ex)
