@@ -373,6 +373,16 @@ Public Class DataLayerTests
         Assert.True(DBAnna.GetMaxAuthorization(Entry.RecordID, Max))
         Assert.False(Max.AuthorizationRead)
 
+        ' a user in no group gets the rights of his own row, and full rights on what he owns
+        Dim Bob As modUser = NewUser(DB, "Bob")
+        Assert.True(DB.AddAuthorization(New modAuthorization With {.RecordID = Entry.RecordID, .UserID = Bob.TS_User_UserID, .AuthorizationRead = True}))
+        Dim DBBob As clsDBAccessImpl = Connect(NewEnvironment(), "Bob", "pw")
+        Assert.Empty(DBBob.LogedInUser.UserGroups)
+        Assert.True(DBBob.GetMaxAuthorization(Entry.RecordID, Max))
+        Assert.True(Max.AuthorizationRead)
+        Assert.True(DBBob.GetMaxAuthorization(NewEntry(DBBob, Cat.RecordID, "k", "Bob's").RecordID, Max))
+        Assert.True(Max.AuthorizationFull)
+
         ' the last system administrator group stays on a record
         Dim AdminRight As New modAuthorization With {.RecordID = Cat.RecordID, .UserGroupID = AdminGroupID(DB), .AuthorizationFull = True}
         Assert.True(DB.AddAuthorization(AdminRight))

@@ -192,20 +192,18 @@ Namespace DB.Common
                 DBAdapterCommand.DataReader.Close()
 
 
-                'If the logged in user is the SystemAdministrator the maximum authorization will be full
-                For Each tmpUserGroup As modUserGroup In LogedInUser.UserGroups
-                    ' Either condition grants every right and ends the method before any
-                    ' authorization rows are read.
-                    If tmpUserGroup.IsSystemAdministrator Or tmpOwnerGuid = LogedInUser.TS_User_UserID Then
-                        MaxAuthorization.AuthorizationFull = True
-                        MaxAuthorization.AuthorizationNew = True
-                        MaxAuthorization.AuthorizationEdit = True
-                        MaxAuthorization.AuthorizationDelete = True
-                        MaxAuthorization.AuthorizationRead = True
-                        MaxAuthorization.AuthorizationAuthorization = True
-                        Return True
-                    End If
-                Next
+                'If the logged in user is the SystemAdministrator or the owner the maximum authorization will be full
+                ' Either condition grants every right and ends the method before any
+                ' authorization rows are read.
+                If LogedInUser.UserGroups.Exists(Function(g) g.IsSystemAdministrator) Or tmpOwnerGuid = LogedInUser.TS_User_UserID Then
+                    MaxAuthorization.AuthorizationFull = True
+                    MaxAuthorization.AuthorizationNew = True
+                    MaxAuthorization.AuthorizationEdit = True
+                    MaxAuthorization.AuthorizationDelete = True
+                    MaxAuthorization.AuthorizationRead = True
+                    MaxAuthorization.AuthorizationAuthorization = True
+                    Return True
+                End If
 
                 Dim authorizationList As New List(Of modAuthorization)
 
@@ -268,35 +266,33 @@ Namespace DB.Common
                 End If
 
                 For Each tmpAuthorization As modAuthorization In authorizationList
-                    For Each tmpUserGroup As modUserGroup In LogedInUser.UserGroups
 
-                        ' The flags are only ever switched on, never off, so the order of the rows
-                        ' does not matter. The result is the union of every row for the user
-                        ' directly or for any of the user's groups. For example, a user row with
-                        ' Read and a group row with Edit give Read and Edit. Each flag is taken
-                        ' separately: a row with Full set does not switch on the other flags here.
-                        If tmpAuthorization.UserID = LogedInUser.TS_User_UserID Or tmpAuthorization.UserGroupID = tmpUserGroup.UserGroupID Then
+                    ' The flags are only ever switched on, never off, so the order of the rows
+                    ' does not matter. The result is the union of every row for the user
+                    ' directly or for any of the user's groups. For example, a user row with
+                    ' Read and a group row with Edit give Read and Edit. Each flag is taken
+                    ' separately: a row with Full set does not switch on the other flags here.
+                    If tmpAuthorization.UserID = LogedInUser.TS_User_UserID Or LogedInUser.UserGroups.Exists(Function(g) g.UserGroupID = tmpAuthorization.UserGroupID) Then
 
-                            If tmpAuthorization.AuthorizationFull = True Then
-                                MaxAuthorization.AuthorizationFull = True
-                            End If
-                            If tmpAuthorization.AuthorizationNew = True Then
-                                MaxAuthorization.AuthorizationNew = True
-                            End If
-                            If tmpAuthorization.AuthorizationEdit = True Then
-                                MaxAuthorization.AuthorizationEdit = True
-                            End If
-                            If tmpAuthorization.AuthorizationDelete = True Then
-                                MaxAuthorization.AuthorizationDelete = True
-                            End If
-                            If tmpAuthorization.AuthorizationRead = True Then
-                                MaxAuthorization.AuthorizationRead = True
-                            End If
-                            If tmpAuthorization.AuthorizationAuthorization = True Then
-                                MaxAuthorization.AuthorizationAuthorization = True
-                            End If
+                        If tmpAuthorization.AuthorizationFull = True Then
+                            MaxAuthorization.AuthorizationFull = True
                         End If
-                    Next
+                        If tmpAuthorization.AuthorizationNew = True Then
+                            MaxAuthorization.AuthorizationNew = True
+                        End If
+                        If tmpAuthorization.AuthorizationEdit = True Then
+                            MaxAuthorization.AuthorizationEdit = True
+                        End If
+                        If tmpAuthorization.AuthorizationDelete = True Then
+                            MaxAuthorization.AuthorizationDelete = True
+                        End If
+                        If tmpAuthorization.AuthorizationRead = True Then
+                            MaxAuthorization.AuthorizationRead = True
+                        End If
+                        If tmpAuthorization.AuthorizationAuthorization = True Then
+                            MaxAuthorization.AuthorizationAuthorization = True
+                        End If
+                    End If
                 Next
 
                 Return True
