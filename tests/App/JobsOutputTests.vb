@@ -333,19 +333,19 @@ Public Class JobsOutputTests
     Public Sub ImportOldDatabase_BringsEntriesWithCategoriesAndLinks()
         Start()
         Dim sOld As String = Path.Combine(m_sFolder, "old.mdb")
-        Dim idOne As Guid = Guid.NewGuid, idTwo As Guid = Guid.NewGuid
+        Dim idOne As Guid = Guid.NewGuid, idTwo As Guid = Guid.NewGuid, idThree As Guid = Guid.NewGuid
         File.WriteAllBytes(sOld, New Byte() {})
         Using Conn As Common.DbConnection = CType(Activator.CreateInstance(GetType(clsDBAccessImpl).Assembly.GetType("System.Data.OleDb.OleDbConnection"), "Data Source=" & sOld & ";Mode=Share Exclusive"), Common.DbConnection)
             Conn.Open()
             Dim Cmd As Common.DbCommand = Conn.CreateCommand()
-            For Each oValue As Object In {idOne, idTwo}
+            For Each oValue As Object In {idOne, idTwo, idThree}
                 Dim p As Common.DbParameter = Cmd.CreateParameter()
                 p.ParameterName = "@" & Cmd.Parameters.Count : p.Value = oValue : Cmd.Parameters.Add(p)
             Next
             For Each sSql As String In {"CREATE TABLE T_Divers (DataID TEXT, DataValue TEXT)", "INSERT INTO T_Divers VALUES ('DBVersion', '3.6')",
                     "CREATE TABLE T_KnowHow (KnowHowID GUID, Category1 TEXT, Category2 TEXT, Category3 TEXT, Category4 TEXT, Title TEXT, Divers TEXT, DiversJustText TEXT, SpecialText TEXT)",
                     "CREATE TABLE T_Links (LinkID GUID, KnowHowID GUID, LinkName TEXT, LinkPath TEXT, LinkToKnowHowID GUID, LinkDescription TEXT, LinkNumber INTEGER, LinkTypeID TEXT)",
-                    "INSERT INTO T_KnowHow (KnowHowID, Category1, Category2, Title, Divers, DiversJustText) VALUES (@0, 'Old', 'Sub', 'Old one', '{\rtf1 one text}', 'one text'), (@1, 'Old', '', 'Old two', '{\rtf1 two text}', 'two text')",
+                    "INSERT INTO T_KnowHow (KnowHowID, Category1, Category2, Title, Divers, DiversJustText) VALUES (@0, 'Old', 'Sub', 'Old one', '{\rtf1 one text}', 'one text'), (@1, 'Old', '', 'Old two', '{\rtf1 two text}', 'two text'), (@2, 'Other', 'Sub', 'Old three', '{\rtf1 three}', 'three')",
                     "INSERT INTO T_Links (KnowHowID, LinkID, LinkName, LinkPath, LinkNumber, LinkTypeID) VALUES (@0, @1, 'site', 'http://www.example.org', 1, 'h')",
                     "ALTER DATABASE PASSWORD old null"}
                 Cmd.CommandText = sSql
@@ -371,15 +371,18 @@ Public Class JobsOutputTests
             Press(frm, "cmdAbort")
         End Sub)
         Execute(clsMain.MNU_FILE_IMPORT_RECORD_ID)
-        Assert.Equal(New String() {"MsgBox: Could not connect to the database.", "MsgBox: 2 records were imported."}, Messages.Skip(1).ToArray())
+        Assert.Equal(New String() {"MsgBox: Could not connect to the database.", "MsgBox: 3 records were imported."}, Messages.Skip(1).ToArray())
         Assert.StartsWith("MsgBox: Not a valid password.", Messages(0))
         Messages.Clear()
         Dim OldCat As modKnowHowItem = Children(Target.RecordID).Single(Function(i) i.Title = "Old")
+        Dim OtherCat As modKnowHowItem = Children(Target.RecordID).Single(Function(i) i.Title = "Other")
         Dim InOld As List(Of modKnowHowItem) = Children(OldCat.RecordID)
         Assert.Equal(New String() {"Old two", "Sub"}, InOld.Select(Function(i) i.Title).OrderBy(Function(s) s).ToArray())
         Dim One As modKnowHowItem = Children(InOld.First(Function(i) i.Title = "Sub").RecordID).Single(Function(i) i.Title = "Old one")
         Assert.Contains("one text", Read(One.RecordID).DiversJustText)
         Assert.Equal("http://www.example.org", Links(One.RecordID).Single().Location)
+        ' a subcategory of the same name under another category is its own
+        Assert.Equal("Old three", Children(Children(OtherCat.RecordID).Single().RecordID).Single().Title)
     End Sub
 
 #End Region

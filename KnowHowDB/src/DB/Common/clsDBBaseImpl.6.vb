@@ -33,9 +33,9 @@ Namespace DB.Common
                 ' The hidden controls are made on first use, on the calling (UI) thread.
                 If m_DummyTextControl Is Nothing Then m_DummyTextControl = New TXTextControl.TextControl : m_DummyTextControl.CreateControl()
                 If m_DummyTextControlInlineStyles Is Nothing Then m_DummyTextControlInlineStyles = New TXTextControl.TextControl : m_DummyTextControlInlineStyles.CreateControl()
-                ' There is one cache per category level, keyed by name only. A name met again at
-                ' the same level reuses the first category made for it, even under a different
-                ' parent, so each name is created once per level per import.
+                ' There is one cache per category level. Level 1 is keyed by name; levels 2 to 4
+                ' by parent and name, so a name met again under the same parent reuses the
+                ' category made for it, and under another parent gets its own.
                 Dim ValueFieldKnowHow1 As New Dictionary(Of String, Guid)
                 Dim ValueFieldKnowHow2 As New Dictionary(Of String, Guid)
                 Dim ValueFieldKnowHow3 As New Dictionary(Of String, Guid)
@@ -155,14 +155,14 @@ Namespace DB.Common
                                     If Not reader(sFieldName2) Is DBNull.Value Then
                                         strCategory = reader(sFieldName2)
                                         If Not strCategory = "" Then
-                                            If ValueFieldKnowHow2.ContainsKey(strCategory) Then
-                                                newCategoryGuid = ValueFieldKnowHow2(strCategory)
+                                            If ValueFieldKnowHow2.ContainsKey(newCategoryGuid.ToString & strCategory) Then
+                                                newCategoryGuid = ValueFieldKnowHow2(newCategoryGuid.ToString & strCategory)
                                             Else
                                                 Dim newValueGuid As Guid = Guid.NewGuid
 
                                                 If MakeNewEntry(newValueGuid, newCategoryGuid, "c", strCategory, "", "", "", "", Nothing) Then
+                                                    ValueFieldKnowHow2.Add(newCategoryGuid.ToString & strCategory, newValueGuid)
                                                     newCategoryGuid = newValueGuid
-                                                    ValueFieldKnowHow2.Add(strCategory, newValueGuid)
                                                     If Not AuthorizationForCurrentGroup Is Nothing Then
                                                         If AuthorizationForCurrentGroup.Count > 0 Then
                                                             For Each Auth As modAuthorization In AuthorizationForCurrentGroup
@@ -186,13 +186,13 @@ Namespace DB.Common
                                         If Not reader(sFieldName3) Is DBNull.Value Then
                                             strCategory = CType(reader(sFieldName3), String)
                                             If Not strCategory = "" Then
-                                                If ValueFieldKnowHow3.ContainsKey(strCategory) Then
-                                                    newCategoryGuid = ValueFieldKnowHow3(strCategory)
+                                                If ValueFieldKnowHow3.ContainsKey(newCategoryGuid.ToString & strCategory) Then
+                                                    newCategoryGuid = ValueFieldKnowHow3(newCategoryGuid.ToString & strCategory)
                                                 Else
                                                     Dim newValueGuid As Guid = Guid.NewGuid
                                                     If MakeNewEntry(newValueGuid, newCategoryGuid, "c", strCategory, "", "", "", "", Nothing) Then
+                                                        ValueFieldKnowHow3.Add(newCategoryGuid.ToString & strCategory, newValueGuid)
                                                         newCategoryGuid = newValueGuid
-                                                        ValueFieldKnowHow3.Add(strCategory, newValueGuid)
                                                         If Not AuthorizationForCurrentGroup Is Nothing Then
                                                             If AuthorizationForCurrentGroup.Count > 0 Then
                                                                 For Each Auth As modAuthorization In AuthorizationForCurrentGroup
@@ -213,14 +213,14 @@ Namespace DB.Common
                                         If Not reader(sFieldName4) Is DBNull.Value Then
                                             strCategory = CType(reader(sFieldName4), String)
                                             If Not strCategory = "" Then
-                                                If ValueFieldKnowHow4.ContainsKey(strCategory) Then
-                                                    newCategoryGuid = ValueFieldKnowHow4(strCategory)
+                                                If ValueFieldKnowHow4.ContainsKey(newCategoryGuid.ToString & strCategory) Then
+                                                    newCategoryGuid = ValueFieldKnowHow4(newCategoryGuid.ToString & strCategory)
                                                 Else
                                                     Dim newValueGuid As Guid = Guid.NewGuid
 
                                                     If MakeNewEntry(newValueGuid, newCategoryGuid, "c", strCategory, "", "", "", "", Nothing) Then
+                                                        ValueFieldKnowHow4.Add(newCategoryGuid.ToString & strCategory, newValueGuid)
                                                         newCategoryGuid = newValueGuid
-                                                        ValueFieldKnowHow4.Add(strCategory, newValueGuid)
 
                                                         If Not AuthorizationForCurrentGroup Is Nothing Then
                                                             If AuthorizationForCurrentGroup.Count > 0 Then
