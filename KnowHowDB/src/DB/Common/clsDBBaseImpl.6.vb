@@ -155,14 +155,15 @@ Namespace DB.Common
                                     If Not reader(sFieldName2) Is DBNull.Value Then
                                         strCategory = reader(sFieldName2)
                                         If Not strCategory = "" Then
-                                            If ValueFieldKnowHow2.ContainsKey(newCategoryGuid.ToString & strCategory) Then
-                                                newCategoryGuid = ValueFieldKnowHow2(newCategoryGuid.ToString & strCategory)
+                                            Dim sKey As String = newCategoryGuid.ToString & strCategory
+                                            If ValueFieldKnowHow2.ContainsKey(sKey) Then
+                                                newCategoryGuid = ValueFieldKnowHow2(sKey)
                                             Else
                                                 Dim newValueGuid As Guid = Guid.NewGuid
 
                                                 If MakeNewEntry(newValueGuid, newCategoryGuid, "c", strCategory, "", "", "", "", Nothing) Then
-                                                    ValueFieldKnowHow2.Add(newCategoryGuid.ToString & strCategory, newValueGuid)
                                                     newCategoryGuid = newValueGuid
+                                                    ValueFieldKnowHow2.Add(sKey, newValueGuid)
                                                     If Not AuthorizationForCurrentGroup Is Nothing Then
                                                         If AuthorizationForCurrentGroup.Count > 0 Then
                                                             For Each Auth As modAuthorization In AuthorizationForCurrentGroup
@@ -186,13 +187,14 @@ Namespace DB.Common
                                         If Not reader(sFieldName3) Is DBNull.Value Then
                                             strCategory = CType(reader(sFieldName3), String)
                                             If Not strCategory = "" Then
-                                                If ValueFieldKnowHow3.ContainsKey(newCategoryGuid.ToString & strCategory) Then
-                                                    newCategoryGuid = ValueFieldKnowHow3(newCategoryGuid.ToString & strCategory)
+                                                Dim sKey As String = newCategoryGuid.ToString & strCategory
+                                                If ValueFieldKnowHow3.ContainsKey(sKey) Then
+                                                    newCategoryGuid = ValueFieldKnowHow3(sKey)
                                                 Else
                                                     Dim newValueGuid As Guid = Guid.NewGuid
                                                     If MakeNewEntry(newValueGuid, newCategoryGuid, "c", strCategory, "", "", "", "", Nothing) Then
-                                                        ValueFieldKnowHow3.Add(newCategoryGuid.ToString & strCategory, newValueGuid)
                                                         newCategoryGuid = newValueGuid
+                                                        ValueFieldKnowHow3.Add(sKey, newValueGuid)
                                                         If Not AuthorizationForCurrentGroup Is Nothing Then
                                                             If AuthorizationForCurrentGroup.Count > 0 Then
                                                                 For Each Auth As modAuthorization In AuthorizationForCurrentGroup
@@ -213,14 +215,15 @@ Namespace DB.Common
                                         If Not reader(sFieldName4) Is DBNull.Value Then
                                             strCategory = CType(reader(sFieldName4), String)
                                             If Not strCategory = "" Then
-                                                If ValueFieldKnowHow4.ContainsKey(newCategoryGuid.ToString & strCategory) Then
-                                                    newCategoryGuid = ValueFieldKnowHow4(newCategoryGuid.ToString & strCategory)
+                                                Dim sKey As String = newCategoryGuid.ToString & strCategory
+                                                If ValueFieldKnowHow4.ContainsKey(sKey) Then
+                                                    newCategoryGuid = ValueFieldKnowHow4(sKey)
                                                 Else
                                                     Dim newValueGuid As Guid = Guid.NewGuid
 
                                                     If MakeNewEntry(newValueGuid, newCategoryGuid, "c", strCategory, "", "", "", "", Nothing) Then
-                                                        ValueFieldKnowHow4.Add(newCategoryGuid.ToString & strCategory, newValueGuid)
                                                         newCategoryGuid = newValueGuid
+                                                        ValueFieldKnowHow4.Add(sKey, newValueGuid)
 
                                                         If Not AuthorizationForCurrentGroup Is Nothing Then
                                                             If AuthorizationForCurrentGroup.Count > 0 Then
